@@ -1,0 +1,11 @@
+namespace Sfb.App.ViewModels;
+
+public enum EstadoLugar
+{
+    /// <summary>
+    /// Livre is 0, the enum's default value.
+    /// </summary>
+    Livre,
+    Ocupado,
+    Proximo,
+}

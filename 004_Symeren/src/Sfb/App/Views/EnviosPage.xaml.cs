@@ -1,0 +1,16 @@
+using System.Windows;
+using System.Windows.Controls;
+using Sfb.App.ViewModels;
+using Wpf.Ui.Controls;
+
+namespace Sfb.App.Views;
+
+public partial class EnviosPage : Page
+{
+    public EnviosPage(EnviosViewModel viewModel)
+    {
+        // DataContext is set before InitializeComponent so bindings find it at once.
+        DataContext = viewModel;
+        InitializeComponent();
+    }
+}

@@ -1,0 +1,15 @@
+using System.Windows;
+using System.Windows.Controls;
+using Sfb.App.ViewModels;
+
+namespace Sfb.App.Views;
+
+public partial class NovoDepositoPage : Page
+{
+    public NovoDepositoPage(NovoDepositoViewModel viewModel)
+    {
+        // DataContext is set before InitializeComponent so bindings find it at once.
+        DataContext = viewModel;
+        InitializeComponent();
+    }
+}

@@ -1,0 +1,15 @@
+using System.Windows.Controls;
+using Sfb.App.ViewModels;
+using Wpf.Ui.Controls;
+
+namespace Sfb.App.Views;
+
+public partial class VendaBagagemPage : Page
+{
+    public VendaBagagemPage(VendaBagagemViewModel viewModel)
+    {
+        // DataContext is set before InitializeComponent so bindings find it at once.
+        DataContext = viewModel;
+        InitializeComponent();
+    }
+}

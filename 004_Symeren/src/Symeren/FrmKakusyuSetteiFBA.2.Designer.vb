@@ -1,0 +1,71 @@
+Namespace Symeren
+Partial Class frmKakusyuSetteiFBA
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtKeitaiMailAddress As TextBox
+    Friend WithEvents grpMailInfo As GroupBox
+    Friend WithEvents txtSMTPPort As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents BtnSMTPAuth As Button
+    Friend WithEvents cmbSend As ComboBox
+    Friend WithEvents txtMailAddress As TextBox
+    Friend WithEvents lblMailAddress As Label
+    Friend WithEvents txtPOPServer As TextBox
+    Friend WithEvents lblPOPServer As Label
+    Friend WithEvents txtSMTPServer As TextBox
+    Friend WithEvents lblSMTPServer As Label
+    Friend WithEvents lblPassWd As Label
+    Friend WithEvents txtAccount As TextBox
+    Friend WithEvents lblAccount As Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents txtShippingMailTitle As TextBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents txtOrderMailTitle As TextBox
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label25 As Label
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents cmbNohinsyoSize As ComboBox
+    Friend WithEvents Label34 As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents txtFBALowPrice As TextBox
+    Friend WithEvents Label35 As Label
+    Friend WithEvents btnSellerIDTest As Button
+    Friend WithEvents txtPassWd As MaskedTextBox
+    Friend WithEvents ckbSendKeitai As CheckBox
+    Friend WithEvents rdbMatchTyukoSinpin As RadioButton
+    Friend WithEvents txtSouryouOther As TextBox
+    Friend WithEvents Label36 As Label
+    Friend WithEvents Label37 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents cmbTeikiReport As ComboBox
+    Friend WithEvents btnTeikiReport As Button
+    Friend WithEvents chkTeikiReport As CheckBox
+    Friend WithEvents btnMWSTest As Button
+    Friend WithEvents chkMWS As CheckBox
+    Friend WithEvents tbpChgPrice3 As TabPage
+    Friend WithEvents grpChgPrice3 As GroupBox
+    Friend WithEvents Label42 As Label
+    Friend WithEvents cmbUsedCartPercent As ComboBox
+    Friend WithEvents cmbUsedCartYen As ComboBox
+    Friend WithEvents Label74 As Label
+    Friend WithEvents chkUsedCartPercent As CheckBox
+    Friend WithEvents chkUsedCartYen As CheckBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents txtUnderPriceSiire As TextBox
+    Friend WithEvents chkUnderPriceSiire As CheckBox
+    Friend WithEvents Label16 As Label
+    Friend WithEvents chkFbaOnly As CheckBox
+    Friend WithEvents Label40 As Label
+    Friend WithEvents cmbAmazonCartPercent As ComboBox
+    Friend WithEvents chkAmazonCartPercent As CheckBox
+    Friend WithEvents cmbAmazonCartYen As ComboBox
+    Friend WithEvents chkAmazonCartYen As CheckBox
+    Friend WithEvents Label38 As Label
+    Friend WithEvents cmbExhibitMonth As ComboBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label70 As Label
+    Friend WithEvents grpStockJudgment As GroupBox
+    Friend WithEvents rdbStockJudg4 As RadioButton
+    Friend WithEvents rdbStockJudg6 As RadioButton
+End Class
+End Namespace

@@ -1,0 +1,71 @@
+Namespace Symeren
+Partial Class frmKakusyuSetteiFBA
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents rdbStockJudg5 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdbStockJudg3 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdbStockJudg2 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdbStockJudg1 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblStockJudgment As System.Windows.Forms.Label
+    Friend WithEvents cmbP As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbEn As System.Windows.Forms.ComboBox
+    Friend WithEvents chkOffP As System.Windows.Forms.CheckBox
+    Friend WithEvents chkOffEn As System.Windows.Forms.CheckBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbKaYen As System.Windows.Forms.ComboBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents chkKaPercent As System.Windows.Forms.CheckBox
+    Friend WithEvents Label83 As System.Windows.Forms.Label
+    Friend WithEvents chkKaYen As System.Windows.Forms.CheckBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents chkCartNotPriceChange As System.Windows.Forms.CheckBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents cmbCartNewPercent As System.Windows.Forms.ComboBox
+    Friend WithEvents chkCartNewPercent As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbCartNewYen As System.Windows.Forms.ComboBox
+    Friend WithEvents chkCartNewYen As System.Windows.Forms.CheckBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents chkSinpinNotPriceChange As System.Windows.Forms.CheckBox
+    Friend WithEvents chkHoboSinpinNotPriceChange As System.Windows.Forms.CheckBox
+    Friend WithEvents rdb10Sheet As System.Windows.Forms.RadioButton
+    Friend WithEvents txtUserID As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents ckbIgnoreBigShop As System.Windows.Forms.CheckBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents txtNotFBAOnly As System.Windows.Forms.TextBox
+    Friend WithEvents chkNotFbaOnly As System.Windows.Forms.CheckBox
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents chkCvs As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkCod As System.Windows.Forms.CheckBox
+    Friend WithEvents btnSaveYobi1 As System.Windows.Forms.Button
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents Label75 As System.Windows.Forms.Label
+    Friend WithEvents Label76 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveUsed As System.Windows.Forms.CheckBox
+    Friend WithEvents txtPasswordID As System.Windows.Forms.TextBox
+    Friend WithEvents Label77 As System.Windows.Forms.Label
+    Friend WithEvents ckbIgnoreLowRating As System.Windows.Forms.CheckBox
+    Friend WithEvents Label78 As System.Windows.Forms.Label
+    Friend WithEvents cmbLowRatingLimit As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbNohinsyoType As System.Windows.Forms.ComboBox
+    Friend WithEvents ckbHighUnderLimitNoIgnore As System.Windows.Forms.CheckBox
+    Friend WithEvents lblShipMethod As System.Windows.Forms.Label
+    Friend WithEvents txtShipMethod As System.Windows.Forms.TextBox
+    Friend WithEvents cmbUpConditionOnlyPercent As System.Windows.Forms.ComboBox
+    Friend WithEvents chkUpConditionOnly As System.Windows.Forms.CheckBox
+    Friend WithEvents Label80 As System.Windows.Forms.Label
+    Friend WithEvents lblShipCompany As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents tbpChgPrice4 As System.Windows.Forms.TabPage
+    Friend WithEvents btnLoadYobi1 As System.Windows.Forms.Button
+End Class
+End Namespace

@@ -1,0 +1,75 @@
+Namespace Symeren
+Partial Class frmKakusyuSetteiFBA
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnSaveYobi2 As System.Windows.Forms.Button
+    Friend WithEvents btnLoadYobi2 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnSaveYobi3 As System.Windows.Forms.Button
+    Friend WithEvents btnLoadYobi3 As System.Windows.Forms.Button
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnSaveYobi4 As System.Windows.Forms.Button
+    Friend WithEvents btnLoadYobi4 As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents lblWarning As System.Windows.Forms.Label
+    Friend WithEvents tbpOther2 As System.Windows.Forms.TabPage
+    Friend WithEvents txtOther2 As System.Windows.Forms.TextBox
+    Friend WithEvents ckbPhonePrint As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbHightEvaluationLimit As System.Windows.Forms.ComboBox
+    Friend WithEvents Label79 As System.Windows.Forms.Label
+    Friend WithEvents chkDownConditionOnly As System.Windows.Forms.CheckBox
+    Friend WithEvents txtSouryouDVD As System.Windows.Forms.TextBox
+    Friend WithEvents Label86 As System.Windows.Forms.Label
+    Friend WithEvents Label87 As System.Windows.Forms.Label
+    Friend WithEvents txtSouryouMusic As System.Windows.Forms.TextBox
+    Friend WithEvents Label84 As System.Windows.Forms.Label
+    Friend WithEvents Label85 As System.Windows.Forms.Label
+    Friend WithEvents txtSouryouBook As System.Windows.Forms.TextBox
+    Friend WithEvents Label81 As System.Windows.Forms.Label
+    Friend WithEvents Label82 As System.Windows.Forms.Label
+    Friend WithEvents txtSouryouVideo As System.Windows.Forms.TextBox
+    Friend WithEvents Label88 As System.Windows.Forms.Label
+    Friend WithEvents Label89 As System.Windows.Forms.Label
+    Friend WithEvents lblReadBar As System.Windows.Forms.Label
+    Friend WithEvents ckbDangerousFeed As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbSupplierDeclaredDGHZRegulation As System.Windows.Forms.ComboBox
+    Friend WithEvents Label90 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbBoosterLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents Label91 As System.Windows.Forms.Label
+    Friend WithEvents Label92 As System.Windows.Forms.Label
+    Friend WithEvents cmbShipGroup As System.Windows.Forms.ComboBox
+    Friend WithEvents Label93 As System.Windows.Forms.Label
+    Friend WithEvents btnShipGroupClear As System.Windows.Forms.Button
+    Friend WithEvents cmbAmazonIgnore As System.Windows.Forms.ComboBox
+    Friend WithEvents Label94 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbPickingIndex As System.Windows.Forms.ComboBox
+    Friend WithEvents Label96 As System.Windows.Forms.Label
+    Friend WithEvents nmcPickingTanaWidth As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label98 As System.Windows.Forms.Label
+    Friend WithEvents chkPopUseSsl As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSmtpUseSsl As System.Windows.Forms.CheckBox
+    Friend WithEvents Label99 As System.Windows.Forms.Label
+    Friend WithEvents txtPopPort As System.Windows.Forms.TextBox
+    Friend WithEvents Label100 As System.Windows.Forms.Label
+    Friend WithEvents cmbDeadlineMonthCompetitivePricing As System.Windows.Forms.ComboBox
+    Friend WithEvents Label101 As System.Windows.Forms.Label
+    Friend WithEvents tbpChgPrice5 As System.Windows.Forms.TabPage
+    Friend WithEvents DtGrid_ShipGroup As System.Windows.Forms.DataGridView
+    Friend WithEvents txtLowMarketPrice As System.Windows.Forms.TextBox
+    Friend WithEvents Label102 As System.Windows.Forms.Label
+    Friend WithEvents Label103 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents tbpClickPost As System.Windows.Forms.TabPage
+    Friend WithEvents tbpYupacket As System.Windows.Forms.TabPage
+    Friend WithEvents tbpOther3 As System.Windows.Forms.TabPage
+    Friend WithEvents txtClickPost As System.Windows.Forms.TextBox
+End Class
+End Namespace
