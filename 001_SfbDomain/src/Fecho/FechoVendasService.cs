@@ -205,12 +205,12 @@ public sealed class FechoVendasService
 
         // Never null here: the loop only gets past its returns through the catch.
         ApiV1Exception erro = ultimoErro!;
-        // Only errors that are neither retryable nor about the device mark the batch Falhado. The
+        // Only errors that are neither retryable nor about the device mark the batch Erro. The
         // rest stay Pendente for a later cycle. Tentativas grows by one per call here.
         bool definitivo = !erro.IsRetryable && !erro.RequiresReactivation && !erro.IsDeviceBlocked;
         EnvioPendente atualizado = lote with
         {
-            Estado = definitivo ? EstadoEnvio.Falhado : EstadoEnvio.Pendente,
+            Estado = definitivo ? EstadoEnvio.Erro : EstadoEnvio.Pendente,
             CodigoErro = erro.Codigo,
             MensagemErro = erro.MensagemCompleta,
             Tentativas = lote.Tentativas + 1,
