@@ -4,7 +4,9 @@
 # Ends with one line "N passed, N failed", summed over all runs; exits non-zero when a build or test fails.
 set -u
 cd "$(dirname "$0")"
-export MONO_IOMAP=all LANG=ja_JP.UTF-8 LC_ALL=ja_JP.UTF-8 DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
+export DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1 DOTNET_CLI_UI_LANGUAGE=en
+# The main program wants the culture ja-JP (short date yyyy/MM/dd): mono takes it from LANG.
+monoenv="MONO_IOMAP=all LANG=ja_JP.UTF-8"
 passed=0 failed=0 rc=0
 log=$(mktemp)
 if ! dotnet build Symeren.sln -nologo -v q -clp:ErrorsOnly > "$log" 2>&1; then
@@ -18,7 +20,7 @@ for proj in tests/*/*.csproj tests/*/*.vbproj; do
   name=$(basename "$proj" | sed 's/\.[a-z]*proj$//')
   if grep -q '<TargetFramework>net48' "$proj"; then
     dll=$(dirname "$proj")/bin/Debug/net48/$name.dll
-    out=$( (cd "$(dirname "$dll")" && xvfb-run -a mono "$xunit48" "$(basename "$dll")" -noshadow) 2>&1 ) || rc=1
+    out=$( (cd "$(dirname "$dll")" && env $monoenv xvfb-run -a mono "$xunit48" "$(basename "$dll")" -noshadow) 2>&1 ) || rc=1
     echo "$out" | grep -vE '^\s*$' | tail -n 20
     line=$(echo "$out" | grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' | tail -n 1)
     if [ -z "$line" ]; then echo "$name: no test summary"; rc=1; failed=$((failed + 1)); continue; fi
