@@ -53,7 +53,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
         var resposta = await SendAsync(HttpMethod.Post, "cards/login", pedido, false, ct);
         return resposta is JsonObject objeto
             ? Cartao.DeJson(objeto)
-            : throw new CartaoApiException(FalhaCartao.ErroDoServidor, "Resposta inválida do servidor de cartões.");
+            : throw new CartaoApiException(FalhaCartao.Recusado, "Resposta inválida do servidor de cartões.");
     }
 
     public async Task<IReadOnlyList<MovimentoCartao>> MovimentosAsync(int cartaoId, CancellationToken ct = default)
@@ -108,7 +108,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
     public async Task<CartaoDispositivo> AtivarAsync(string codigo, CancellationToken ct = default)
     {
         var codigoNormalizado = CodigoAtivacaoCartao.Normalizar(codigo)
-            ?? throw new CartaoApiException(FalhaCartao.ErroDoServidor,
+            ?? throw new CartaoApiException(FalhaCartao.Recusado,
                 "O código de ativação tem 5 dígitos.");
 
         var pedido = new JsonObject
@@ -121,12 +121,12 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
             },
         };
         // Activation has no token yet, so it calls EnviarAsync directly; SendAsync would throw
-        // TokenInvalido.
+        // SemToken.
         var resposta = await EnviarAsync(HttpMethod.Post, "devices/activate", pedido, token: null, debito: false, ct);
 
         var token = resposta is JsonObject objeto ? objeto["token"].TextoOuNulo() : null;
         if (string.IsNullOrEmpty(token))
-            throw new CartaoApiException(FalhaCartao.ErroDoServidor, "Resposta inválida do servidor de cartões.");
+            throw new CartaoApiException(FalhaCartao.Recusado, "Resposta inválida do servidor de cartões.");
 
         // The token check above already proved the reply is an object. A missing device still
         // activates, with a placeholder of zeros and empty strings.
@@ -143,7 +143,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
     {
         var resposta = await SendAsync(HttpMethod.Get, "devices/me", null, false, ct);
         if (resposta is not JsonObject objeto)
-            throw new CartaoApiException(FalhaCartao.ErroDoServidor, "Resposta inválida do servidor de cartões.");
+            throw new CartaoApiException(FalhaCartao.Recusado, "Resposta inválida do servidor de cartões.");
 
         var dispositivo = CartaoDispositivo.DeJson(objeto);
         // Lê-se o token outra vez: uma rotação em curso já o trocou, e gravar o anterior
@@ -159,14 +159,14 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
     /// <summary>Regista a saída no servidor e limpa sempre o estado local.</summary>
     public async Task RevogarAsync(CancellationToken ct = default)
     {
-        // Without a token, SendAsync throws TokenInvalido, which is swallowed. Any other failure
+        // Without a token, SendAsync throws SemToken, which is swallowed. Any other failure
         // propagates, but local state is still cleared.
         try
         {
             await SendAsync(HttpMethod.Post, "devices/logout", null, false, ct);
         }
         catch (CartaoApiException ex) when (ex.Falha is FalhaCartao.SemLigacao
-            or FalhaCartao.TokenInvalido or FalhaCartao.Revogado)
+            or FalhaCartao.SemToken or FalhaCartao.Reativar)
         {
             // Desativa-se aqui na mesma.
         }
@@ -217,7 +217,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
         CancellationToken ct)
     {
         var token = await TokenAsync(ct)
-            ?? throw new CartaoApiException(FalhaCartao.TokenInvalido,
+            ?? throw new CartaoApiException(FalhaCartao.SemToken,
                 "Pagamento com cartões não ativado neste equipamento. Ative-o em Configurações › Passe Electronico.");
 
         return await EnviarAsync(method, path, body, token, debito, ct);
@@ -303,7 +303,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
         var code = root?["code"].TextoOuNulo();
         // Revogação tem de ganhar a qualquer outra leitura.
         if (statusCode == HttpStatusCode.Unauthorized || code == "forbidden")
-            throw new CartaoApiException(FalhaCartao.Revogado,
+            throw new CartaoApiException(FalhaCartao.Reativar,
                 "O acesso aos cartões foi revogado ou substituído. Ative de novo o pagamento com cartões "
                 + "em Configurações › Passe Electronico.");
         if (code == "device_inactive")
@@ -343,7 +343,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
         if (operacaoRecusada || http >= 400)
         {
             // A mensagem devolvida passa pela tradução de PagamentoCartao antes de ser mostrada.
-            throw new CartaoApiException(FalhaCartao.ErroDoServidor,
+            throw new CartaoApiException(FalhaCartao.Recusado,
                 PagamentoCartao.Traduzir(root["message"].TextoOuNulo()));
         }
 

@@ -88,7 +88,7 @@ public sealed class DispositivoService(
     {
         // Without a stored token, no request is made.
         if (!await IsAtivadoAsync(ct))
-            return EstadoDispositivo.Desativado;
+            return EstadoDispositivo.NaoAtivado;
 
         try
         {
@@ -97,7 +97,7 @@ public sealed class DispositivoService(
             // The server's copy of the device replaces the stored one and is mirrored into Config.
             await _session.GuardarDispositivoAsync(dispositivo, ct);
             await AtualizarConfigAsync(dispositivo, ct);
-            return EstadoDispositivo.Ativado;
+            return EstadoDispositivo.Ativo;
         }
         catch (ApiV1Exception e) when (e.IsDeviceBlocked)
         {
@@ -107,13 +107,13 @@ public sealed class DispositivoService(
         }
         catch (ApiV1Exception e) when (e.RequiresReactivation)
         {
-            return EstadoDispositivo.Revogado;
+            return EstadoDispositivo.ReativacaoNecessaria;
         }
         catch (ApiV1Exception)
         {
             // Any other API error leaves the stored token in place, so this state is not treated
             // as revoked.
-            return EstadoDispositivo.SemAcesso;
+            return EstadoDispositivo.SemLigacao;
         }
     }
 

@@ -73,17 +73,17 @@ public sealed class EscPosBuilder
     public EscPosBuilder Texto(
         string texto,
         Alinhamento alinhamento = Alinhamento.Esquerda,
-        bool negrito = false,
-        bool duplo = false,
+        bool bold = false,
+        bool grande = false,
         bool sublinhado = false)
     {
-        Alinhar(alinhamento).Negrito(negrito).Sublinhado(sublinhado);
+        Alinhar(alinhamento).Negrito(bold).Sublinhado(sublinhado);
         // Tamanho(2, 2) sends 0x11, with width − 1 in the high nibble and height − 1 in the low
         // one.
-        if (duplo) Tamanho(2, 2);
+        if (grande) Tamanho(2, 2);
         Escrever(texto);
         Add(Lf);
-        if (duplo) Tamanho(1, 1);
+        if (grande) Tamanho(1, 1);
         // Texto leaves the defaults restored, so later commands start plain and left-aligned.
         return Sublinhado(false).Negrito(false).Alinhar(Alinhamento.Esquerda);
     }

@@ -24,7 +24,14 @@ public sealed record SegmentoTalao(
 public sealed record LinhaTalao(
     Alinhamento Alinhamento,
     IReadOnlyList<SegmentoTalao> Segmentos
-) : ElementoTalao;
+) : ElementoTalao
+{
+    /// <summary>Impressa ao dobro de altura e de largura.</summary>
+    public bool Duplo => Segmentos.Any(s => s.Duplo);
+
+    /// <summary>Colunas que ocupa, já a contar com as letras duplas.</summary>
+    public int Largura => Segmentos.Sum(s => s.Texto.Length * (s.Duplo ? 2 : 1));
+}
 
 /// <summary>
 /// O código QR do talão (GS ( k): o conteúdo e o tamanho do módulo.

@@ -15,7 +15,7 @@ internal static class Dpapi
     /// </summary>
     public static async Task EscreverAsync(
         string caminho, byte[] dados, byte[] entropia,
-        DataProtectionScope scope,
+        DataProtectionScope scope = DataProtectionScope.CurrentUser,
         CancellationToken ct = default)
     {
         var cifrado = ProtectedData.Protect(dados, entropia, scope);
@@ -32,7 +32,7 @@ internal static class Dpapi
     /// <summary>Decifra; devolve <c>null</c> se o ficheiro não existir.</summary>
     public static async Task<byte[]?> LerAsync(
         string caminho, byte[] entropia,
-        DataProtectionScope scope,
+        DataProtectionScope scope = DataProtectionScope.CurrentUser,
         CancellationToken ct = default)
     {
         if (!File.Exists(caminho))

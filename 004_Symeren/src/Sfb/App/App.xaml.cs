@@ -113,7 +113,7 @@ public partial class App : Application
 
         // Aplica o tema já na janela nova, antes de a mostrar. Se a configuração ainda não
         // existe (primeiro arranque), fica no tema claro.
-        _host.Services.GetRequiredService<IThemeService>().Aplicar(config?.Tema ?? Domain.Models.Tema.Clara);
+        _host.Services.GetRequiredService<IThemeService>().Aplicar(config?.Tema ?? Domain.Models.Tema.Claro);
 
         janela.Show();
 
@@ -125,7 +125,7 @@ public partial class App : Application
         if (await dispositivo.IsAtivadoAsync())
             await navegacao.MostrarLoginAsync();
         else
-            await navegacao.MostrarInstalacaoAsync(ativacaoPendente: false);
+            await navegacao.MostrarInstalacaoAsync(reativar: false);
 
         // Not awaited: it runs for the life of the app. Each check catches its own errors.
         _ = VerificarAtualizacoesAsync(_host.Services.GetRequiredService<IUpdateService>());

@@ -10,11 +10,11 @@ namespace Sfb.App.Controls;
 public sealed class DeviceStatusBar : Control
 {
     /// <summary>
-    /// Until a value is set, the state reads Offline rather than any connected state.
+    /// Until a value is set, the state reads SemLigacao rather than any connected state.
     /// </summary>
     public static readonly DependencyProperty EstadoProperty =
         DependencyProperty.Register(nameof(Estado), typeof(EstadoDispositivo), typeof(DeviceStatusBar),
-            new PropertyMetadata(EstadoDispositivo.Offline));
+            new PropertyMetadata(EstadoDispositivo.SemLigacao));
 
     public EstadoDispositivo Estado
     {

@@ -1,6 +1,5 @@
 using System.Windows.Controls;
 using Sfb.App.ViewModels;
-using Sfb.App.Views.Pages;
 
 namespace Sfb.App.Navigation;
 

@@ -1,6 +1,5 @@
 using Microsoft.Extensions.DependencyInjection;
 using Sfb.App.ViewModels;
-using Sfb.App.Views.Windows;
 using Wpf.Ui.Controls;
 
 namespace Sfb.App.Navigation;

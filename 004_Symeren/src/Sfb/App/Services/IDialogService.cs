@@ -19,13 +19,13 @@ public interface IDialogService
     Task<string?> PedirSegredoAsync(string titulo, string mensagem);
 
     /// <summary>
-    /// Nome, senha e confirmação do utilizador a criar ou a mudar, null se desistirem.
+    /// Senha atual, nova e confirmação do utilizador a mudar, null se desistirem.
     /// </summary>
-    Task<(string Nome, string Senha, string Confirmacao)?> PedirNovaSenhaAsync(bool obrigatoria = false);
+    Task<(string Atual, string Nova, string Confirmar)?> PedirNovaSenhaAsync(bool obrigatoria = false);
 
     /// <summary>O aviso antes de operações com envios pendentes. true se o utilizador prosseguiu.</summary>
     Task<bool> AvisarEnviosPendentesAsync(string titulo, string mensagem, string acao);
 
-    /// <summary>Pede a referência e o valor do cartão. null se desistirem.</summary>
-    Task<(string Referencia, string Valor)?> PedirCartaoAsync(string titulo, string confirmar, string? valor = null);
+    /// <summary>Pede o número e o PIN do cartão. null se desistirem.</summary>
+    Task<(string Numero, string Pin)?> PedirCartaoAsync(string titulo, string confirmar, string? valor = null);
 }

@@ -1,3 +1,4 @@
+using System.IO;
 using System.Globalization;
 using System.Text;
 using CommunityToolkit.Mvvm.ComponentModel;
@@ -48,9 +49,9 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
    }
 
    [ObservableProperty, NotifyPropertyChangedFor(nameof(Desbloqueado), nameof(AcessoCompleto)), NotifyCanExecuteChangedFor(nameof(DescarregarBaseDadosCommand), nameof(ApagarTudoCommand), nameof(ExportarCsvCommand))]
-   private AcessoAuditoria _acesso = AcessoAuditoria.Nenhum;
+   private AcessoAuditoria _acesso = AcessoAuditoria.Negado;
 
-   public bool Desbloqueado => Acesso != AcessoAuditoria.Nenhum;
+   public bool Desbloqueado => Acesso != AcessoAuditoria.Negado;
    public bool AcessoCompleto => Acesso == AcessoAuditoria.Completo;
 
    [ObservableProperty] private IReadOnlyList<string> _categorias = [];
@@ -74,7 +75,7 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
       Bloquear();
 
       if (_sessao.Atual is not { PodeAdministrar: true }) {
-         await _log.LogAsync(Categoria, "Tentativa de acesso sem privilégio de administrador", warning: true);
+         await _log.LogAsync(Categoria, "Tentativa de acesso sem privilégio de administrador", falha: true);
          _notificacoes.Erro(string.Format(Strings.AcessoSoAdmin, Strings.NavAuditoria));
          _navegacao.NavegarPara<InicioViewModel>();
          return;
@@ -87,8 +88,8 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
       }
 
       var acesso = PinAuditoria.Verificar(pin);
-      if (acesso == AcessoAuditoria.Nenhum) {
-         await _log.LogAsync(Categoria, "Tentativa de acesso com PIN inválido", warning: true);
+      if (acesso == AcessoAuditoria.Negado) {
+         await _log.LogAsync(Categoria, "Tentativa de acesso com PIN inválido", falha: true);
          _notificacoes.Erro(Strings.AuditoriaPinInvalido);
          _navegacao.NavegarPara<InicioViewModel>();
          return;
@@ -153,7 +154,7 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
          Contagem = string.Format(CultureInfo.CurrentCulture, Strings.AuditoriaContagem, Linhas.Count);
          // ANÁLISE: Quando a lista enche o limite, é provável que existam mais registos; apenas quando sobra espaço é que a pesquisa é exaustiva.
          AvisoLimite = Linhas.Count >= Limite ? string.Format(CultureInfo.CurrentCulture, Strings.AuditoriaContagemLimite, Limite) : "";
-         Estado = Linhas.Count == 0 ? ControllerState.Empty : ControllerState.Loaded;
+         Estado = Linhas.Count == 0 ? ControllerState.Empty : ControllerState.Finish;
       } catch (Exception ex) {
          MensagemErro = ex.Message;
          Estado = ControllerState.Error;
@@ -263,7 +264,7 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
       try {
          await acao();
       } catch (Exception ex) when (ex is not OperationCanceledException) {
-         await _log.LogAsync(Categoria, "Falha ao exportar: " + ex.Message, warning: true);
+         await _log.LogAsync(Categoria, "Falha ao exportar: " + ex.Message, falha: true);
          _notificacoes.Erro(Strings.AuditoriaExportarFalhou, ex.Message);
       } finally {
          Ocupado = false;
@@ -274,7 +275,7 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
    }
 
    private void Bloquear() {
-      Acesso = AcessoAuditoria.Nenhum;
+      Acesso = AcessoAuditoria.Negado;
       Linhas = [];
       Selecionada = null;
       Contagem = "";

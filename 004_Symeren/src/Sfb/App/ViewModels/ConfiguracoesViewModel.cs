@@ -84,7 +84,7 @@ public sealed partial class ConfiguracoesViewModel : PaginaViewModel
     [ObservableProperty] private string _estadoImpressora = "";
     [ObservableProperty] private bool _impressoraPronta;
 
-    [ObservableProperty] private EstadoDispositivo _estadoDispositivo = EstadoDispositivo.SemDispositivo;
+    [ObservableProperty] private EstadoDispositivo _estadoDispositivo = EstadoDispositivo.NaoAtivado;
     [ObservableProperty] private string _dispositivoNumero = "";
     [ObservableProperty] private string _dispositivoEstacao = "";
 
@@ -272,14 +272,14 @@ public sealed partial class ConfiguracoesViewModel : PaginaViewModel
                 Strings.ConfigReativarTitulo,
                 Strings.ConfigReativarMensagem,
                 Strings.ConfigReativar,
-                perigoso: false))
+                destrutivo: false))
             return;
 
         await _log.LogAsync("Ativação", "Reativação do dispositivo iniciada");
         // The operator session ends before installation is shown, so reactivation starts without a
         // signed-in user.
         _sessao.Sair();
-        await _navegacao.MostrarInstalacaoAsync(reativacao: true);
+        await _navegacao.MostrarInstalacaoAsync(reativar: true);
     }
 
     [RelayCommand]
@@ -289,7 +289,7 @@ public sealed partial class ConfiguracoesViewModel : PaginaViewModel
                 Strings.ConfigRevogarTitulo,
                 Strings.ConfigRevogarMensagem,
                 Strings.ConfigRevogar,
-                perigoso: true))
+                destrutivo: true))
             return;
 
         Ocupado = true;
@@ -312,7 +312,7 @@ public sealed partial class ConfiguracoesViewModel : PaginaViewModel
         // The local session is always ended once the server call returns or fails with
         // ApiV1Exception.
         _sessao.Sair();
-        await _navegacao.MostrarInstalacaoAsync(reativacao: false);
+        await _navegacao.MostrarInstalacaoAsync(reativar: false);
     }
 
     [RelayCommand]
@@ -440,8 +440,8 @@ public sealed partial class ConfiguracoesViewModel : PaginaViewModel
     {
         AvisoCartoes = ex.Falha switch
         {
-            FalhaCartao.DispositivoEstorado => Strings.ConfigCartoesReativar,
-            FalhaCartao.SemAcesso => Strings.ConfigCartoesBloqueado,
+            FalhaCartao.Reativar => Strings.ConfigCartoesReativar,
+            FalhaCartao.Bloqueado => Strings.ConfigCartoesBloqueado,
             _ => AvisoCartoes,
         };
     }
@@ -489,7 +489,7 @@ public sealed partial class ConfiguracoesViewModel : PaginaViewModel
                 Strings.ConfigCartoesRevogarTitulo,
                 Strings.ConfigCartoesRevogarMensagem,
                 Strings.ConfigRevogar,
-                perigoso: true))
+                destrutivo: true))
             return;
 
         Ocupado = true;

@@ -15,6 +15,9 @@ using Sfb.Domain.Models;
 
 namespace Sfb.App.ViewModels;
 
+// LinhaDeposito and FiltroDeposito stand again, built, in DepositosViewModels.cs (whose members the
+// Domain has); this repeat stays out of the build.
+#if false
 /// <summary>Linha da tabela: resumo do depósito mais o rótulo do estado.</summary>
 public sealed record LinhaDeposito(DepositoResumo Resumo)
 {
@@ -34,6 +37,8 @@ public sealed record LinhaDeposito(DepositoResumo Resumo)
 
 /// <summary>Filtro de estado da listagem (<c>null</c> = todos).</summary>
 public sealed record FiltroDeposito(EstadoDeposito? Estado, string Rotulo);
+#endif
+
 
 /// <summary>
 /// Depósitos: listagem, detalhe (produtos + desglose dos envios), registo de um novo depósito e
@@ -54,7 +59,7 @@ public sealed partial class DepositosViewModel : PaginaViewModel
     [
         new(null,                        Strings.DepositosTodos),
         new(EstadoDeposito.Pendente,   Rotulos.Estado(EstadoDeposito.Pendente)),
-        new(EstadoDeposito.Confirmado, Rotulos.Estado(EstadoDeposito.Confirmado)),
+        new(EstadoDeposito.Validado, Rotulos.Estado(EstadoDeposito.Validado)),
         new(EstadoDeposito.Rejeitado,  Rotulos.Estado(EstadoDeposito.Rejeitado)),
     ];
 
@@ -126,7 +131,7 @@ public sealed partial class DepositosViewModel : PaginaViewModel
         User? operador = _sessao.Atual;
         if (operador is null || !operador.PodeGerir)
         {
-            await _log.LogAsync(Categoria, "Tentativa de acesso sem privilégio de gestor", critico: true);
+            await _log.LogAsync(Categoria, "Tentativa de acesso sem privilégio de gestor", falha: true);
             _notificacoes.Erro(string.Format(
                 CultureInfo.CurrentCulture, Strings.AcessoSoGestor, Strings.NavDepositos));
             _navegacao.NavegarPara<InicioViewModel>();
@@ -156,7 +161,7 @@ public sealed partial class DepositosViewModel : PaginaViewModel
 
             Linhas = depositos.Select(d => new LinhaDeposito(d)).ToList();
             MensagemErro = "";
-            Estado = Linhas.Count == 0 ? ControllerState.Empty : ControllerState.Content;
+            Estado = Linhas.Count == 0 ? ControllerState.Empty : ControllerState.Finish;
         }
         catch (Exception ex)
         {
@@ -259,7 +264,7 @@ public sealed partial class DepositosViewModel : PaginaViewModel
         {
             // An exception here returns without the summary, but the finally block still clears
             // Ocupado and reloads.
-            await _log.LogAsync(Categoria, "Falha no reenvio: " + ex.Message, critico: true);
+            await _log.LogAsync(Categoria, "Falha no reenvio: " + ex.Message, falha: true);
             _notificacoes.Erro(Strings.DepositoNaoRegistado, ex.Message);
             return;
         }
@@ -312,6 +317,6 @@ public sealed partial class DepositosViewModel : PaginaViewModel
         return log.LogAsync(Categoria,
             $"Depósito {deposito.Uuid} (talão {deposito.Numerotalao}) " +
             $"{(retido ? "por registar" : "recusado")}: {erro.Codigo} — {erro.MensagemCompleta}",
-            critico: true);
+            falha: true);
     }
 }

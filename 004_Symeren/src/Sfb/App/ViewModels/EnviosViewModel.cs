@@ -38,7 +38,7 @@ public sealed partial class EnviosViewModel : PaginaViewModel
             Linhas = [.. recentes.Select(l => new LinhaEnvio(l))];
             // Counts pending batches among the 200 loaded rows only, not every pending batch.
             PorEnviar = Linhas.Count(l => l.Lote.Estado == EstadoEnvio.Pendente);
-            Estado = Linhas.Count is 0 ? ControllerState.Empty : ControllerState.Viewing;
+            Estado = Linhas.Count is 0 ? ControllerState.Empty : ControllerState.Finish;
         }
         catch (Exception ex)
         {

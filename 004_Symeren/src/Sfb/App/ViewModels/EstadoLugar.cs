@@ -8,4 +8,6 @@ public enum EstadoLugar
     Livre,
     Ocupado,
     Proximo,
+    /// <summary>O camarote atribuído à venda em curso.</summary>
+    Selecionado,
 }

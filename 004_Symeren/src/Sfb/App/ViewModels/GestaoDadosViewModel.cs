@@ -6,7 +6,6 @@ using System.Threading.Tasks;
 using CommunityToolkit.Mvvm.ComponentModel;
 using CommunityToolkit.Mvvm.Input;
 using Sfb.App.Navigation;
-using Sfb.App.Resources;
 using Sfb.App.Services;
 using Sfb.Domain.Abstractions;
 using Sfb.Domain.Auth;
@@ -328,7 +327,7 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
 
     /// <summary>Vazio quando o conjunto atual não tem registos.</summary>
     private void AtualizarEstado()
-        => Estado = Selecionado is { Linhas.Count: > 0 } ? ControllerState.Ready : ControllerState.Empty;
+        => Estado = Selecionado is { Linhas.Count: > 0 } ? ControllerState.Finish : ControllerState.Empty;
 
     protected override void AtualizarComandos()
     {

@@ -24,7 +24,7 @@ public sealed partial class InicioViewModel : PaginaViewModel
 
     /// <summary>Estado actual do dispositivo.</summary>
     [ObservableProperty]
-    private EstadoDispositivo _estadoDispositivo = EstadoDispositivo.Desconhecido;
+    private EstadoDispositivo _estadoDispositivo = EstadoDispositivo.SemLigacao;
 
     /// <summary>Os três indicadores de vendas, por tipo de bilhete.</summary>
     [ObservableProperty]
@@ -79,7 +79,7 @@ public sealed partial class InicioViewModel : PaginaViewModel
         LotesPorEnviar = pendentes.Count;
 
         // Marked finished before the device check, so totals show without waiting on it; the
-        // device state keeps its previous value, Desconhecido at first, until that call returns.
+        // device state keeps its previous value, SemLigacao at first, until that call returns.
         Estado = ControllerState.Finish;
 
         EstadoDispositivo = await dispositivo.VerificarAsync();

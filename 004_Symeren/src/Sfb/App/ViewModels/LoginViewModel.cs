@@ -79,7 +79,7 @@ public sealed partial class LoginViewModel : ObservableObject, IAoMostrar
                     _ => Strings.LoginInvalido
                 };
                 await _log.LogAsync("Autenticação", $"Falha no login de {Email.Trim()}: {resultado.Mensagem}",
-                    alerta: true);
+                    falha: true);
                 return;
             }
 
@@ -122,7 +122,7 @@ public sealed partial class LoginViewModel : ObservableObject, IAoMostrar
         }
         catch (Exception ex)
         {
-            await _log.LogAsync("Envios", $"Aviso de envios pendentes: {ex.Message}", alerta: true);
+            await _log.LogAsync("Envios", $"Aviso de envios pendentes: {ex.Message}", falha: true);
             return;
         }
         // Both counts must be positive. For example, 2 batches whose Quant values total 0 raise no
@@ -139,20 +139,20 @@ public sealed partial class LoginViewModel : ObservableObject, IAoMostrar
     /// o acesso não acontece. Devolve o usuário já com a nova senha, ou null se não trocou.</summary>
     private async Task<User?> MudarSenhaObrigatoriaAsync(User user, string atual)
     {
-        var nova = await _dialogos.PedirNovaSenhaAsync(aviso: true);
+        var nova = await _dialogos.PedirNovaSenhaAsync(obrigatoria: true);
         if (nova is null)
         {
             Erro = Strings.SenhaObrigatoriaCancelada;
             await _log.LogAsync("Autenticação", $"Login de {user.Email} sem a mudança obrigatória da senha inicial",
-                alerta: true);
+                falha: true);
             return null;
         }
-        var resultado = await _login.MudarSenhaAsync(user.Id, atual, nova.Value.tenta, nova.Value.conf);
+        var resultado = await _login.MudarSenhaAsync(user.Id, atual, nova.Value.Nova, nova.Value.Confirmar);
         if (!resultado.IsSuccess || resultado.Value is null)
         {
             Erro = MotivoSenha(resultado.Codigo);
             await _log.LogAsync("Autenticação",
-                $"Falha na mudança obrigatória da senha de {user.Email} — {Erro}", alerta: true);
+                $"Falha na mudança obrigatória da senha de {user.Email} — {Erro}", falha: true);
             return null;
         }
         await _log.LogAsync("Autenticação", $"Senha inicial alterada: {user.Name} ({user.Email})");

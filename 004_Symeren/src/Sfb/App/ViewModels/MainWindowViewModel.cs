@@ -118,7 +118,7 @@ public sealed partial class MainWindowViewModel : ObservableObject
             return; // cancelou
         }
 
-        var resultado = await _login.MudarSenhaAsync(operador.Id, senhas.AtualSenha, senhas.NovaSenha, senhas.ConfirmacaoSenha);
+        var resultado = await _login.MudarSenhaAsync(operador.Id, senhas.Atual, senhas.Nova, senhas.Confirmar);
         if (resultado.IsSuccess)
         {
             await _log.LogAsync("Login", $"Senha alterada: {operador.Name} ({operador.Email})");
@@ -128,7 +128,7 @@ public sealed partial class MainWindowViewModel : ObservableObject
 
         // Reuses the login screen's reason text so both screens report the same failure wording.
         var motivo = LoginViewModel.MotivoSenha(resultado.Codigo);
-        await _log.LogAsync("Login", $"Falha ao alterar a senha: {operador.Name} ({operador.Email}) — {motivo}", ehErro: true);
+        await _log.LogAsync("Login", $"Falha ao alterar a senha: {operador.Name} ({operador.Email}) — {motivo}", falha: true);
         _notificacoes.Erro(Strings.SenhaNaoAlterada, motivo);
     }
 

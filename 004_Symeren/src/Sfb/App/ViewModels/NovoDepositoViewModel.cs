@@ -1,3 +1,4 @@
+using System.IO;
 using System.Collections.ObjectModel;
 using System.Globalization;
 using System.Text.Json.Nodes;
@@ -141,7 +142,7 @@ public sealed partial class NovoDepositoViewModel : PaginaViewModel
                 Recusado = recusados.Contains(e.Id)
             }).ToList();
             EnviosErro = "";
-            Estado = Envios.Count == 0 ? ControllerState.Empty : ControllerState.Content;
+            Estado = Envios.Count == 0 ? ControllerState.Empty : ControllerState.Finish;
         }
         catch (Exception ex)
         {

@@ -100,7 +100,7 @@ public sealed partial class RelatoriosViewModel : PaginaViewModel
             // Runs before Estado is set, so the count and total already describe the new rows when
             // the state changes.
             Filtrar();
-            Estado = _todas.Count == 0 ? ControllerState.Empty : ControllerState.Loaded;
+            Estado = _todas.Count == 0 ? ControllerState.Empty : ControllerState.Finish;
         }
         catch (Exception ex) { MensagemErro = ex.Message; Estado = ControllerState.Error; }
         // Runs after a failure too. _rows may still hold the previous type's sales, and the
@@ -193,7 +193,7 @@ public static class Rotulos
     public static string Estado(EstadoEnvio estado) => estado switch
     {
         EstadoEnvio.Enviado => Strings.EstadoEnviado,
-        EstadoEnvio.Err => Strings.EstadoErro,
+        EstadoEnvio.Erro => Strings.EstadoErro,
         _ => Strings.EstadoPendente,
     };
 
@@ -201,7 +201,7 @@ public static class Rotulos
     public static Controls.EstadoPill Pill(EstadoEnvio estado) => estado switch
     {
         EstadoEnvio.Enviado => Controls.EstadoPill.Sucesso,
-        EstadoEnvio.Err => Controls.EstadoPill.Erro,
+        EstadoEnvio.Erro => Controls.EstadoPill.Erro,
         _ => Controls.EstadoPill.Aviso,
     };
 

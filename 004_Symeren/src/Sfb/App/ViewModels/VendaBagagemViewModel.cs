@@ -97,8 +97,8 @@ public sealed partial class VendaBagagemViewModel : VendaViewModelBase
     /// The observation is only printed. It is trimmed here and is never passed to the saved ticket.
     /// </summary>
     private BilheteBagagemImpressao Impressao(IBilhete bilhete) => new(
-        Numero: bilhete.Numero, Carreira: ComboioTexto, Viagem: DataViagemTexto,
-        Horario: Horario?.Hora ?? "", Pagamento: TipoPagamento?.Nome ?? "",
+        Numero: bilhete.Numero, Comboio: ComboioTexto, DataViagem: DataViagemTexto,
+        Partida: Horario?.Hora ?? "", FormaPagamento: TipoPagamento?.Nome ?? "",
         Passageiro: bilhete.Passageiro, Valor: bilhete.Valor, Troco: Troco?.Troco ?? "",
         Produto: Produto?.Nome ?? "", Observacao: Observacao.Trim(),
         Classe: Classe?.Classe ?? "", Peso: Peso ?? 0, Movimento: MovimentoAtual);

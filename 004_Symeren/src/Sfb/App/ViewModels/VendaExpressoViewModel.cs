@@ -49,7 +49,7 @@ public sealed partial class VendaExpressoViewModel : VendaPassageiroViewModelBas
     protected override IReadOnlyList<DetalheComboio> DetalhesComboio(Comboio comboio, TiposComboio tipo)
         => Classes.Select(c => c.Id != 1
             ? Linha("🛏\uFE0F", c.Nome, _camarotes.Count(k => k.Estado == 1))
-            : Linha("💺", c.Nome, Lugares.Livres(comboio, tipo, EstadoLugar.Livre)))
+            : Linha("💺", c.Nome, Lugares.Livres(comboio, tipo, ClasseExpresso.PrimeiraClasse)))
             .ToList();
 
     protected override bool MapaCamarotesVisivel => MostrarCamarotes;
@@ -73,7 +73,7 @@ public sealed partial class VendaExpressoViewModel : VendaPassageiroViewModelBas
             && int.TryParse(_assento.Carruagem, out int carruagem)
             && int.TryParse(_assento.Lugar, out int lugar))
         {
-            mapa = Lugares.Mapa(new Assento(carruagem, lugar), tipo, EstadoLugar.Livre);
+            mapa = Lugares.Mapa(new Assento(carruagem, lugar), tipo, ClasseExpresso.PrimeiraClasse);
         }
         AtualizarMapa(mapa);
         AtualizarCamarotes();

@@ -1,7 +1,6 @@
 using Sfb.App.Services;
 using Sfb.Domain.Abstractions;
 using Sfb.Domain.Cartoes;
-using Sfb.Domain.Entities;
 
 namespace Sfb.App.ViewModels;
 

@@ -322,6 +322,87 @@ public abstract partial class VendaViewModelBase : PaginaViewModel, IVendaAtalho
         Passo = PassoVenda.Formulario;
     }
 
+    /// <summary>
+    /// Vende o bilhete: verifica a impressora (quando a venda o pede), valida, cobra o cartão
+    /// (pagamento 3), grava a venda e o débito, e imprime. O formulário fica pronto para o seguinte.
+    /// </summary>
+    [RelayCommand(CanExecute = nameof(PodeVender))]
+    private async Task VenderAsync()
+    {
+        var operador = Servicos.Sessao.Atual;
+        if (operador is null) return;
+
+        Ocupado = true;
+        LimparErros();
+        MovimentoAtual = null;
+        try
+        {
+            bool? impressoraPronta = null;
+            if (VerificaImpressora)
+                impressoraPronta = (await Servicos.Impressora.EstadoAsync()).Pronta;
+
+            var bilhete = MontarBilhete(Numero);
+            var validacao = Validar(bilhete, impressoraPronta);
+            if (!validacao.IsSuccess)
+            {
+                MostrarErro(validacao);
+                return;
+            }
+
+            if (TipoPagamento?.Id == 3)
+            {
+                // Sem débito (desistência ou recusa) não há venda; o erro já ficou no ecrã.
+                MovimentoAtual = await DebitarCartaoAsync(bilhete.Valor);
+                if (MovimentoAtual is null) return;
+            }
+
+            VendaRegistada registada;
+            try
+            {
+                registada = await GuardarAsync(bilhete);
+            }
+            catch (Exception ex)
+            {
+                ErroGeral = ex.Message;
+                await Servicos.Log.LogAsync("Venda",
+                    $"Falha ao gravar o bilhete {Tipo.Api()} {bilhete.Numero}"
+                    + (MovimentoAtual is null ? "" : $" (cartão já debitado, ref. {MovimentoAtual.Referencia})")
+                    + $": {ex.Message}", true);
+                return;
+            }
+
+            // O número gravado é o que se imprime.
+            var vendido = MontarBilhete(registada.Numero);
+            if (MovimentoAtual is not null)
+                await GuardarMovimentoAsync(registada.Numero, MovimentoAtual, operador);
+
+            await Servicos.Log.LogAsync("Venda",
+                $"Bilhete {Tipo.Api()} {registada.Numero} vendido: {Formato.Kz(vendido.Valor)} ({TipoPagamento?.Nome})");
+
+            try
+            {
+                await ImprimirAsync(vendido, operador);
+                Servicos.Notificacoes.Sucesso(string.Format(System.Globalization.CultureInfo.CurrentCulture,
+                    Strings.VendaSucesso, registada.Numero), Formato.Kz(vendido.Valor));
+            }
+            catch (Exception ex)
+            {
+                // A venda já está gravada: a falha da impressão é só avisada.
+                await Servicos.Log.LogAsync("Venda", $"Bilhete {registada.Numero} não impresso: {ex.Message}", true);
+                Servicos.Notificacoes.Aviso(string.Format(System.Globalization.CultureInfo.CurrentCulture,
+                    Strings.VendaSemImpressao, registada.Numero), ex.Message);
+            }
+
+            Passageiro = "";
+            // Recarrega os lugares, o comboio e o número seguinte.
+            await CarregarAsync();
+        }
+        finally
+        {
+            Ocupado = false;
+        }
+    }
+
     /// <summary>Volta à escolha do comboio.</summary>
     [RelayCommand]
     private void Voltar() => Passo = PassoVenda.Comboio;
@@ -399,11 +480,11 @@ public abstract partial class VendaViewModelBase : PaginaViewModel, IVendaAtalho
             ErroGeral = ex.Message;
             await Servicos.Log.LogAsync(CategoriaCartao,
                 $"Débito de {Formato.Kz(valor)} no cartão {cartao.Value.Numero} "
-                + $"{(ex.Falha == FalhaCartao.PorResolver ? "por confirmar" : "recusado")}"
+                + $"{(ex.Falha == FalhaCartao.Incerto ? "por confirmar" : "recusado")}"
                 + $": {ex.Message}", true);
             // When the outcome is unresolved, a warning is raised as well as the error. Null is
             // still returned, so the caller treats the sale as unpaid either way.
-            if (ex.Falha == FalhaCartao.PorResolver)
+            if (ex.Falha == FalhaCartao.Incerto)
                 Servicos.Notificacoes.Aviso(Strings.CartaoDebitoIncerto, ex.Message);
             return null;
         }
