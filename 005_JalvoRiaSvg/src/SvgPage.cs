@@ -15,6 +15,7 @@ namespace JalvoRia.Svg
 
         private TextWriter writer;
         private MemoryStream memoryStream;
+        private Encoding encoding;
         private string data = "";
 
 
@@ -31,8 +32,10 @@ namespace JalvoRia.Svg
         {
             this.memoryStream = new MemoryStream();
             // Encoding.Default is the system ANSI code page. The constructor that takes width and
-            // height uses UTF8 instead, but every read-back decodes with Encoding.Default.
-            this.writer = new StreamWriter(memoryStream, Encoding.Default);
+            // height uses UTF-8 (without a byte-order mark) instead; every read-back decodes with the
+            // encoding the page was written in.
+            this.encoding = Encoding.Default;
+            this.writer = new StreamWriter(memoryStream, this.encoding);
             this.svgGraphics = new SvgGraphics(this.writer);
             this.sheetName = "";
             this.paperSize = new SizeF(0, 0);
@@ -41,7 +44,8 @@ namespace JalvoRia.Svg
         public SvgPage(float version)
         {
             this.memoryStream = new MemoryStream();
-            this.writer = new StreamWriter(memoryStream, Encoding.Default);
+            this.encoding = Encoding.Default;
+            this.writer = new StreamWriter(memoryStream, this.encoding);
             this.svgGraphics = new SvgGraphics(this.writer);
             this.sheetName = "";
             this.paperSize = new SizeF(0, 0);
@@ -51,7 +55,8 @@ namespace JalvoRia.Svg
         public SvgPage(float width, float height, float version)
         {
             this.memoryStream = new MemoryStream();
-            this.writer = new StreamWriter(memoryStream, Encoding.UTF8);
+            this.encoding = new UTF8Encoding(false);
+            this.writer = new StreamWriter(memoryStream, this.encoding);
             this.svgGraphics = new SvgGraphics(this.writer);
             this.sheetName = "";
             // The other constructors leave the size at 0 by 0, so PaperSize must be set before
@@ -96,7 +101,7 @@ namespace JalvoRia.Svg
                 this.writer.Flush();
                 // Flushing first is required, because otherwise text still buffered in the
                 // StreamWriter is missing from the snapshot.
-                this.data = Encoding.Default.GetString(this.memoryStream.ToArray());
+                this.data = this.encoding.GetString(this.memoryStream.ToArray());
                 this.isFlush = true;
             }
         }
@@ -159,7 +164,7 @@ namespace JalvoRia.Svg
             }
 
             this.writer.Flush();
-            this.data = Encoding.Default.GetString(this.memoryStream.ToArray());
+            this.data = this.encoding.GetString(this.memoryStream.ToArray());
             this.isFlush = true;
         }
 
@@ -175,7 +180,7 @@ namespace JalvoRia.Svg
             }
 
             this.writer.Flush();
-            this.data = Encoding.Default.GetString(this.memoryStream.ToArray());
+            this.data = this.encoding.GetString(this.memoryStream.ToArray());
             this.isFlush = true;
             return this.memoryStream.ToArray();
         }
@@ -200,7 +205,7 @@ namespace JalvoRia.Svg
             }
             
             this.writer.Flush();
-            this.data =Encoding.Default.GetString(this.memoryStream.ToArray());
+            this.data =this.encoding.GetString(this.memoryStream.ToArray());
             this.isFlush = true;
 
             if (isSvg)

@@ -99,7 +99,7 @@ namespace JalvoRia.Svg
 
             if (defaultPage > 0)
             {
-                writer.WriteLine(String.Format("<use xlink:href=\"#cellReportPage{0}\">", defaultPage));
+                writer.WriteLine(String.Format("<use xlink:href=\"#cellReportPage{0}\"/>", defaultPage));
             }
 
             if (!String.IsNullOrEmpty(this.excelStream))

@@ -1184,6 +1184,13 @@ Partial Public Class GoodsInfo
 
     End Function
     ''' <summary>
+    ''' The products that the catalog holds for an ASIN, JAN or UPC code (the kind is told by getIdType).
+    ''' </summary>
+    Public Shared Function getProductsForId(code As String) As List(Of Product)
+        Dim response As String = UtilAzure.SearchCatalogItems(code, getIdType(code))
+        Return New ListMatchingProductsResponse(response, code).Products
+    End Function
+    ''' <summary>
     ''' Returns "ASIN" for 10 letters or digits, "JAN" for 13 and "UPC" for 12 numeric characters,
     ''' and an empty string otherwise. IsNumeric also accepts signs, points and exponents.
     ''' </summary>
@@ -2173,21 +2180,21 @@ Partial Public Class GoodsInfo
         Dim dblWidth As Double
         Dim intWeight As Integer
 
-        strTitle = matchingResponse.Products(0).Title()
-        strMaker = matchingResponse.Products(0).Publisher()
+        strTitle = matchingResponse.Products(0).Title
+        strMaker = matchingResponse.Products(0).Publisher
         If matchingResponse.Products(0).Creators.Count > 0 Then
             strauthor = matchingResponse.Products(0).Creators(0)
         End If
-        strPublishDate = matchingResponse.Products(0).PublicationDate().ToString
-        intPrice = matchingResponse.Products(0).ListPrice()
-        ImageUrl = matchingResponse.Products(0).SmallImageURL()
-        strProductGroup = matchingResponse.Products(0).ProductGroup()
-        strAsin = matchingResponse.Products(0).ASIN()
-        strBinding = matchingResponse.Products(0).Binding()
-        dblHeight = matchingResponse.Products(0).PackageHeight()
-        dblLength = matchingResponse.Products(0).PackageLength()
-        dblWidth = matchingResponse.Products(0).PackageWidth()
-        intWeight = matchingResponse.Products(0).PackageWeight()
+        strPublishDate = matchingResponse.Products(0).PublicationDate.ToString
+        intPrice = matchingResponse.Products(0).ListPrice
+        ImageUrl = matchingResponse.Products(0).SmallImageURL
+        strProductGroup = matchingResponse.Products(0).ProductGroup
+        strAsin = matchingResponse.Products(0).ASIN
+        strBinding = matchingResponse.Products(0).Binding
+        dblHeight = matchingResponse.Products(0).PackageHeight
+        dblLength = matchingResponse.Products(0).PackageLength
+        dblWidth = matchingResponse.Products(0).PackageWidth
+        intWeight = matchingResponse.Products(0).PackageWeight
         GO = New GoodsOutline(strTitle, strMaker, strauthor, "", strPublishDate, intPrice, 0, 0, 0, ImageUrl, strProductGroup, IdType, strAsin, dblHeight, dblLength, dblWidth, intWeight, strBinding)
         GS.Title = strTitle
         GS.ProductId = strAsin

@@ -235,8 +235,8 @@ Public Class Print
         cReport.Section.ReportToFill = True
         cReport.Section.MaxDetailCount = maxPage
         ' Example: 1234567 prints as 1,234,567.
-        cReport.Cell("**SUM").Value = "売り上げ \" & Format(DispSumUriage, "###,0")
-        cReport.Cell("**TotalSUM").Value = "アマゾン振込み額合計　\" & Format(DispSumAmazonFurikomi, "###,0")
+        cReport.Cell("**SUM").Value = "売り上げ \" & Strings.Format(DispSumUriage, "###,0")
+        cReport.Cell("**TotalSUM").Value = "アマゾン振込み額合計　\" & Strings.Format(DispSumAmazonFurikomi, "###,0")
         Dim detail As JalvoRia.VBReport.SectionDetail = cReport.Section.Detail("A6:M6")
 
         Dim lineNo As Integer = 1
@@ -249,9 +249,9 @@ Public Class Print
             ' element(3) and element(4) are converted to Double. Non-numeric text throws here,
             ' outside any Try.
             Dim dblPrice As Double = element(3)
-            detail.Cell(intPriceCell).Value = Format(dblPrice, "#,##0")
+            detail.Cell(intPriceCell).Value = Strings.Format(dblPrice, "#,##0")
             Dim dblTotalPrice As Double = element(4)
-            detail.Cell(intTotalPriceCell).Value = Format(dblTotalPrice, "#,##0")
+            detail.Cell(intTotalPriceCell).Value = Strings.Format(dblTotalPrice, "#,##0")
             lineNo += 1
             detail.Next()
         Next

@@ -540,7 +540,7 @@ Namespace Symeren
                 IIf(isExpedited, ">", "") +
                 IIf(isCOD, "+", "") +
                 IIf(isSchedule, "*", " ") +
-                Me.OrderReceptDate.ToShortDateString + " " + Format(Me.OrderReceptDate, "HH:mm") + " " +
+                Me.OrderReceptDate.ToShortDateString + " " + Strings.Format(Me.OrderReceptDate, "HH:mm") + " " +
                 UtilSymeren.Format(Me.CustomerName, 6) + vbTab + UtilSymeren.Format((Me.ReceiverName), 6) + vbTab + Me.getTitle()
         End Function
 

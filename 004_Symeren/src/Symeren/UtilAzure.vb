@@ -104,8 +104,8 @@ Public Class UtilAzure
     ''' </summary>
     Private Const HTTP_CLIENT_TIMEOUT As Integer = 3600000
     ' Azureの各API
-    Private Shared AzureFunctionCreateReportURL As String = "https://functions.example/api/Function1?code=<FUNCTION_KEY>"
-    Private Shared AzureFunctionGetReportIdURL As String = "https://functions.example/api/SpApiGetReportIdListFunction?code=<FUNCTION_KEY>"
+    Private Shared AzureFunctionCreateReportURL As String = UtilAzure.VendorUrl("https://functions.example/api/Function1?code=<FUNCTION_KEY>")
+    Private Shared AzureFunctionGetReportIdURL As String = UtilAzure.VendorUrl("https://functions.example/api/SpApiGetReportIdListFunction?code=<FUNCTION_KEY>")
 
     ''' <summary>
     ''' Each field takes a different client from a different instance, so these are three separate
@@ -118,9 +118,20 @@ Public Class UtilAzure
 
     Public Shared ReadOnly Property AZURE_DOMAIN() As String
         Get
-            Return "https://backend.example/"
+            Return UtilAzure.VendorUrl("https://backend.example/")
         End Get
     End Property
+
+    ''' <summary>
+    ''' Setting VendorServer (appSettings in srk.exe.config): when it holds a base address such as
+    ''' http://127.0.0.1:5091/, every vendor host is reached there as <base><host>/<path>; when it is
+    ''' empty or missing, the URL stays as written.
+    ''' </summary>
+    Public Shared Function VendorUrl(ByVal url As String) As String
+        Dim server As String = System.Configuration.ConfigurationManager.AppSettings("VendorServer")
+        If String.IsNullOrEmpty(server) Then Return url
+        Return server.TrimEnd("/"c) & "/" & url.Substring(url.IndexOf("://") + 3)
+    End Function
 
     ''' <summary>
     ''' Uploads the file through the backend in up to 10 attempts, 100 ms apart. A non-OK status or

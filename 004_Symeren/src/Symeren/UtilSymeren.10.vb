@@ -29,6 +29,8 @@ Partial Public Class UtilSymeren
         EWX_RESTARTAPPS = 64
         EWX_FORCE = 4
         EWX_FORCEIFHUNG = 16
+        PowerOff = EWX_POWEROFF
+        ForceOthers = EWX_FORCE
     End Enum
 
     ''' <summary>
@@ -79,7 +81,7 @@ Partial Public Class UtilSymeren
         Try
 
             'URLの作成
-            Dim request As HttpWebRequest = WebRequest.Create("https://www.remote-service.example/getremote.php?passwordid=" & Parameters.PasswordID & "&sessionid=" & RemoteSessionID)
+            Dim request As HttpWebRequest = WebRequest.Create(UtilAzure.VendorUrl("https://www.remote-service.example/getremote.php?passwordid=") & Parameters.PasswordID & "&sessionid=" & RemoteSessionID)
 
             ' The timeout is 1000 ms, and a timeout ends in the Catch, which returns False.
             request.Timeout = 1000
@@ -150,7 +152,7 @@ Partial Public Class UtilSymeren
 
             Parameters.PasswordID.ToString()
 
-            Dim Stream As Stream = wc.OpenRead("https://www.remote-service.example/putremote.php?cmd=gettoken&passwordid=" & Parameters.PasswordID & "&sessionid=" & RemoteSessionID)
+            Dim Stream As Stream = wc.OpenRead(UtilAzure.VendorUrl("https://www.remote-service.example/putremote.php?cmd=gettoken&passwordid=") & Parameters.PasswordID & "&sessionid=" & RemoteSessionID)
 
             ' The token response is read as Shift_JIS, while the other responses here are read as
             ' UTF-8.
@@ -197,7 +199,7 @@ Partial Public Class UtilSymeren
         Try
 
             'URLの作成
-            Dim request As HttpWebRequest = WebRequest.Create("https://www.remote-service.example/putremote.php?token=" & getStatus & "&passwordid=" & Parameters.PasswordID & "&orderstatus=" & OrderStatus & "&sessionid=" & RemoteSessionID)
+            Dim request As HttpWebRequest = WebRequest.Create(UtilAzure.VendorUrl("https://www.remote-service.example/putremote.php?token=") & getStatus & "&passwordid=" & Parameters.PasswordID & "&orderstatus=" & OrderStatus & "&sessionid=" & RemoteSessionID)
 
             request.Timeout = 1000
 
@@ -235,7 +237,7 @@ Partial Public Class UtilSymeren
             End If
 
             'URLの作成
-            Dim request As HttpWebRequest = WebRequest.Create("https://www.remote-service.example/putremotepc.php?passwordid=" & Parameters.PasswordID & "&pcstatus=" & PCStatus & "&sessionid=" & RemoteSessionID)
+            Dim request As HttpWebRequest = WebRequest.Create(UtilAzure.VendorUrl("https://www.remote-service.example/putremotepc.php?passwordid=") & Parameters.PasswordID & "&pcstatus=" & PCStatus & "&sessionid=" & RemoteSessionID)
 
             request.Timeout = 1000
 
@@ -265,7 +267,7 @@ Partial Public Class UtilSymeren
         Try
 
             'URLの作成
-            Dim request As HttpWebRequest = WebRequest.Create("https://www.remote-service.example/putcategory.php?passwordid=" & Parameters.PasswordID & "&sessionid=" & RemoteSessionID & "&category=" & categotylist)
+            Dim request As HttpWebRequest = WebRequest.Create(UtilAzure.VendorUrl("https://www.remote-service.example/putcategory.php?passwordid=") & Parameters.PasswordID & "&sessionid=" & RemoteSessionID & "&category=" & categotylist)
 
             request.Timeout = 1000
 

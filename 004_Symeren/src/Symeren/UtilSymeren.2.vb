@@ -29,13 +29,13 @@ Partial Public Class UtilSymeren
 
     Public Shared Sub SetStartPGInfo()
         If SystemName = FBA Then
-            ZIPURL = "https://www.vendor-site.example/symeren/version-up/StSymerenFBA.zip"
+            ZIPURL = UtilAzure.VendorUrl("https://www.vendor-site.example/symeren/version-up/StSymerenFBA.zip")
             OldStartPGName = "せど楽君FBA"
             Return
         End If
 
         If SystemName = FBA2016 Then
-            ZIPURL = "https://www.vendor-site.example/symeren/version-up/StSymeren2016.zip"
+            ZIPURL = UtilAzure.VendorUrl("https://www.vendor-site.example/symeren/version-up/StSymeren2016.zip")
             OldStartPGName = "旧せど楽2016"
             Return
         End If
@@ -61,7 +61,7 @@ Partial Public Class UtilSymeren
             WC = New Net.WebClient
             tempPath = My.Application.Info.DirectoryPath & "\TempStartVersion"
             If File.Exists(tempPath) Then File.Delete(tempPath)
-            WC.DownloadFile("https://www.vendor-site.example/symeren/version-up/Version.txt", tempPath)
+            WC.DownloadFile(UtilAzure.VendorUrl("https://www.vendor-site.example/symeren/version-up/Version.txt"), tempPath)
         Catch ex As Exception
             retry += 1
             Thread.Sleep(MaxFree100)

@@ -76,7 +76,7 @@ Partial Public Class UtilSymeren
                         Threading.Thread.Sleep(MaxFree100)
                     Next
                 ElseIf ex.Message.Contains("無効な文字です") Then
-                    RaiseEvent Message("ReportId:" & ReportID & "が読み取れませんでした。", EventArgs.Empty)
+                    RaiseEvent Message("ReportId:" & ReportID & "が読み取れませんでした。")
                     UtilSymeren.ErrorLog("XmlDoc.Loadパースエラー" & xmlMessege)
                     GoTo LoadCompleted
                 Else
@@ -364,7 +364,7 @@ LoadCompleted:
             dbGoods.OrderInfoUpdate(item.Value)
 
             If item.Value.isSold Then
-                RaiseEvent Message("販売済み商品受注(" & item.Value.getTitle & ")", EventArgs.Empty)
+                RaiseEvent Message("販売済み商品受注(" & item.Value.getTitle & ")")
             End If
 
 
@@ -454,6 +454,12 @@ LoadCompleted:
 
         Return Str2
 
+    End Function
+
+    ' Format(value, "yyyy/MM/dd") in the files means VB's Strings.Format; with Symeren.UtilSymeren
+    ' imported for the project, the name finds this class first, so this overload hands such calls on.
+    Public Shared Function Format(Expression As Object, Optional Style As String = "") As String
+        Return Microsoft.VisualBasic.Strings.Format(Expression, Style)
     End Function
 
     Public Shared Function getHDDSerialNo() As String

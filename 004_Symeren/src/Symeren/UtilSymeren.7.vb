@@ -422,8 +422,8 @@ Partial Public Class UtilSymeren
             ts = Now.Subtract(dsData.Tables(0).Rows(0).Item(0))
         End If
 
-        sqlstr = "insert into trace (sttime, version, sellerID, userID, passwordID, mname, act, status, operation, acttime) Values ('" & Now & "', '" & Version & "'"
-        sqlstr = sqlstr & ", '" & Replace(SellerID, "'", "''") & "', '" & UserID & "', '" & Replace(PasswordID, "'", "''") & "', '" & Replace(mname, "'", "''") & "', '" & Replace(act, "'", "''") & "', '" & Replace(status, "'", "''") & "', " & TraceStatus
+        sqlstr = "insert into trace (sttime, version, sellerID, userID, passwordID, mname, act, status, operation, acttime) Values ('" & Now & "', '" & Parameters.Version & "'"
+        sqlstr = sqlstr & ", '" & Replace(SellerID, "'", "''") & "', '" & Parameters.UserID & "', '" & Replace(PasswordID, "'", "''") & "', '" & Replace(mname, "'", "''") & "', '" & Replace(act, "'", "''") & "', '" & Replace(status, "'", "''") & "', " & TraceStatus
         sqlstr = sqlstr & ", " & CInt(ts.TotalSeconds.ToString) & ")"
 
         WriteDB(sqlstr)
@@ -440,11 +440,11 @@ Partial Public Class UtilSymeren
         Dim dsData As DataSet
 
         Dim condValue As Long
-        If Not Long.TryParse(cond, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, condValue) Then
+        If Not Long.TryParse(cond, System.Globalization.NumberStyles.Integer, System.Globalization.CultureInfo.InvariantCulture, condValue) Then
             Return False
         End If
 
-        strSql = "Select SKU, [Item-note], Media From goods where goods.Quantity>0 and [Product-id] = '" & Replace(asin, "'", "''") & "' and [Item-condition] = " & condValue.ToString(Globalization.CultureInfo.InvariantCulture)
+        strSql = "Select SKU, [Item-note], Media From goods where goods.Quantity>0 and [Product-id] = '" & Replace(asin, "'", "''") & "' and [Item-condition] = " & condValue.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         dsData = ReadDB(strSql, "goods")
 

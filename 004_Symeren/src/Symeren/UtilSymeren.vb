@@ -61,6 +61,10 @@ Namespace Symeren
         Public Const PRINT_MARGIN_RIGHT As Integer = 20
 
 #Region "Win APIで再起動"
+        Private Const TOKEN_ADJUST_PRIVILEGES As Integer = &H20
+        Private Const TOKEN_QUERY As Integer = &H8
+        Private Const SE_PRIVILEGE_ENABLED As Integer = &H2
+        Private Const SE_SHUTDOWN_NAME As String = "SeShutdownPrivilege"
         Declare Function ExitWindowsEx Lib "user32.dll" (ByVal uFlags As ExitWindows, ByVal dwReason As Integer) As Boolean
 
         <DllImport("kernel32.dll", EntryPoint:="GetCurrentProcess")>
@@ -132,6 +136,8 @@ Namespace Symeren
         Public Shared SouryouMusic As Integer = 350
         Public Shared SouryouDVD As Integer = 350
         Public Shared SouryouVideo As Integer = 391
+        Public Shared SouryouOther As Integer = 340
+        Public Shared TraceStatus As Integer = 0
         Public Shared SeiyakuryoBook As Integer = 60
         Public Shared SeiyakuryoMusic As Integer = 140
         Public Shared SeiyakuryoDVD As Integer = 140

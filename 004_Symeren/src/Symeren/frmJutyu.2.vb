@@ -238,7 +238,7 @@ Partial Public Class frmJutyu
         End Try
     End Sub
 
-    Private Sub btnOrderConfPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOrderConfPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOrderConfPrev.Click
         Try
             If lstConfirm.Items.Count < 1 Then
                 Exit Sub
@@ -267,6 +267,50 @@ Partial Public Class frmJutyu
         End Try
     End Sub
 
+
+    Private Sub lstOrderSheet_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstOrderSheet.SelectedIndexChanged
+        ' With several orders selected, the sheet keeps showing the last single selection.
+        If (IsNothing(lstOrderSheet.SelectedItem) = False AndAlso lstOrderSheet.SelectedItems.Count <= 1) Then
+            NowSelectOrder = lstOrderSheet.SelectedItem
+            Dim strAddress As String = "", strHassoName As String = "", strBody As String = ""
+            Sales.getNohinsho(NowSelectOrder, strAddress, strHassoName, strBody)
+            txtOrderSheet.Text = strBody
+        End If
+    End Sub
+
+    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
+        If lstOrderSheet.Items.Count < 1 Then Exit Sub
+        ' Nothing selected (-1) moves to the first row; the last row stays there.
+        Dim nextIndex As Integer = Math.Min(lstOrderSheet.SelectedIndex + 1, lstOrderSheet.Items.Count - 1)
+        lstOrderSheet.ClearSelected()
+        lstOrderSheet.SelectedIndex = nextIndex
+    End Sub
+
+    Private Sub btnPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrev.Click
+        If lstOrderSheet.Items.Count < 1 Then Exit Sub
+        Dim prevIndex As Integer = Math.Max(lstOrderSheet.SelectedIndex - 1, 0)
+        lstOrderSheet.ClearSelected()
+        lstOrderSheet.SelectedIndex = prevIndex
+    End Sub
+
+    ''' <summary>印刷しない: the selected orders count as printed without a sheet and move on to the confirmation mail.</summary>
+    Private Sub btnNoPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNoPrint.Click
+        Try
+            If lstOrderSheet.SelectedItems.Count < 1 Then Exit Sub
+            For Each Order As ReportOrder In lstOrderSheet.SelectedItems
+                Order.isDeliverySheetPrint = True
+                ReportOrder.update(Order.OrderID, Order.isDeliverySheetPrint,
+                                   Order.isShippingLavelPrint, Order.isOrderMailSend,
+                                   Order.isShippingMailSend, Order.ShippingMail, Order.ShippingMailTitle)
+            Next
+            Call Sales.init()
+            Call SetHeaderInfo()
+            Call OrderSheetDisp()
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+            UtilSymeren.ErrorLog(ex.ToString, False)
+        End Try
+    End Sub
 
     Private Sub btnOrderConfDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOrderConfDelete.Click
         Try

@@ -268,7 +268,7 @@ Partial Public Class frmJutyu
             Next
 
             startPrint()
-            PrintDeliverList(List, CellReport1, Sokazu, sum)
+            Print.PrintDeliverList(List, CellReport1, Sokazu, sum)
             endPrint()
 
             ' This flag is set only after printing returns without an exception.
@@ -767,7 +767,7 @@ Partial Public Class frmJutyu
 
     End Sub
 
-    Private Sub btnBacktoShippingMailSend_Click(sender As Object, e As EventArgs)
+    Private Sub btnBacktoShippingMailSend_Click(sender As Object, e As EventArgs) Handles btnBacktoShippingMailSend.Click
 
         Try
 

@@ -57,9 +57,9 @@ Partial Public Class frmJutyu
         rdoSKU.CheckedChanged, rdoDate.CheckedChanged
         'R4.6.3 SKU順グルーピング
         If rdoSKU.Checked = True Then
-            isSKUSort = True
+            Parameters.isSKUSort = True
         Else
-            isSKUSort = False
+            Parameters.isSKUSort = False
         End If
         'R4.9.5 詳細リストのソート機能
         Call Me.tbcSelles_Click(sender, e)
@@ -101,8 +101,8 @@ Partial Public Class frmJutyu
     ''' </summary>
     Private Shared Sub pd_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
-        Dim marginLeft = NohinshoMarginLeft
-        Dim marginTop = NohinshoMarginTop
+        Dim marginLeft = Parameters.NohinshoMarginLeft
+        Dim marginTop = Parameters.NohinshoMarginTop
 
         Dim printWidth As Integer
         Dim printBottom As Integer
@@ -389,13 +389,13 @@ Partial Public Class frmJutyu
         y = y + BarcodeHeigt
     End Sub
 
-    Private Sub btnSearch_Click(sender As Object, e As EventArgs)
+    Private Sub btnSearch_Click(sender As Object, e As EventArgs) Handles btnSearch.Click
         'R2.0.0 受注の検索機能
 
 
 
         Try
-            If isSPAPI AndAlso isTeikiReport Then
+            If Parameters.isSPAPI AndAlso Parameters.isTeikiReport Then
                 Me.Cursor = Cursors.WaitCursor
                 Dim searchForm As New frmJutyuSearch
                 Call searchForm.ShowDialog()
@@ -433,7 +433,7 @@ Partial Public Class frmJutyu
 
     End Sub
 
-    Private Sub btnShippingExcel_Click(sender As Object, e As EventArgs)
+    Private Sub btnShippingExcel_Click(sender As Object, e As EventArgs) Handles btnShippingExcel.Click
         Cursor.Current = Cursors.WaitCursor
 
         Try
@@ -456,7 +456,7 @@ Partial Public Class frmJutyu
                     '送料はバーコードの出荷伝票の送料に合わせる
                     totalPrice = totalPrice + tmpGoods.Price
                     'SP-APIの場合はすでに取得済みの送料を利用
-                    If isSPAPI Then
+                    If Parameters.isSPAPI Then
                         totalLandedPrice = totalLandedPrice + tmpGoods.Price + tmpGoods.ShippingPrice + tmpGoods.Commission
                     Else
                         If tmpGoods.ShippingPrice = SouryouDVD Then
@@ -478,7 +478,7 @@ Partial Public Class frmJutyu
                 Dim listPrice As String = totalPrice
                 'SP-APIの場合は手数料を加味しない
                 Dim landedPrice As String
-                If isSPAPI Then
+                If Parameters.isSPAPI Then
                     landedPrice = totalLandedPrice
                 Else
                     landedPrice = totalLandedPrice - soryo
@@ -535,11 +535,57 @@ Partial Public Class frmJutyu
         End If
     End Sub
 
-    Private Sub btnNeedsTrackingNo_Click(sender As Object, e As EventArgs)
+    Private Sub lstOrder_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstOrder.SelectedIndexChanged
+        ' With several orders selected, the text keeps showing the last single selection.
+        If lstOrder.SelectedItems.Count <= 1 AndAlso Not IsNothing(lstOrder.SelectedItem) Then
+            NowSelectOrder = CType(lstOrder.SelectedItem, ReportOrder)
+            txtMailBody.Text = NowSelectOrder.TostringAll()
+        End If
+    End Sub
+
+    Private Sub btnMailDelete_Click(sender As Object, e As EventArgs) Handles btnMailDelete.Click
+        Try
+            If lstOrder.SelectedItems.Count < 1 Then Exit Sub
+
+            ' The selection is copied first, since removing items changes SelectedItems.
+            Dim DeliteOrderList As New List(Of ReportOrder)
+            For Each order As ReportOrder In lstOrder.SelectedItems
+                DeliteOrderList.Add(order)
+            Next
+            If MsgBox(DeliteOrderList.Count & "件の受注データを完全に削除しますか？", MsgBoxStyle.OkCancel, "確認メッセージ") = MsgBoxResult.Cancel Then
+                Exit Sub
+            End If
+
+            For Each order As ReportOrder In DeliteOrderList
+                ReportOrder.Delite(order.OrderID)
+                lstOrder.Items.Remove(order)
+            Next
+            txtMailBody.Text = ""
+            Call Sales.init()
+            SetHeaderInfo()
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+            ErrorLog(ex.ToString, False)
+        End Try
+    End Sub
+
+    ''' <summary>注文キャンセル（返金処理）: opens the selected order's page, where it is cancelled and refunded.</summary>
+    Private Sub btnPayBack_Click(sender As Object, e As EventArgs) Handles btnPayBack.Click
+        Try
+            Dim order As ReportOrder = TryCast(lstOrder.SelectedItem, ReportOrder)
+            If order Is Nothing Then Exit Sub
+            UtilSymeren.PayBack(order.OrderID)
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+            ErrorLog(ex.ToString, False)
+        End Try
+    End Sub
+
+    Private Sub btnNeedsTrackingNo_Click(sender As Object, e As EventArgs) Handles btnNeedsTrackingNo.Click
         SelectTrackingNoRows(True)
     End Sub
 
-    Private Sub btnNoNeedTrackingNo_Click(sender As Object, e As EventArgs)
+    Private Sub btnNoNeedTrackingNo_Click(sender As Object, e As EventArgs) Handles btnNoNeedTrackingNo.Click
         SelectTrackingNoRows(False)
     End Sub
 
@@ -557,7 +603,7 @@ Partial Public Class frmJutyu
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub btnReserveAnOrder_Click(sender As Object, e As EventArgs)
+    Private Sub btnReserveAnOrder_Click(sender As Object, e As EventArgs) Handles btnReserveAnOrder.Click
 
         Try
             Me.Cursor = Cursors.WaitCursor
@@ -605,7 +651,7 @@ Partial Public Class frmJutyu
 
     End Sub
 
-    Private Sub btnReleaseAnOrder_Click(sender As Object, e As EventArgs)
+    Private Sub btnReleaseAnOrder_Click(sender As Object, e As EventArgs) Handles btnReleaseAnOrder.Click
 
         If lstReserveAnOrder.SelectedItems.Count < 1 Then
             Return
@@ -649,7 +695,7 @@ Partial Public Class frmJutyu
         lstReserveAnOrder.EndUpdate()
     End Sub
 
-    Private Sub btnSelectAllSuspended_Click(sender As Object, e As EventArgs)
+    Private Sub btnSelectAllSuspended_Click(sender As Object, e As EventArgs) Handles btnSelectAllSuspended.Click
 
         lstReserveAnOrder.BeginUpdate()
         For i As Integer = 0 To lstReserveAnOrder.Items.Count - 1
@@ -673,11 +719,11 @@ Partial Public Class frmJutyu
             Case DeliveryCompany(DELIVERY_SAGAWA)
                 retCarrier = CARRIER_SAGAWA
             Case DeliveryCompany(DELIVERY_OTHER1)
-                retCarrier = If(String.IsNullOrEmpty(ShipCompany), CARRIER_OTHER, ShipCompany)
+                retCarrier = If(String.IsNullOrEmpty(Parameters.ShipCompany), CARRIER_OTHER, Parameters.ShipCompany)
             Case DeliveryCompany(DELIVERY_OTHER2)
-                retCarrier = If(String.IsNullOrEmpty(ShipCompany2), CARRIER_OTHER, ShipCompany2)
+                retCarrier = If(String.IsNullOrEmpty(Parameters.ShipCompany2), CARRIER_OTHER, Parameters.ShipCompany2)
             Case DeliveryCompany(DELIVERY_OTHER3)
-                retCarrier = If(String.IsNullOrEmpty(ShipCompany3), CARRIER_OTHER, ShipCompany3)
+                retCarrier = If(String.IsNullOrEmpty(Parameters.ShipCompany3), CARRIER_OTHER, Parameters.ShipCompany3)
             Case "クロネコメール便"
                 retCarrier = CARRIER_YAMATO
             Case "佐川メール便"
@@ -698,7 +744,7 @@ Partial Public Class frmJutyu
     ''' that it blinks.
     ''' </summary>
     Private Sub BackgroundWorker1_DoWork(ByVal sender As System.Object,
-                                         ByVal e As System.ComponentModel.DoWorkEventArgs)
+                                         ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Try
             blinkTimer = New System.Timers.Timer
             blinkTimer.Interval = 1000
@@ -713,7 +759,7 @@ Partial Public Class frmJutyu
             isGetOrderMWSDone = True
         Catch ex As Exception
             ErrorLog("Exception at BackgroundWorker1_DoWork() " & ex.ToString(), True)
-            RaiseEvent MessageEvent("自己発送受注エラー")
+            RaiseEvent Message("自己発送受注エラー")
         Finally
             ' Runs on success and on failure. It stops the blinking, clears the label and
             ' re-enables the receive buttons.
@@ -725,7 +771,7 @@ Partial Public Class frmJutyu
     End Sub
 
     Private Sub BackgroundWorker1_ProgressChanged(ByVal sender As Object,
-                                                  ByVal e As ProgressChangedEventArgs)
+                                                  ByVal e As ProgressChangedEventArgs) Handles BackgroundWorker1.ProgressChanged
         Try
             If String.IsNullOrEmpty(CType(Me.Invoke(New GetResultDeligate(AddressOf GetResult)), String)) Then
                 Me.Invoke(New SetResultDeligate(AddressOf SetResult), "受注処理中…")
@@ -739,7 +785,7 @@ Partial Public Class frmJutyu
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object,
-                                                     ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+                                                     ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         ' isCanceled is set when the form closes during a fetch. That run's refresh is skipped
         ' once, and the flag is cleared.
         If isCanceled Then
@@ -753,14 +799,14 @@ Partial Public Class frmJutyu
                 Call OrderConfirmDisp()
                 ShippingMailDisp()
                 If getOrderMWSParamType = 1 Then
-                    RaiseEvent MessageEvent("自己発送全件受注処理が完了しました。")
+                    RaiseEvent Message("自己発送全件受注処理が完了しました。")
                 ElseIf getOrderMWSParamType = 2 Then
-                    RaiseEvent MessageEvent("自己発送受注処理(手動)が完了しました。 受注")
+                    RaiseEvent Message("自己発送受注処理(手動)が完了しました。 受注")
                 Else
                     ' Type 1 is the full fetch and type 2 the manual fetch. Otherwise a positive
                     ' getOrderMWSParam is reported as a number of days, and 0 or less as a normal
                     ' fetch.
-                    RaiseEvent MessageEvent("自己発送受注処理(手動)が完了しました。 " & IIf(getOrderMWSParam > 0, CStr(getOrderMWSParam) & "日分", "通常受信"))
+                    RaiseEvent Message("自己発送受注処理(手動)が完了しました。 " & IIf(getOrderMWSParam > 0, CStr(getOrderMWSParam) & "日分", "通常受信"))
                 End If
                 Call SetBtnState(True)
             End If
@@ -780,16 +826,83 @@ Partial Public Class frmJutyu
         btnGetAllMail.Enabled = onoff
     End Sub
 
-    Private Sub frmJutyu_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub frmJutyu_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         If BackgroundWorker1.IsBusy Then
             BackgroundWorker1.CancelAsync()
             isCanceled = True
-            MainFrm.SetProcessingFinised("GET_AMAZON_FULFILLED_SHIPMENTS_DATA_GENERAL")
+            MainFrm.SetProcessingFinised("GET_ORDER_REPORT_DATA_SHIPPING")
         End If
 
         If blinkTimer IsNot Nothing Then
             blinkTimer.Stop()
         End If
+        ' frmMain opens a new window next time instead of focusing this closed one.
+        MainFrm.Jutyu = Nothing
+    End Sub
+
+    Private Sub frmJutyu_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' The carriers in the order of the DELIVERY_ codes: a code is its combo position + 1.
+        cmbShippmentCompany.Items.Clear()
+        For Each no As Integer In DeliveryCompany.Keys.OrderBy(Function(k) k)
+            cmbShippmentCompany.Items.Add(DeliveryCompany(no))
+        Next
+        ' Neither sort button is checked yet, so checking one runs rdoDateSKU_CheckedChanged, which
+        ' reads the orders and fills the tab shown.
+        If Parameters.isSKUSort Then
+            rdoSKU.Checked = True
+        Else
+            rdoDate.Checked = True
+        End If
+    End Sub
+
+    Private Sub btnQuit_Click(sender As Object, e As EventArgs) Handles btnQuit.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' 受注: takes the orders of the scheduled reports that came after the last one taken
+    ''' (Parameters.LastReportID).
+    ''' </summary>
+    Private Sub btnRecieve_Click(sender As Object, e As EventArgs) Handles btnRecieve.Click
+        StartGetOrderMWS(2, 0)
+    End Sub
+
+    ''' <summary>
+    ''' 全注文取得: frmZenJutu asks for the number of past days; every report of those days is
+    ''' taken again. Its cancel leaves ZenjutyDays at 0 and nothing is fetched.
+    ''' </summary>
+    Private Sub btnGetAllMail_Click(sender As Object, e As EventArgs) Handles btnGetAllMail.Click
+        ZenjutyDays = 0
+        Using frm As New frmZenJutu(Me)
+            frm.ShowDialog(Me)
+        End Using
+        If ZenjutyDays > 0 Then
+            StartGetOrderMWS(1, ZenjutyDays)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Starts BackgroundWorker1 with getOrderMWS's arguments. The running marker claimed here is
+    ''' released by DoWork's Finally.
+    ''' </summary>
+    Private Sub StartGetOrderMWS(paramType As Integer, param As Integer)
+        Try
+            If BackgroundWorker1.IsBusy Then Exit Sub
+            If Not MainFrm.CheckReportExecCondition("GET_ORDER_REPORT_DATA_SHIPPING") Then
+                MsgBox("既に自己発送受注が実行中か待機時間中です。しばらく時間を空けて再実行をお願いします。", MsgBoxStyle.Information, "確認")
+                Exit Sub
+            End If
+            getOrderMWSParamType = paramType
+            getOrderMWSParam = param
+            isGetOrderMWSDone = False
+            SetBtnState(False)
+            BackgroundWorker1.RunWorkerAsync()
+        Catch ex As Exception
+            MsgBox("自己発送受注エラー" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "受注エラー")
+            ErrorLog("Ex at StartGetOrderMWS: " & ex.ToString, True)
+            MainFrm.SetProcessingFinised("GET_ORDER_REPORT_DATA_SHIPPING")
+            SetBtnState(True)
+        End Try
     End Sub
 
     Private Sub startPrint()

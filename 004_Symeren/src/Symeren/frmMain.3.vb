@@ -80,7 +80,7 @@ Partial Public Class frmMain
         ' The mask 1111111110 (1022) clears bit 0, which init sets at start. Bits 1 to 9 are kept
         ' and anything above bit 9 is cleared, e.g. status 5 becomes 4.
         UtilSymeren.Mk2Status = UtilSymeren.Mk2Status And Convert.ToInt32("1111111110", 2)
-        Dim Uri As String = "https://www.seller-tools.example/mk2log.php?sellerid=" &
+        Dim Uri As String = UtilAzure.VendorUrl("https://www.seller-tools.example/mk2log.php?sellerid=") &
             UtilSymeren.SellerID & "&passwordid=" & Parameters.PasswordID & "&status=" & UtilSymeren.Mk2Status & "&mesmes=" & String.Format("せど楽、終了しました。") _
         & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
         ' The log is sent by navigating the hidden browser. Close then runs FormClosing, which
@@ -149,7 +149,7 @@ Partial Public Class frmMain
             Parameters.Version = My.Application.Info.Version.ToString
             UtilSymeren.Mk2Status = UtilSymeren.Mk2Status And Convert.ToInt32("1111111110", 2)
 
-            Dim Uri As String = "https://www.seller-tools.example/mk2log.php?sellerid=" &
+            Dim Uri As String = UtilAzure.VendorUrl("https://www.seller-tools.example/mk2log.php?sellerid=") &
             UtilSymeren.SellerID & "&passwordid=" & Parameters.PasswordID & "&status=" & UtilSymeren.Mk2Status & "&mesmes=" & String.Format("せど楽、終了しました。") _
             & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
             Me.LogBrowser.Url = New Uri(Uri)
@@ -310,7 +310,7 @@ Partial Public Class frmMain
                         strPG = "せど楽Ｍｋ－Ⅱ.exe"
                     End If
 
-                    UtilSymeren.ZIPURL = "https://www.seller-tools.example/symeren/version-up/" & stZIPName
+                    UtilSymeren.ZIPURL = UtilAzure.VendorUrl("https://www.seller-tools.example/symeren/version-up/") & stZIPName
                     UtilSymeren.OldStartPGName = ""
                     UtilSymeren.StartVersionUp()
 
@@ -369,14 +369,14 @@ Partial Public Class frmMain
                 UtilSymeren.SystemName = 14
                 ' The second-level timestamp makes each request URL differ, so a cached copy is
                 ' not reused.
-                PassURL = "https://www.seller-tools.example/symeren/Users/SymerenFBA.txt?Date=" & Date.Now.ToString("yyyyMMddHHmmss")
+                PassURL = UtilAzure.VendorUrl("https://www.seller-tools.example/symeren/Users/SymerenFBA.txt?Date=") & Date.Now.ToString("yyyyMMddHHmmss")
                 Dim myAssembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
                 PictureBox1.Image = New Bitmap(myAssembly.GetManifestResourceStream("Symeren.せど楽Mk-2.jpg"))
                 PictureBox1.BackColor = Color.White
 
             ElseIf My.Application.Info.AssemblyName = "srk" Then
                 UtilSymeren.SystemName = 18
-                PassURL = "https://www.seller-tools.example/symeren/Users/SymerenFBA.txt?Date=" & Date.Now.ToString("yyyyMMddHHmmss")
+                PassURL = UtilAzure.VendorUrl("https://www.seller-tools.example/symeren/Users/SymerenFBA.txt?Date=") & Date.Now.ToString("yyyyMMddHHmmss")
                 Dim myAssembly As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
                 PictureBox1.Image = New Bitmap(myAssembly.GetManifestResourceStream("Symeren.せど楽Pro.png"))
                 PictureBox1.BackColor = Color.White

@@ -26,7 +26,7 @@ Partial Public Class frmMain
 
     Public Sub setSymerenTusin()
         Try
-            Dim uriString As String = "https://info.example/feed/"
+            Dim uriString As String = UtilAzure.VendorUrl("https://info.example/feed/")
             Dim res As WebResponse = Nothing
             Try
                 Dim req As System.Net.WebRequest = System.Net.WebRequest.Create(uriString)
@@ -413,9 +413,9 @@ Partial Public Class frmMain
                 If UtilSymeren.SpApiOAuthFlag = True Then
                     ' Splitting on both separators flattens every line and tab into one array, so
                     ' fields 4 and 8 are positions in that flat list, not in one line.
-                    Status = UtilAzure.ExcuteSpApiGetUploadResult(UploadStatusID).Split(vbLf, vbTab)
+                    Status = UtilAzure.ExcuteSpApiGetUploadResult(UploadStatusID).Split(ControlChars.Lf, ControlChars.Tab)
                 Else
-                    Status = UtilAzure.ExcuteGetUploadResultMwsApi(UploadStatusID).Split(vbLf, vbTab)
+                    Status = UtilAzure.ExcuteGetUploadResultMwsApi(UploadStatusID).Split(ControlChars.Lf, ControlChars.Tab)
                 End If
                 ' カッコ内の失敗件数取得
                 If Status(4) <> Status(8) OrElse Status(4) = "0" Then

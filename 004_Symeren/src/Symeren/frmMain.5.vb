@@ -17,9 +17,9 @@ Partial Public Class frmMain
         Dim isInternet As Boolean = False
         ' The second address is tried only if the first one fails. The result only produces a
         ' warning; startup continues either way.
-        isInternet = InternetCheck("https://www.apple.com/")
+        isInternet = InternetCheck(UtilAzure.VendorUrl("https://www.apple.com/"))
         If isInternet = False Then
-            isInternet = InternetCheck("https://www.vendor.example/")
+            isInternet = InternetCheck(UtilAzure.VendorUrl("https://www.vendor.example/"))
         End If
         If isInternet = False Then
             MsgBox("インターネットへの接続ができませんでした。" & vbCrLf & vbCrLf &
@@ -113,7 +113,7 @@ Partial Public Class frmMain
         Dim strHtmlName As String = If(SystemName = 14, "infomk2.html", "infopro.html")
         ' Hour, minute and second are appended without padding (9:05:07 gives "957"), so the URL
         ' changes from second to second and a cached page is not reused.
-        wbrAmazonReport.Url = New Uri("https://www.vendorweb.example/app/" & strHtmlName & "?" & Now.Hour.ToString() & Now.Minute.ToString() & Now.Second.ToString())
+        wbrAmazonReport.Url = New Uri(UtilAzure.VendorUrl("https://www.vendorweb.example/app/") & strHtmlName & "?" & Now.Hour.ToString() & Now.Minute.ToString() & Now.Second.ToString())
 
         ' Backup未実行期間チェック
         Dim isExistRecord As Boolean = False

@@ -337,17 +337,17 @@ Partial Public Class frmMain
 
             Dim fbdlg As FolderBrowserDialog = New FolderBrowserDialog
             ' The BackUp folder is created first so the folder dialog can start inside it.
-            If Directory.Exists(SymerenFolder() & "\BackUp") <> True Then
-                Directory.CreateDirectory(SymerenFolder() & "\BackUp")
+            If Directory.Exists(SymerenFolder & "\BackUp") <> True Then
+                Directory.CreateDirectory(SymerenFolder & "\BackUp")
             End If
-            fbdlg.SelectedPath = SymerenFolder() & "\BackUp"
+            fbdlg.SelectedPath = SymerenFolder & "\BackUp"
             fbdlg.Description = "保存する場所(フォルダ)を指定してください"
             If fbdlg.ShowDialog() = DialogResult.OK Then
                 Dim selectFolder As String = fbdlg.SelectedPath
                 Dim mdbFileName As String
                 Dim repFileName As String
-                mdbFileName = SymerenFolder() & "\SymerenDataBase.mdb"
-                repFileName = SymerenFolder() & "\SymerenReport.xls"
+                mdbFileName = SymerenFolder & "\SymerenDataBase.mdb"
+                repFileName = SymerenFolder & "\SymerenReport.xls"
                 ' Both copies overwrite files of the same name in the chosen folder.
                 File.Copy(mdbFileName, selectFolder & "\SymerenDataBase.mdb", True)
                 File.Copy(repFileName, selectFolder & "\SymerenReport.xls", True)
@@ -384,13 +384,13 @@ Partial Public Class frmMain
             Dim repFileName As String
             Dim fbdlg As FolderBrowserDialog = New FolderBrowserDialog
 
-            fbdlg.SelectedPath = SymerenFolder() & "\BackUp"
+            fbdlg.SelectedPath = SymerenFolder & "\BackUp"
             fbdlg.Description = "バックアップした場所(フォルダ)を指定してください"
             fbdlg.ShowNewFolderButton = False
             If fbdlg.ShowDialog() = DialogResult.OK Then
                 selectFolder = fbdlg.SelectedPath
-                mdbFileName = SymerenFolder() & "\SymerenDataBase.mdb"
-                repFileName = SymerenFolder() & "\SymerenReport.xls"
+                mdbFileName = SymerenFolder & "\SymerenDataBase.mdb"
+                repFileName = SymerenFolder & "\SymerenReport.xls"
                 ' The database file is required for a restore. The report workbook is optional and
                 ' is only copied back when present in the chosen folder.
                 If File.Exists(selectFolder & "\SymerenDataBase.mdb") = True Then

@@ -271,7 +271,7 @@ Partial Public Class frmMain
             End If
             If Not isKeiyaku Then
                 If SiyouKigen.Subtract(Now.Date).Days < 0 Then
-                    RaiseEvent Message("使用期限を過ぎたので終了します。", EventArgs.Empty)
+                    RaiseEvent Message("使用期限を過ぎたので終了します。")
                     'カウントダウンタイマーを停止
                     TenMinuteTimer.Enabled = False
                     MsgBox("お試し期限を過ぎたので終了します。" & vbCrLf &
@@ -428,7 +428,7 @@ Partial Public Class frmMain
             If File.Exists(TempFilePath) Then
                 File.Delete(TempFilePath)
             End If
-            wc.DownloadFile("https://www.updates.example/version-up/Version.txt", TempFilePath)
+            wc.DownloadFile(UtilAzure.VendorUrl("https://www.updates.example/version-up/Version.txt"), TempFilePath)
         Catch ex As Exception
             Dim i As Integer
             i += 1

@@ -49,7 +49,7 @@ Partial Public Class frmMain
         If Message = "せど楽からのお知らせ|" Then
             Return
         End If
-        Dim url As String = "https://www.tool-portal.example/mk2log.php?sellerid=" & SellerID & "&passwordid=" & PasswordID & "&status=" & CStr(Mk2Status) & "&mesmes=" & Message & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
+        Dim url As String = UtilAzure.VendorUrl("https://www.tool-portal.example/mk2log.php?sellerid=") & SellerID & "&passwordid=" & PasswordID & "&status=" & CStr(Mk2Status) & "&mesmes=" & Message & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
         If LogBrowser.InvokeRequired Then
             Dim res As New setLabelCallback(AddressOf SetLbl)
             Me.Invoke(res, New Object() {url, LogBrowser})
@@ -105,7 +105,7 @@ Partial Public Class frmMain
             Dim client As WebClient = New WebClient()
             client.Headers.Add("User-Agent", "Sedozilla/4.0 (compatible; MSIE 6.0; Windows XP)")
             Dim defaultstr As System.IO.Stream =
-                client.OpenRead("https://www.tool-portal.example/remoteconnect.php?cmd=gettoken&passwordid=" & PasswordID & "&sellerid=" & SellerID)
+                client.OpenRead(UtilAzure.VendorUrl("https://www.tool-portal.example/remoteconnect.php?cmd=gettoken&passwordid=") & PasswordID & "&sellerid=" & SellerID)
 
             Dim enc2 As Encoding = Encoding.GetEncoding("Shift_JIS") '文字コードを指定する
             Dim sr2 As New System.IO.StreamReader(defaultstr, enc2)
@@ -132,7 +132,7 @@ Partial Public Class frmMain
             result3.Close()
             defaultstr =
                     client.OpenRead(
-                        "https://www.tool-portal.example/remoteconnect.php?token=" & token & "&passwordid=" & PasswordID & "&sellerid=" & SellerID)
+                        UtilAzure.VendorUrl("https://www.tool-portal.example/remoteconnect.php?token=") & token & "&passwordid=" & PasswordID & "&sellerid=" & SellerID)
 
             Dim sr As New System.IO.StreamReader(defaultstr, enc2)
             Dim result As String = sr.ReadToEnd()
@@ -161,7 +161,7 @@ Partial Public Class frmMain
             If makeSessionID Then
                 Dim Now As DateTime = Date.Now
                 Dim mesage As String = "セッション確立:" & RemoteSessionID
-                Dim url As String = "https://www.tool-portal.example/mk2log.php?sellerid=" & SellerID & "&passwordid=" & PasswordID & "&status=" & CStr(Mk2Status) & "&mesmes=" & mesage & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
+                Dim url As String = UtilAzure.VendorUrl("https://www.tool-portal.example/mk2log.php?sellerid=") & SellerID & "&passwordid=" & PasswordID & "&status=" & CStr(Mk2Status) & "&mesmes=" & mesage & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
 
                 defaultstr = client.OpenRead(url)
 
@@ -178,7 +178,7 @@ Partial Public Class frmMain
         Try
             Dim client As WebClient = New WebClient()
             Dim defaultstr As System.IO.Stream =
-               client.OpenRead("https://www.tool-portal.example/symeren/version-up/veruplist.txt")
+               client.OpenRead(UtilAzure.VendorUrl("https://www.tool-portal.example/symeren/version-up/veruplist.txt"))
 
             Dim enc2 As Encoding = Encoding.GetEncoding("Shift_JIS") '文字コードを指定する
             Dim sr2 As New System.IO.StreamReader(defaultstr, enc2)
@@ -242,7 +242,7 @@ Partial Public Class frmMain
     End Sub
     Private Sub 出品制限ToolStripMenuItem_Click(sender As Object, e As EventArgs) _
         Handles 出品制限ToolStripMenuItem.Click
-        RaiseEvent Message("S:出品制限画面起動", EventArgs.Empty)
+        RaiseEvent Message("S:出品制限画面起動")
         frmSyuppinLimit.ShowDialog()
     End Sub
     Private Sub 差分データ取り込みToolStripMenuItem_Click(sender As Object, e As EventArgs) _
@@ -468,7 +468,7 @@ Partial Public Class frmMain
 
             Dim fz As FastZip = New FastZip()
             fz.CreateEmptyDirectories = True
-            fz.CreateZip(targetPath, sourceFolder, CreateEmptyDirectories, Nothing, Nothing)
+            fz.CreateZip(targetPath, sourceFolder, CreateEmptyDirectories, CStr(Nothing), CStr(Nothing))
 
             Dim cr As System.Net.NetworkCredential =
                 New System.Net.NetworkCredential("YOUR_FTP_USER",
@@ -496,7 +496,7 @@ Partial Public Class frmMain
                 Subject = Subject & "（From ラム）"
             End If
 
-            Dim uri As String = "https://tool-home.example/mail_send.php"
+            Dim uri As String = UtilAzure.VendorUrl("https://tool-home.example/mail_send.php")
 
             Dim utf8 As System.Text.Encoding = System.Text.Encoding.GetEncoding("utf-8")
             Dim sj As System.Text.Encoding = System.Text.Encoding.Default

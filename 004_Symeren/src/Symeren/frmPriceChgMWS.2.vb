@@ -12,8 +12,6 @@ Partial Public Class frmPriceChgMWS
     ''' <summary>
     ''' Timer intervals are in milliseconds: 10 * 1000 is 10 seconds.
     ''' </summary>
-    Public SaitekikaTimer As New System.Timers.Timer(10 * 1000)
-    Public RemoteTimer As New System.Timers.Timer(60 * 1000)
 
     'メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
     'Windows フォーム デザイナを使用して変更できます。  

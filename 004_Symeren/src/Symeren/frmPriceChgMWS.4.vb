@@ -232,7 +232,7 @@ Partial Public Class frmPriceChgMWS
                             'GoodsInfoはnullにならないはず。
                             Dim GoodsInfoA_ As GoodsInfo = GoodsInfo
                             Dim oGoods As Goods = GoodsInfo.objGoods
-                            Dim GoodsOutline As MarketplaceWebService.Model.GetLowestPricedOffersForASINResult = GoodsInfo.GoodsOutline
+                            Dim GoodsOutline As GoodsOutline = GoodsInfo.GoodsOutline
                             Dim GoodsOtherSeller As GoodsOtherSeller = GoodsInfo.GoodsOtherSeller
                             GoodsRegist = GoodsInfo.GoodsRegist
 

@@ -282,7 +282,7 @@ Partial Public Class frmPriceChgMWS
 
         'WebRequestの作成
         Dim WebReq As System.Net.WebRequest
-        Dim url As String = "https://www.log-server.example/mk2log.php"
+        Dim url As String = UtilAzure.VendorUrl("https://www.log-server.example/mk2log.php")
         WebReq = System.Net.WebRequest.Create(url)
         WebReq.Method = "POST"
         WebReq.ContentType = "application/x-www-form-urlencoded"

@@ -310,7 +310,7 @@ Partial Public Class frmPriceChgMWS
             Dim myPasswordID As String
             myPasswordID = PasswordID.ToString
             'アクセス
-            Dim stream As Stream = wc.OpenRead("https://www.vendor.example/app/Users/es.txt")
+            Dim stream As Stream = wc.OpenRead(UtilAzure.VendorUrl("https://www.vendor.example/app/Users/es.txt"))
             Dim encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
             Dim reader As New StreamReader(stream, encoding)
             Dim content As String = reader.ReadToEnd()
@@ -334,7 +334,7 @@ Partial Public Class frmPriceChgMWS
                     If stAryTemp.Length > 1 Then
                         'IPチェック
                         Dim wc_rem As New System.Net.WebClient
-                        str_cus = "https://www.vendor.example/kakunin.php"
+                        str_cus = UtilAzure.VendorUrl("https://www.vendor.example/kakunin.php")
                         'アクセス
                         Dim stream_rem As Stream = wc_rem.OpenRead(str_cus)
                         Dim encoding_rem As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
@@ -381,7 +381,7 @@ Partial Public Class frmPriceChgMWS
                 ' change it.
                 Dim myLastLogtime As DateTime = Now
                 Dim mesmes As String = "ES受信"
-                Dim URL As String = "https://www.vendor.example/mk2log.php?sellerid=" & SellerID & "&passwordid=" & PasswordID & "&status=" & Mk2Status & "&mesmes=" & mesmes & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
+                Dim URL As String = UtilAzure.VendorUrl("https://www.vendor.example/mk2log.php?sellerid=") & SellerID & "&passwordid=" & PasswordID & "&status=" & Mk2Status & "&mesmes=" & mesmes & "&uptime=" & Format(Now, "yyyy-MM-ddTHH:mm:ss")
                 stream = wc.OpenRead(URL)
                 stream.Close()
             End If

@@ -2,15 +2,15 @@ Namespace Symeren
 Partial Public Class frmSelvotroSyuppin
     Inherits System.Windows.Forms.Form
 
-    Private CommentDic As New Dictionary(Of String, String)
-    Private CommentHojoDic As New Dictionary(Of String, String)
+    Friend CommentDic As New Dictionary(Of String, String)
+    Friend CommentHojoDic As New Dictionary(Of String, String)
     Private SiireDefaultIndex As Integer = -1
     Private HaisouryouDefaultIndex As Integer = -1
     Private MaxComment As Integer = 666
     Private KagenDefaultIndex As Integer = -1
     Private JogenDefaultIndex As Integer = -1
     Private datasource As New BindingSource
-    Private SKUPreList As New Hashtable
+    Friend SKUPreList As New Hashtable
 
     Public Sub setKagenKakaku()
         Me.cmbKagen.Items.Clear()

@@ -879,7 +879,7 @@ Partial Public Class frmSelvotroSyuppin
                 MsgBox(ex.ToString)
             Else
                 UtilSymeren.ErrorLog("エラーメッセージなし。", False)
-                RaiseEvent Message("S:疾風出品詳細設定時、エラーメッセージなし。", EventArgs.Empty)
+                RaiseEvent Message("S:疾風出品詳細設定時、エラーメッセージなし。")
                 MsgBox("エラーメッセージなし。")
             End If
 

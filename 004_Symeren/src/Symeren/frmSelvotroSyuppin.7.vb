@@ -564,7 +564,7 @@ TryAgain:
                 MsgBox(msg2 & vbCrLf & vbCrLf & "ASIN非表示などの理由により読み込みできない商品がありました。", MsgBoxStyle.OkOnly, "確認メッセージ")
             End If
 
-            RaiseEvent Message("S:疾風メール" & SyouhinCnt2 & "件取得。", EventArgs.Empty)
+            RaiseEvent Message("S:疾風メール" & SyouhinCnt2 & "件取得。")
             MsgBox("終了しました。", MsgBoxStyle.OkOnly, "確認メッセージ")
 
         Catch ex As Exception

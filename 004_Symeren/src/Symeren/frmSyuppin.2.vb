@@ -96,7 +96,7 @@ Partial Public Class frmSyuppin
                 If ex.Message.Contains("does not have access to the given marketplace") = True Then
                     '通常出品処理２回目以降に、MWS接続権利が無いというエラーの時、以前の商品情報が表示されてしまう問題
                     objGoodsOutLine = objCsvPreGoodsOutLine
-                    RaiseEvent Message("アマゾンから、MWS接続の権利が無いというエラーが返ってきました。セラーセントラルで設定をご確認ください。", EventArgs.Empty)
+                    RaiseEvent Message("アマゾンから、MWS接続の権利が無いというエラーが返ってきました。セラーセントラルで設定をご確認ください。")
                     isFinishSerch = True
                     If FrmError Is Nothing = True Then
                         FrmError = New frmError(Me, "アマゾンから、MWS接続の権利が無いというエラーが返ってきました。" & vbCrLf & "セラーセントラルで設定をご確認ください。", "確認メッセージ")
@@ -121,7 +121,7 @@ Partial Public Class frmSyuppin
                     Exit Sub
                 ElseIf ex.Message.Contains("リモート名を解決できませんでした。") = True Then
                     objGoodsOutLine = objCsvPreGoodsOutLine
-                    RaiseEvent Message("ネットワークに接続できていません。ネットワーク環境をご確認ください。", EventArgs.Empty)
+                    RaiseEvent Message("ネットワークに接続できていません。ネットワーク環境をご確認ください。")
                     isFinishSerch = True
                     If FrmError Is Nothing = True Then
                         FrmError = New frmError(Me, "ネットワークに接続できていません。" & vbCrLf & "ネットワーク環境をご確認ください。", "確認メッセージ")
@@ -141,7 +141,7 @@ Partial Public Class frmSyuppin
                     Exit Sub
                 ElseIf ex.Message.Contains("Request signature is too far in the past and has expired") = True Then
                     objGoodsOutLine = objCsvPreGoodsOutLine
-                    RaiseEvent Message("パソコンの時計が合っていないため、通常出品できません。" & ex.Message, EventArgs.Empty)
+                    RaiseEvent Message("パソコンの時計が合っていないため、通常出品できません。" & ex.Message)
                     isFinishSerch = True
                     If FrmError Is Nothing = True Then
                         FrmError = New frmError(Me, "パソコンの時計が合っていないため、通常出品できません。" & vbCrLf & ex.Message, "確認メッセージ")
@@ -168,7 +168,7 @@ Partial Public Class frmSyuppin
                     '2016/12/28：保護下において情報取得中に画面が閉じられたらエラーはとりあえずOKとする
                     isFormClosing = False
                 Else
-                    RaiseEvent Message("通常出品での商品検索時に、想定外のエラーが発生しました。" & ex.Message, EventArgs.Empty)
+                    RaiseEvent Message("通常出品での商品検索時に、想定外のエラーが発生しました。" & ex.Message)
                     If FrmError Is Nothing = True Then
                         FrmError = New frmError(Me, "通常出品での商品検索時に、想定外のエラーが発生しました。" & vbCrLf & ex.Message, "確認メッセージ")
                         FrmError.Show()

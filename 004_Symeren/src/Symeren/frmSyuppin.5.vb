@@ -538,7 +538,6 @@ Partial Public Class frmSyuppin
 #End Region
 
 #Region "デリゲートの定義"
-    Public Delegate Sub setTextCallback(ByVal obj As Object, ByVal Ctrl As Control)
     Public Delegate Sub setItemCallBack(ByVal Combo As System.Windows.Forms.ComboBox)
 
 #End Region

@@ -7,7 +7,6 @@ Namespace Symeren
 Partial Public Class frmSyuppin
     Inherits System.Windows.Forms.Form
 
-    Dim objcolGoods As New DataBase.dbGoodsInfoCol
 
     ' FBAの場合True  自己発送の場合False をセットする
 

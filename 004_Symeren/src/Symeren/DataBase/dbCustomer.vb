@@ -1,11 +1,11 @@
 Namespace Symeren.DataBase
 Public Class dbCustomer
 
-    Public Shared Function getCustomer(ByVal intCustomerId As Integer) As DataBase.Customer
+    Public Shared Function getCustomer(ByVal intCustomerId As Integer) As Customer
 
         '受け取ったCustomerIDの顧客情報を返す
 
-        Dim retCustomer As New DataBase.Customer
+        Dim retCustomer As New Customer
 
         Dim strQuery = "Select * From customer where CustomerId = " & intCustomerId
 
@@ -69,7 +69,7 @@ Public Class dbCustomer
 
     End Function
 
-    Public Shared Sub UpdateCustomer(ByVal objCustomer As DataBase.Customer)
+    Public Shared Sub UpdateCustomer(ByVal objCustomer As Customer)
 
         '顧客情報の更新
 

@@ -1,4 +1,4 @@
-Imports Symeren.CoreComponent.Parameters
+Imports Symeren.Parameters
 
 Namespace Symeren.DataBase
     ''' <summary>

@@ -1,6 +1,6 @@
 Option Compare Text
 Imports System.Drawing.Design
-Imports System.IO.File
+Imports System.IO
 Imports System.Security.Cryptography
 Namespace Symeren.DataBase
     ''' <summary>

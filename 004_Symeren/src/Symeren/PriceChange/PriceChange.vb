@@ -938,8 +938,8 @@ Public Class PriceChange
                 '　ここから処理Ｃ
             Else
                 Dim intConditionMatch As Integer
-                intConditionMatch = getConvertCondition(CPConditionMatch4, GI)
-                setPriceState3(intConditionMatch, CPCondition4, GI, ret, LowestOS, intTeika)
+                intConditionMatch = getConvertCondition(Environment.CPConditionMatch4, GI)
+                setPriceState3(intConditionMatch, Environment.CPCondition4, GI, ret, LowestOS, intTeika)
             End If
 
 
@@ -1253,7 +1253,7 @@ Public Class PriceChange
         Dim useDefaultPrice As Boolean = False
 
         For Each objOtherSeller As OtherSeller In removedOtherSellers
-            If ConvertOtherCondition(CPConditionMatch4, objOtherSeller) <= myCondition Then    'イコール'＜
+            If ConvertOtherCondition(Environment.CPConditionMatch4, objOtherSeller) <= myCondition Then    'イコール'＜
                 ' An earlier competitor set blnFindSame, so this one is the second.
                 If blnFindSame Then
                     ' A target that is Amazon or the fixed seller ID, when not ignored, is priced
@@ -1352,7 +1352,7 @@ Public Class PriceChange
                 End If
             End If
         Else
-            GI.objGoods.ProcRec3 = GI.objGoods.ProcRec3 & "同一コンディション内に価格最適化の対象となる他者商品が見つかりませんでした。　FBAのみ：" & IIf(frmPriceChgMWS.isFBAOnly, "チェックあり", "チェックなし") & "　／　状況３：" & IIf(CPCondition4 = 1, "最安値", "２番手") & vbCrLf
+            GI.objGoods.ProcRec3 = GI.objGoods.ProcRec3 & "同一コンディション内に価格最適化の対象となる他者商品が見つかりませんでした。　FBAのみ：" & IIf(frmPriceChgMWS.isFBAOnly, "チェックあり", "チェックなし") & "　／　状況３：" & IIf(Environment.CPCondition4 = 1, "最安値", "２番手") & vbCrLf
             ret.isNotCompare = True       '確認チェック２
             'FBAのみチェックかつ自己出品がFBA出品あつかいの時、FBA出品は価格を変えないため、FBA以外の出品がない場合
             'FBA全体下限価格＞FBA以外商品の価格決定　%であげる →　自己出品がFBA商品のアマゾンカ゛ート価格ならそのままにする。
@@ -1525,10 +1525,10 @@ Public Class PriceChange
     ''' 3 gives 1455.
     ''' </summary>
     Private Function getOffPrice(ByVal Price As Integer) As Integer
-        If isOffEn Then
-            Return Price - OffEn
-        ElseIf isOffP Then
-            Return Price * (1 - OffP / 100)
+        If Environment.isOffEn Then
+            Return Price - Environment.OffEn
+        ElseIf Environment.isOffP Then
+            Return Price * (1 - Environment.OffP / 100)
         Else
             Return Price
         End If
@@ -1550,7 +1550,7 @@ Public Class PriceChange
             Dim standardScore As Double
 
             Dim CountWork As Integer = removedOtherSellers.Count
-            If CPSecandPriceChkFlg AndAlso CountWork > 0 Then
+            If Environment.CPSecandPriceChkFlg AndAlso CountWork > 0 Then
 
                 For Each objOtherSeller As OtherSeller In removedOtherSellers
                     totalPriceAll += objOtherSeller.Totalprice
@@ -1605,7 +1605,7 @@ Public Class PriceChange
     ''' </summary>
     Private Sub ExtremeExcept2(GI As GoodsInfo)
         Try
-            If CPSecandPriceChkFlg Then
+            If Environment.CPSecandPriceChkFlg Then
                 Dim removed As New ArrayList
                 For i As Integer = 0 To removedOtherSellers.Count - 1
                     Dim objOthetSeller As OtherSeller = removedOtherSellers(i)
@@ -1645,7 +1645,7 @@ Public Class PriceChange
             If removedOtherSellers.Count = 0 Then
                 Exit Sub
             End If
-            If CPSecandPriceChkFlg Then
+            If Environment.CPSecandPriceChkFlg Then
                 Dim removed As New ArrayList
                 Dim msg As String = ""
                 Dim highFlg As Boolean
@@ -1703,7 +1703,7 @@ Public Class PriceChange
     ''' nothing.
     ''' </summary>
     Private Sub ExtremeExcept4(ByVal GI As GoodsInfo)
-        If CPSecandPriceChkFlg Then
+        If Environment.CPSecandPriceChkFlg Then
             Dim removed As New ArrayList
             Dim OtherSellers As List(Of OtherSeller) = New List(Of OtherSeller)(GI.GoodsOtherSeller.OtherSellers)
             SetExtremePrice(OtherSellers, removed)
@@ -1770,27 +1770,27 @@ Public Class PriceChange
                 If objOtherSeller.MinimumHours <= 24 Then
                     isAmazonStock = True
                 ElseIf objOtherSeller.MinimumHours <= 48 Then
-                    If JudgeNoStock >= 6 Then
+                    If Environment.JudgeNoStock >= 6 Then
                         isAmazonStock = False
                     End If
                 ElseIf objOtherSeller.MinimumHours <= 96 Then
-                    If JudgeNoStock >= 5 Then
+                    If Environment.JudgeNoStock >= 5 Then
                         isAmazonStock = False
                     End If
                 ElseIf objOtherSeller.MinimumHours <= 120 Then
-                    If JudgeNoStock >= 4 Then
+                    If Environment.JudgeNoStock >= 4 Then
                         isAmazonStock = False
                     End If
                 ElseIf objOtherSeller.MinimumHours <= 168 Then
-                    If JudgeNoStock >= 3 Then
+                    If Environment.JudgeNoStock >= 3 Then
                         isAmazonStock = False
                     End If
                 ElseIf objOtherSeller.MinimumHours <= 192 Then
-                    If JudgeNoStock >= 2 Then
+                    If Environment.JudgeNoStock >= 2 Then
                         isAmazonStock = False
                     End If
                 ElseIf objOtherSeller.MinimumHours <= 336 Then
-                    If JudgeNoStock >= 1 Then
+                    If Environment.JudgeNoStock >= 1 Then
                         isAmazonStock = False
                     End If
                 Else
@@ -1822,26 +1822,26 @@ Public Class PriceChange
         ElseIf objGoodsOutline.MinimumHours <= 24 Then
             isAmazonStock = True
         ElseIf objGoodsOutline.MinimumHours <= 48 Then
-            If JudgeNoStock >= 6 Then
+            If Environment.JudgeNoStock >= 6 Then
                 isAmazonStock = False
             End If
         ElseIf objGoodsOutline.MinimumHours <= 96 Then
-            If JudgeNoStock >= 5 Then
+            If Environment.JudgeNoStock >= 5 Then
                 isAmazonStock = False
             End If
 
         ElseIf objGoodsOutline.MinimumHours <= 120 Then
-            If JudgeNoStock >= 4 Then
+            If Environment.JudgeNoStock >= 4 Then
                 isAmazonStock = False
             End If
 
         ElseIf objGoodsOutline.MinimumHours <= 168 Then
-            If JudgeNoStock >= 3 Then
+            If Environment.JudgeNoStock >= 3 Then
                 isAmazonStock = False
             End If
 
         ElseIf objGoodsOutline.MinimumHours <= 504 Then
-            If JudgeNoStock >= 2 Then
+            If Environment.JudgeNoStock >= 2 Then
                 isAmazonStock = False
             End If
         End If

@@ -1,7 +1,7 @@
 Namespace Symeren.PriceChange
 
 Public Class PriceChangeQuatetia
-    Inherits a
+    Inherits PriceChange
 
     Private objGoodsExhibit As GoodsOtherSeller
     Private listOtherSellers As System.Collections.IList

@@ -76,16 +76,16 @@ Public Class PriceComment
         ' Otherwise the competitor's shipping is a fixed rate by genre; a missing outline or
         ' another genre uses SouryouOther.
         If GI.GoodsOutline IsNot Nothing AndAlso GI.GoodsOutline.Genre = "Book" Then
-            PairShippingPrice = SouryouBook
+            PairShippingPrice = Parameters.SouryouBook
 
         ElseIf GI.GoodsOutline IsNot Nothing AndAlso GI.GoodsOutline.Genre = "Video" Then
-            PairShippingPrice = SouryouVideo
+            PairShippingPrice = Parameters.SouryouVideo
 
         ElseIf GI.GoodsOutline IsNot Nothing AndAlso GI.GoodsOutline.Genre = "Music" Then
-            PairShippingPrice = SouryouMusic
+            PairShippingPrice = Parameters.SouryouMusic
 
         ElseIf GI.GoodsOutline IsNot Nothing AndAlso GI.GoodsOutline.Genre = "DVD" Then
-            PairShippingPrice = SouryouDVD
+            PairShippingPrice = Parameters.SouryouDVD
 
         Else
             PairShippingPrice = Parameters.SouryouOther
