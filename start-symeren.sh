@@ -1,0 +1,15 @@
+#!/usr/bin/env bash
+# Starts the main program as its users do, `srk.exe HIGER` from its output folder, under Xvfb with the
+# culture ja-JP, after starting the vendor-server stand-in (stubs/SymerenBackend) on 127.0.0.1:5091
+# and pointing the program's VendorServer setting at it. The stand-in stops when the program ends.
+set -u
+cd "$(dirname "$0")"
+dotnet build 004_Symeren/src/App.vbproj -v q -nologo -clp:ErrorsOnly || exit 1
+dotnet build stubs/SymerenBackend -v q -nologo -clp:ErrorsOnly || exit 1
+data=${SYMEREN_DATA:-/tmp/symeren-data}
+dotnet stubs/SymerenBackend/bin/Debug/net10.0/SymerenBackend.dll --data "$data" &
+backend=$!
+trap 'kill $backend 2>/dev/null' EXIT
+cd 004_Symeren/src/bin/Debug/net48 || exit 1
+sed -i 's#key="VendorServer" value="[^"]*"#key="VendorServer" value="http://127.0.0.1:5091/"#' srk.exe.config
+LANG=ja_JP.UTF-8 MONO_IOMAP=all xvfb-run -a mono srk.exe HIGER
