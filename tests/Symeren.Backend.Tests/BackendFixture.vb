@@ -1,6 +1,4 @@
 Imports System.Configuration
-Imports System.Diagnostics
-Imports System.Net
 
 ''' <summary>
 ''' Starts the backend stand-in (stubs/SymerenBackend) at the address the program's VendorServer setting names
@@ -12,7 +10,7 @@ Public Class BackendFixture
 
     Public ReadOnly DataDir As String = Path.Combine(Path.GetTempPath(), "symeren-backend-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "symeren-work-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly server As Process
+    Private ReadOnly server As BackendStandIn
     Private ReadOnly oldDir As String = Environment.CurrentDirectory
 
     Public Sub New()
@@ -25,53 +23,13 @@ Public Class BackendFixture
         Directory.CreateDirectory(WorkDir)
         Environment.CurrentDirectory = WorkDir
 
-        Dim project As String = Path.Combine(RepoRoot(), "stubs", "SymerenBackend")
-        Dim dll As String = Path.Combine(project, "bin", "Debug", "net10.0", "SymerenBackend.dll")
-        If Not File.Exists(dll) Then
-            Using build As Process = Process.Start(New ProcessStartInfo("dotnet", "build """ & project & """ -v q") With {.UseShellExecute = False})
-                build.WaitForExit()
-            End Using
-        End If
-        Dim args As String = """" & dll & """ --data """ & DataDir & """ --urls http://127.0.0.1:" & baseUrl.Port & " --smtp-port 0 --pop3-port 0"
-        server = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-        server.BeginOutputReadLine()
-        server.BeginErrorReadLine()
-        Dim deadline As Date = Now.AddSeconds(60)
-        Do
-            Try
-                Using wc As New WebClient()
-                    wc.DownloadString(baseUrl)
-                    Exit Do
-                End Using
-            Catch ex As WebException
-                If Now > deadline OrElse server.HasExited Then Throw New InvalidOperationException("backend stand-in did not start", ex)
-                Threading.Thread.Sleep(200)
-            End Try
-        Loop
+        server = New BackendStandIn(DataDir, baseUrl)
     End Sub
-
-    Private Shared Function RepoRoot() As String
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until dir Is Nothing OrElse Directory.Exists(Path.Combine(dir.FullName, "stubs", "SymerenBackend"))
-            dir = dir.Parent
-        Loop
-        If dir Is Nothing Then Throw New DirectoryNotFoundException("stubs/SymerenBackend not found above " & AppDomain.CurrentDomain.BaseDirectory)
-        Return dir.FullName
-    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = oldDir
-        Try
-            If Not server.HasExited Then server.Kill()
-            server.WaitForExit(5000)
-        Catch
-        End Try
-        For Each d In {DataDir, WorkDir}
-            Try
-                Directory.Delete(d, True)
-            Catch
-            End Try
-        Next
+        server.Dispose()
+        DeleteFolders(DataDir, WorkDir)
     End Sub
 End Class
 

@@ -19,15 +19,7 @@ Public Class ShippedDatabase
 
     Public Sub New()
         Thread.CurrentThread.CurrentCulture = New CultureInfo("ja-JP")
-        Directory.CreateDirectory(Folder)
-        Using con As New SqliteConnection("Data Source=" & Path.Combine(Folder, "SymerenDatabase.mdb") & ";Version=3")
-            con.Open()
-            Using cmd As New SqliteCommand(File.ReadAllText(SchemaFile()), con)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
-        Symeren.UtilSymeren.SymerenFolder = Folder
-        Symeren.UtilSymeren.myConnection.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & Folder & "\SymerenDatabase.mdb"
+        ShippedSchema.CreateDatabase(Folder)
     End Sub
 
     ''' <summary>Runs a statement of test data on the database file, its values as parameters.</summary>
@@ -43,20 +35,9 @@ Public Class ShippedDatabase
         End Using
     End Sub
 
-    Private Shared Function SchemaFile() As String
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until dir Is Nothing OrElse File.Exists(Path.Combine(dir.FullName, "004_Symeren", "src", "Symeren", "DataBase", "SymerenDatabase.sql"))
-            dir = dir.Parent
-        Loop
-        Return Path.Combine(dir.FullName, "004_Symeren", "src", "Symeren", "DataBase", "SymerenDatabase.sql")
-    End Function
-
     Public Sub Dispose() Implements IDisposable.Dispose
         If Symeren.UtilSymeren.myConnection.State = ConnectionState.Open Then Symeren.UtilSymeren.myConnection.Close()
         Thread.CurrentThread.CurrentCulture = _culture
-        Try
-            Directory.Delete(Folder, True)
-        Catch
-        End Try
+        DeleteFolders(Folder)
     End Sub
 End Class

@@ -99,20 +99,7 @@ Partial Public Class frmJutyu
 
     ''' <summary>Lists every order not on hold and shows the selected one in full.</summary>
     Private Sub OrderMailDisp()
-        lstOrder.BeginUpdate()
-        lstOrder.Items.Clear()
-        For Each report As ReportOrder In Sales.listOrders
-            If (Not NowSelectOrder Is Nothing AndAlso report.OrderID = NowSelectOrder.OrderID) Then
-                NowSelectOrder = report
-            End If
-            lstOrder.Items.Add(report)
-        Next
-        lstOrder.EndUpdate()
-        If (Not NowSelectOrder Is Nothing AndAlso lstOrder.Items.Contains(NowSelectOrder)) Then
-            lstOrder.SelectedItem = NowSelectOrder
-        ElseIf lstOrder.Items.Count > 0 Then
-            lstOrder.SelectedIndex = 0
-        End If
+        FillOrderList(lstOrder, Function(report) True)
         If lstOrder.SelectedItem Is Nothing Then
             txtMailBody.Text = ""
         Else
@@ -122,28 +109,36 @@ Partial Public Class frmJutyu
 
     ''' <summary>Lists the orders whose delivery sheet is not printed yet and shows the selected sheet.</summary>
     Private Sub OrderSheetDisp()
-        lstOrderSheet.BeginUpdate()
-        lstOrderSheet.Items.Clear()
-        For Each report As ReportOrder In Sales.listOrders
-            If Not report.isDeliverySheetPrint Then
-                If (Not NowSelectOrder Is Nothing AndAlso report.OrderID = NowSelectOrder.OrderID) Then
-                    NowSelectOrder = report
-                End If
-                lstOrderSheet.Items.Add(report)
-            End If
-        Next
-        lstOrderSheet.EndUpdate()
-        If (Not NowSelectOrder Is Nothing AndAlso lstOrderSheet.Items.Contains(NowSelectOrder)) Then
-            lstOrderSheet.SelectedItem = NowSelectOrder
-        ElseIf lstOrderSheet.Items.Count > 0 Then
-            lstOrderSheet.SelectedIndex = 0
-        End If
+        FillOrderList(lstOrderSheet, Function(report) Not report.isDeliverySheetPrint)
         If lstOrderSheet.SelectedItem Is Nothing Then
             txtOrderSheet.Text = ""
         Else
             Dim strAddress As String = "", strHassoName As String = "", strBody As String = ""
             Sales.getNohinsho(CType(lstOrderSheet.SelectedItem, ReportOrder), strAddress, strHassoName, strBody)
             txtOrderSheet.Text = strBody
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fills the list with the orders of Sales.listOrders that it shows, and selects the order selected
+    ''' before (NowSelectOrder, taken again from the fresh list), else the first.
+    ''' </summary>
+    Private Sub FillOrderList(lst As ListBox, shows As Func(Of ReportOrder, Boolean))
+        lst.BeginUpdate()
+        lst.Items.Clear()
+        For Each report As ReportOrder In Sales.listOrders
+            If shows(report) Then
+                If (Not NowSelectOrder Is Nothing AndAlso report.OrderID = NowSelectOrder.OrderID) Then
+                    NowSelectOrder = report
+                End If
+                lst.Items.Add(report)
+            End If
+        Next
+        lst.EndUpdate()
+        If (Not NowSelectOrder Is Nothing AndAlso lst.Items.Contains(NowSelectOrder)) Then
+            lst.SelectedItem = NowSelectOrder
+        ElseIf lst.Items.Count > 0 Then
+            lst.SelectedIndex = 0
         End If
     End Sub
 End Class

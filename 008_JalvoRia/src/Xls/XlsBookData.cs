@@ -469,19 +469,7 @@ namespace JalvoRia.Xls
 		{
 			try
 			{
-				IFont f = workbook.GetFontAt((short)fno);
-				fontName = f.FontName;
-				fontPoint = f.FontHeight / 20.0;
-				color = (f.Color == 0x7FFF || f.Color >= 64) ? 64 : f.Color;
-				style = (f.IsBold ? 1 : 0) | (f.IsItalic ? 2 : 0) | (f.IsStrikeout ? 4 : 0);
-				switch (f.Underline)
-				{
-					case FontUnderlineType.Single: underLine = 1; break;
-					case FontUnderlineType.Double: underLine = 2; break;
-					case FontUnderlineType.SingleAccounting: underLine = 3; break;
-					case FontUnderlineType.DoubleAccounting: underLine = 4; break;
-					default: underLine = 0; break;
-				}
+				JalvoRia.VBReport.SheetRead.IndexedFont(workbook.GetFontAt((short)fno), ref fontName, ref fontPoint, ref color, ref style, ref underLine);
 				return 1;
 			}
 			catch (Exception)

@@ -247,7 +247,7 @@ namespace JalvoRia.Xlsx
 
         internal bool IsKeyword(string text)
         {
-            return text != null && text.StartsWith("**", StringComparison.Ordinal) && text.Length > 2;
+            return SheetRead.IsKeyword(text);
         }
 
         /// <summary>Makes Excel recalculate every formula when it opens the book.</summary>

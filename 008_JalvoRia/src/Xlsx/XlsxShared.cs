@@ -78,21 +78,9 @@ namespace JalvoRia.Xlsx
     using System;
     using System.Collections.Generic;
 
-    /// <summary>Base of the xlsx engine's objects that hold work files or large buffers.</summary>
-    abstract class XlsxDisposable : IDisposable
+    /// <summary>Base of the xlsx engine's objects that hold work files or large buffers (the Xls engine's base under the xlsx name).</summary>
+    abstract class XlsxDisposable : JalvoRia.Xls.XlsDisposable
     {
-        protected bool disposed;
-
-        public void Dispose()
-        {
-            Dispose(true);
-            GC.SuppressFinalize(this);
-        }
-
-        protected virtual void Dispose(bool disposing)
-        {
-            disposed = true;
-        }
     }
 
     enum SearchMode

@@ -18,12 +18,11 @@ Namespace System.Management
         Public Property Value As Object
     End Class
 
-    Public Class PropertyDataCollection
-        Implements IEnumerable
+    ''' <summary>The fixed items of a collection that WMI hands back, and their number.</summary>
+    Public MustInherit Class WmiItems(Of T)
+        Protected ReadOnly _items As List(Of T)
 
-        Private ReadOnly _items As List(Of PropertyData)
-
-        Friend Sub New(items As List(Of PropertyData))
+        Friend Sub New(items As List(Of T))
             _items = items
         End Sub
 
@@ -32,6 +31,15 @@ Namespace System.Management
                 Return _items.Count
             End Get
         End Property
+    End Class
+
+    Public Class PropertyDataCollection
+        Inherits WmiItems(Of PropertyData)
+        Implements IEnumerable
+
+        Friend Sub New(items As List(Of PropertyData))
+            MyBase.New(items)
+        End Sub
 
         Default Public ReadOnly Property Item(propertyName As String) As PropertyData
             Get
@@ -117,19 +125,12 @@ Namespace System.Management
     End Class
 
     Public Class ManagementObjectCollection
+        Inherits WmiItems(Of ManagementObject)
         Implements IEnumerable, IDisposable
 
-        Private ReadOnly _items As List(Of ManagementObject)
-
         Friend Sub New(items As List(Of ManagementObject))
-            _items = items
+            MyBase.New(items)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _items.Count
-            End Get
-        End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _items.GetEnumerator()

@@ -573,19 +573,16 @@ namespace JalvoRia.VBReport
 		internal abstract void Do(int x, int y, Action<int, int, int> op);
 	}
 
-	/// <summary>Page.Start/Next/End (Begin is the older name of Start) and Page.Attr.</summary>
-	public class PageControl : CellScope
+	/// <summary>A block of the report's own on a template sheet, started and ended: the page block or a section.</summary>
+	public abstract class TemplateScope : CellScope
 	{
-		private readonly CellReport owner;
-		private readonly PageAttr attr;
-		private bool active;
-		private int templateNo;
-		private int pageSheet = -1;
+		private protected readonly CellReport owner;
+		private protected bool active;
+		private protected int templateNo;
 
-		internal PageControl(CellReport owner)
+		internal TemplateScope(CellReport owner)
 		{
 			this.owner = owner;
-			attr = new PageAttr(this);
 		}
 
 		internal override CellReport Owner
@@ -601,6 +598,47 @@ namespace JalvoRia.VBReport
 		internal bool IsActive
 		{
 			get { return active; }
+		}
+
+		private protected void CheckActive()
+		{
+			if (!active)
+			{
+				throw new ReportException(ErrorNo.FunctionError);
+			}
+		}
+	}
+
+	/// <summary>A part of a section (its detail band, its header or footer rows): cells named on the section's template.</summary>
+	public abstract class SectionScope : CellScope
+	{
+		private protected readonly SectionControl section;
+
+		internal SectionScope(SectionControl section)
+		{
+			this.section = section;
+		}
+
+		internal override CellReport Owner
+		{
+			get { return section.Owner; }
+		}
+
+		internal override int TemplateNo
+		{
+			get { return section.TemplateNo; }
+		}
+	}
+
+	/// <summary>Page.Start/Next/End (Begin is the older name of Start) and Page.Attr.</summary>
+	public class PageControl : TemplateScope
+	{
+		private readonly PageAttr attr;
+		private int pageSheet = -1;
+
+		internal PageControl(CellReport owner) : base(owner)
+		{
+			attr = new PageAttr(this);
 		}
 
 		internal void Reset()
@@ -685,14 +723,6 @@ namespace JalvoRia.VBReport
 		internal override void Do(int x, int y, Action<int, int, int> op)
 		{
 			op(CurrentPage(), x, y);
-		}
-
-		private void CheckActive()
-		{
-			if (!active)
-			{
-				throw new ReportException(ErrorNo.FunctionError);
-			}
 		}
 	}
 
@@ -887,11 +917,8 @@ namespace JalvoRia.VBReport
 	/// with empty detail rows up to it). Cells named on the report while a section is open stand on
 	/// every page.
 	/// </summary>
-	public class SectionControl : CellScope
+	public class SectionControl : TemplateScope
 	{
-		private readonly CellReport owner;
-		private bool active;
-		private int templateNo;
 		private int headerStart = -1, headerEnd = -1;
 		private int footerStart = -1, footerEnd = -1;
 		private int detailStart = -1, detailEnd = -1;
@@ -906,24 +933,8 @@ namespace JalvoRia.VBReport
 		private int pageSheet = -1;
 		private int insertedRows;
 
-		internal SectionControl(CellReport owner)
+		internal SectionControl(CellReport owner) : base(owner)
 		{
-			this.owner = owner;
-		}
-
-		internal override CellReport Owner
-		{
-			get { return owner; }
-		}
-
-		internal override int TemplateNo
-		{
-			get { return templateNo; }
-		}
-
-		internal bool IsActive
-		{
-			get { return active; }
 		}
 
 		internal void Reset()
@@ -1114,35 +1125,15 @@ namespace JalvoRia.VBReport
 				throw new ReportException(ErrorNo.Param);
 			}
 		}
-
-		private void CheckActive()
-		{
-			if (!active)
-			{
-				throw new ReportException(ErrorNo.FunctionError);
-			}
-		}
 	}
 
 	/// <summary>The detail band of a section: Start a record, fill its cells, Next.</summary>
-	public class SectionDetail : CellScope
+	public class SectionDetail : SectionScope
 	{
-		private readonly SectionControl section;
 		private List<KeyValuePair<int[], Action<int, int, int>>> record;
 
-		internal SectionDetail(SectionControl section)
+		internal SectionDetail(SectionControl section) : base(section)
 		{
-			this.section = section;
-		}
-
-		internal override CellReport Owner
-		{
-			get { return section.Owner; }
-		}
-
-		internal override int TemplateNo
-		{
-			get { return section.TemplateNo; }
 		}
 
 		internal bool Open
@@ -1209,23 +1200,10 @@ namespace JalvoRia.VBReport
 	}
 
 	/// <summary>The header or footer rows of the section page being built (in the page events).</summary>
-	public class SectionBand : CellScope
+	public class SectionBand : SectionScope
 	{
-		private readonly SectionControl section;
-
-		internal SectionBand(SectionControl section)
+		internal SectionBand(SectionControl section) : base(section)
 		{
-			this.section = section;
-		}
-
-		internal override CellReport Owner
-		{
-			get { return section.Owner; }
-		}
-
-		internal override int TemplateNo
-		{
-			get { return section.TemplateNo; }
 		}
 
 		public CellControl Cell(string name)

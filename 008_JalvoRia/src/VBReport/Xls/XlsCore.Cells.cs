@@ -27,7 +27,7 @@ namespace JalvoRia.VBReport.Xls
 		/// <summary>True when the text is a variable name ("**Name").</summary>
 		public bool IsKeyword(string text)
 		{
-			return text != null && text.StartsWith("**", StringComparison.Ordinal) && text.Length > 2;
+			return SheetRead.IsKeyword(text);
 		}
 
 		/// <summary>
@@ -43,24 +43,9 @@ namespace JalvoRia.VBReport.Xls
 				return names;
 			}
 			names = new XlsVarName();
-			for (int r = sheet.FirstRowNum; r <= sheet.LastRowNum; r++)
+			foreach (ICell c in SheetRead.VarNameCells(sheet))
 			{
-				IRow row = sheet.GetRow(r);
-				if (row == null)
-				{
-					continue;
-				}
-				foreach (ICell c in row)
-				{
-					if (c.CellType == CellType.String)
-					{
-						string s = c.StringCellValue.Trim();
-						if (IsKeyword(s))
-						{
-							names.Add(s, c.ColumnIndex, c.RowIndex, c.CellStyle.Index);
-						}
-					}
-				}
+				names.Add(c.StringCellValue.Trim(), c.ColumnIndex, c.RowIndex, c.CellStyle.Index);
 			}
 			names.Sort();
 			varNameCache[sheet] = names;

@@ -1,8 +1,5 @@
 using System;
-using System.Collections.Generic;
 using System.Drawing;
-using System.Globalization;
-using System.Text.RegularExpressions;
 using JalvoRia.Xls;
 using NPOI.HSSF.UserModel;
 using NPOI.HSSF.Util;
@@ -49,19 +46,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo = ErrorNo.Param;
 			}
-			IFont f = workbook.GetFontAt((short)ifnt);
-			fontName = f.FontName;
-			fontPoint = f.FontHeight / 20.0;
-			color = (f.Color == 0x7FFF || f.Color >= 64) ? 64 : f.Color;
-			style = (f.IsBold ? 1 : 0) | (f.IsItalic ? 2 : 0) | (f.IsStrikeout ? 4 : 0);
-			switch (f.Underline)
-			{
-				case FontUnderlineType.Single: underLine = 1; break;
-				case FontUnderlineType.Double: underLine = 2; break;
-				case FontUnderlineType.SingleAccounting: underLine = 3; break;
-				case FontUnderlineType.DoubleAccounting: underLine = 4; break;
-				default: underLine = 0; break;
-			}
+			SheetRead.IndexedFont(workbook.GetFontAt((short)ifnt), ref fontName, ref fontPoint, ref color, ref style, ref underLine);
 			return errorNo = ErrorNo.Normal;
 		}
 
@@ -79,19 +64,8 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo;
 			}
-			ISheet sheet = workbook.GetSheetAt(sheetNo);
-			header = HeaderFooterText(sheet.Header.Left, sheet.Header.Center, sheet.Header.Right);
-			footer = HeaderFooterText(sheet.Footer.Left, sheet.Footer.Center, sheet.Footer.Right);
+			SheetRead.HeaderFooter(workbook.GetSheetAt(sheetNo), ref header, ref footer);
 			return errorNo = ErrorNo.Normal;
-		}
-
-		private static string HeaderFooterText(string left, string center, string right)
-		{
-			string s = "";
-			if (!string.IsNullOrEmpty(left)) s += "&L" + left;
-			if (!string.IsNullOrEmpty(center)) s += "&C" + center;
-			if (!string.IsNullOrEmpty(right)) s += "&R" + right;
-			return s;
 		}
 
 		/// <summary>Highest attribute (XF) index, a start index (0) and the highest font index.</summary>
@@ -123,30 +97,15 @@ namespace JalvoRia.VBReport.Xls
 				ci = new CellAttrInfo();
 			}
 			HSSFCellStyle s = (HSSFCellStyle)workbook.GetCellStyleAt(no);
-			ci.ifnt = s.FontIndex;
-			ci.ifmt = s.DataFormat;
-			ci.fLocked = s.IsLocked ? 1 : 0;
-			ci.fHidden = s.IsHidden ? 1 : 0;
-			ci.alc = (int)s.Alignment;
-			ci.fWrap = s.WrapText ? 1 : 0;
-			ci.alcV = (int)s.VerticalAlignment;
+			SheetRead.Attr(s, ci);
 			short rot = s.Rotation;
 			ci.trot = rot == 0xFF ? 0xFF : (rot < 0 ? 90 - rot : rot);
 			ci.alcO = ci.trot == 0xFF ? 1 : 0;
-			ci.cIndent = s.Indention;
-			ci.fShrinkToFit = s.ShrinkToFit ? 1 : 0;
-			ci.dgLeft = (int)s.BorderLeft;
-			ci.dgRight = (int)s.BorderRight;
-			ci.dgTop = (int)s.BorderTop;
-			ci.dgBottom = (int)s.BorderBottom;
-			ci.dgDiag = (int)s.BorderDiagonalLineStyle;
-			ci.grbitDiag = (int)s.BorderDiagonal;
 			ci.icvLeft = s.LeftBorderColor;
 			ci.icvRight = s.RightBorderColor;
 			ci.icvTop = s.TopBorderColor;
 			ci.icvBottom = s.BottomBorderColor;
 			ci.icvDiag = s.BorderDiagonalColor;
-			ci.fls = (int)s.FillPattern;
 			ci.icvFore = s.FillForegroundColor;
 			ci.icvBack = s.FillBackgroundColor;
 			return errorNo = ErrorNo.Normal;
@@ -155,12 +114,7 @@ namespace JalvoRia.VBReport.Xls
 		/// <summary>Number format text of format index ifmt ("" when there is none).</summary>
 		public string GetFormat(int ifmt)
 		{
-			if (!IsOpen() || ifmt < 0 || ifmt > short.MaxValue)
-			{
-				return "";
-			}
-			string s = workbook.CreateDataFormat().GetFormat((short)ifmt);
-			return s ?? "";
+			return IsOpen() ? SheetRead.GetFormat(workbook, ifmt) : "";
 		}
 
 		/// <summary>Attribute (XF) number set for a whole column, or -1.</summary>
@@ -170,12 +124,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return -1;
 			}
-			ICellStyle cs = workbook.GetSheetAt(sheetNo).GetColumnStyle(col);
-			if (cs == null || cs.Index == 15)
-			{
-				return -1;
-			}
-			return cs.Index;
+			return SheetRead.ColXfNo(workbook.GetSheetAt(sheetNo), col, 15);
 		}
 		#endregion
 
@@ -195,20 +144,7 @@ namespace JalvoRia.VBReport.Xls
 			}
 			if (first || readCells == null)
 			{
-				readCells = new List<ICell>();
-				ISheet sheet = workbook.GetSheetAt(sheetNo);
-				for (int r = sheet.FirstRowNum; r <= sheet.LastRowNum; r++)
-				{
-					IRow row = sheet.GetRow(r);
-					if (row == null)
-					{
-						continue;
-					}
-					foreach (ICell c in row)
-					{
-						readCells.Add(c);
-					}
-				}
+				readCells = SheetRead.Cells(workbook.GetSheetAt(sheetNo));
 				if (first)
 				{
 					readIndex = 0;
@@ -221,41 +157,7 @@ namespace JalvoRia.VBReport.Xls
 			}
 			ICell cell = readCells[readIndex];
 			nextIndex = readIndex + 1;
-			x = cell.ColumnIndex;
-			y = cell.RowIndex;
-			xfno = cell.CellStyle.Index;
-			s = "";
-			dbl = 0;
-			num = 0;
-			formula = "";
-			CellType t = cell.CellType;
-			if (t == CellType.Formula)
-			{
-				formula = cell.CellFormula;
-				t = cell.CachedFormulaResultType;
-			}
-			switch (t)
-			{
-				case CellType.Numeric:
-					type = 2;
-					dbl = cell.NumericCellValue;
-					break;
-				case CellType.String:
-					type = 1;
-					s = cell.StringCellValue ?? "";
-					break;
-				case CellType.Boolean:
-					type = 1;
-					s = cell.BooleanCellValue ? "TRUE" : "FALSE";
-					break;
-				case CellType.Error:
-					type = 1;
-					s = NPOI.SS.Formula.Eval.ErrorEval.GetText(cell.ErrorCellValue);
-					break;
-				default:
-					type = 0;
-					break;
-			}
+			SheetRead.ReadCell(cell, ref x, ref y, ref xfno, ref s, ref type, ref dbl, ref num, ref formula);
 			return true;
 		}
 
@@ -267,89 +169,7 @@ namespace JalvoRia.VBReport.Xls
 		public string FormatCellData(int type, string s, double dbl, string fmt, int ifmt, bool doubleMode,
 			ref int changeColor, ref bool isDateTime)
 		{
-			if (fmt == null)
-			{
-				fmt = "";
-			}
-			string[] sections = SplitSections(fmt);
-			if (type == 1)
-			{
-				if (sections.Length >= 4)
-				{
-					changeColor = SectionColor(sections[3]);
-					string sec = Regex.Replace(sections[3], @"\[[^\]]*\]", "");
-					return sec.Replace("@", s ?? "").Replace("\"", "");
-				}
-				return s ?? "";
-			}
-			string section = sections.Length == 0 ? "" :
-				(dbl > 0 || sections.Length == 1) ? sections[0] :
-				(dbl < 0) ? sections[1] :
-				(sections.Length >= 3 ? sections[2] : sections[0]);
-			changeColor = SectionColor(section);
-			isDateTime = fmt.Length > 0 && DateUtil.IsADateFormat(ifmt, fmt);
-			try
-			{
-				DataFormatter formatter = new DataFormatter(CultureInfo.CurrentCulture);
-				string f = fmt.Length == 0 ? "General" : fmt;
-				if (f == "General" && doubleMode)
-				{
-					return dbl.ToString("R", CultureInfo.CurrentCulture);
-				}
-				return formatter.FormatRawCellContents(dbl, ifmt, f);
-			}
-			catch (Exception)
-			{
-				return dbl.ToString(CultureInfo.CurrentCulture);
-			}
-		}
-
-		private static string[] SplitSections(string fmt)
-		{
-			List<string> list = new List<string>();
-			int start = 0;
-			bool quote = false;
-			for (int i = 0; i < fmt.Length; i++)
-			{
-				char c = fmt[i];
-				if (c == '"') quote = !quote;
-				else if (c == '\\') i++;
-				else if (c == ';' && !quote)
-				{
-					list.Add(fmt.Substring(start, i - start));
-					start = i + 1;
-				}
-			}
-			if (fmt.Length > 0)
-			{
-				list.Add(fmt.Substring(start));
-			}
-			return list.ToArray();
-		}
-
-		/// <summary>Palette index of a [Colour] or [ColorN] in a format section, or -1.</summary>
-		private static int SectionColor(string section)
-		{
-			Match m = Regex.Match(section, @"\[(Black|White|Red|Green|Blue|Yellow|Magenta|Cyan|Color\s*(\d+))\]", RegexOptions.IgnoreCase);
-			if (!m.Success)
-			{
-				return -1;
-			}
-			if (m.Groups[2].Success)
-			{
-				return int.Parse(m.Groups[2].Value, CultureInfo.InvariantCulture) + 7;
-			}
-			switch (m.Groups[1].Value.ToLowerInvariant())
-			{
-				case "black": return 8;
-				case "white": return 9;
-				case "red": return 10;
-				case "green": return 11;
-				case "blue": return 12;
-				case "yellow": return 13;
-				case "magenta": return 14;
-				default: return 15;
-			}
+			return SheetRead.FormatCellData(type, s, dbl, fmt, ifmt, doubleMode, ref changeColor, ref isDateTime);
 		}
 		#endregion
 
@@ -376,12 +196,6 @@ namespace JalvoRia.VBReport.Xls
 			return rects;
 		}
 
-		private static readonly HashSet<string> BuiltInNames = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
-		{
-			"Consolidate_Area", "Auto_Open", "Auto_Close", "Extract", "Database", "Criteria", "Print_Area",
-			"Print_Titles", "Recorder", "Data_Form", "Auto_Activate", "Auto_Deactivate", "Sheet_Title", "_FilterDatabase",
-		};
-
 		/// <summary>Names defined in the book (not the built-in ones), or null.</summary>
 		public string[] RangeNames()
 		{
@@ -389,21 +203,8 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return null;
 			}
-			List<string> names = new List<string>();
-			for (int i = 0; i < workbook.NumberOfNames; i++)
-			{
-				IName n = workbook.GetNameAt(i);
-				if (n.IsFunctionName || ((HSSFName)n).IsDeleted || string.IsNullOrEmpty(n.NameName) || BuiltInNames.Contains(n.NameName))
-				{
-					continue;
-				}
-				if (n.SheetIndex >= 0 && n.SheetIndex != sheetNo)
-				{
-					continue;
-				}
-				names.Add(n.NameName);
-			}
-			return names.Count == 0 ? null : names.ToArray();
+			return SheetRead.RangeNames(workbook, sheetNo,
+				n => n.IsFunctionName || ((HSSFName)n).IsDeleted || string.IsNullOrEmpty(n.NameName) || SheetRead.BuiltInNames.Contains(n.NameName));
 		}
 
 		/// <summary>The ranges a name refers to (X, Y first column and row; Width, Height last ones), or null.</summary>
@@ -413,47 +214,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return null;
 			}
-			for (int i = 0; i < workbook.NumberOfNames; i++)
-			{
-				IName n = workbook.GetNameAt(i);
-				if (string.Compare(n.NameName, name, StringComparison.OrdinalIgnoreCase) != 0)
-				{
-					continue;
-				}
-				if (n.SheetIndex >= 0 && n.SheetIndex != sheetNo)
-				{
-					continue;
-				}
-				return RangesOf(n.RefersToFormula);
-			}
-			return null;
-		}
-
-		private static Rectangle[] RangesOf(string refersTo)
-		{
-			if (string.IsNullOrEmpty(refersTo))
-			{
-				return null;
-			}
-			List<Rectangle> list = new List<Rectangle>();
-			foreach (string part in refersTo.Split(','))
-			{
-				try
-				{
-					string p = part.Trim();
-					int bang = p.LastIndexOf('!');
-					if (bang >= 0)
-					{
-						p = p.Substring(bang + 1);
-					}
-					CellRangeAddress r = CellRangeAddress.ValueOf(p);
-					list.Add(new Rectangle(r.FirstColumn, r.FirstRow, r.LastColumn, r.LastRow));
-				}
-				catch (Exception)
-				{
-				}
-			}
-			return list.Count == 0 ? null : list.ToArray();
+			return SheetRead.NameRangePos(workbook, sheetNo, name);
 		}
 
 		/// <summary>Print areas of the current sheet (X, Y first column and row; Width, Height last ones), or null.</summary>
@@ -463,7 +224,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return null;
 			}
-			return RangesOf(workbook.GetPrintArea(sheetNo));
+			return SheetRead.RangesOf(workbook.GetPrintArea(sheetNo));
 		}
 
 		public ErrorNo GetBreakCount(ref int vCount, ref int hCount)
@@ -485,11 +246,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo;
 			}
-			int[] b = workbook.GetSheetAt(sheetNo).ColumnBreaks;
-			for (int i = 0; i < count && i < b.Length && i < vBreak.Length; i++)
-			{
-				vBreak[i] = b[i];
-			}
+			SheetRead.CopyBreaks(workbook.GetSheetAt(sheetNo).ColumnBreaks, vBreak, count);
 			return errorNo = ErrorNo.Normal;
 		}
 
@@ -500,11 +257,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo;
 			}
-			int[] b = workbook.GetSheetAt(sheetNo).RowBreaks;
-			for (int i = 0; i < count && i < b.Length && i < hBreak.Length; i++)
-			{
-				hBreak[i] = b[i];
-			}
+			SheetRead.CopyBreaks(workbook.GetSheetAt(sheetNo).RowBreaks, hBreak, count);
 			return errorNo = ErrorNo.Normal;
 		}
 		#endregion
@@ -517,11 +270,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo;
 			}
-			IPrintSetup ps = workbook.GetSheetAt(sheetNo).PrintSetup;
-			paperKind = ps.PaperSize;
-			scale = ps.Scale <= 0 ? 100 : ps.Scale;
-			orientation = ps.Landscape ? 2 : 1;
-			resolution = ps.HResolution;
+			SheetRead.PageMode(workbook.GetSheetAt(sheetNo), ref paperKind, ref scale, ref orientation, ref resolution);
 			return errorNo = ErrorNo.Normal;
 		}
 
@@ -532,11 +281,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo;
 			}
-			int kind = workbook.GetSheetAt(sheetNo).PrintSetup.PaperSize;
-			height = 0;
-			width = 0;
-			name = Enum.IsDefined(typeof(System.Drawing.Printing.PaperKind), kind)
-				? ((System.Drawing.Printing.PaperKind)kind).ToString() : "";
+			SheetRead.PaperSize(workbook.GetSheetAt(sheetNo), ref height, ref width, ref name);
 			return errorNo = ErrorNo.Normal;
 		}
 
@@ -547,14 +292,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo;
 			}
-			ISheet sheet = workbook.GetSheetAt(sheetNo);
-			margin = new Rectangle(
-				(int)Math.Round(sheet.GetMargin(MarginType.LeftMargin) * 254),
-				(int)Math.Round(sheet.GetMargin(MarginType.TopMargin) * 254),
-				(int)Math.Round(sheet.GetMargin(MarginType.RightMargin) * 254),
-				(int)Math.Round(sheet.GetMargin(MarginType.BottomMargin) * 254));
-			header = (short)Math.Round(sheet.GetMargin(MarginType.HeaderMargin) * 25.4);
-			footer = (short)Math.Round(sheet.GetMargin(MarginType.FooterMargin) * 25.4);
+			SheetRead.Margin(workbook.GetSheetAt(sheetNo), ref margin, ref header, ref footer);
 			return errorNo = ErrorNo.Normal;
 		}
 
@@ -565,9 +303,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return errorNo;
 			}
-			ISheet sheet = workbook.GetSheetAt(sheetNo);
-			order = sheet.PrintSetup.LeftToRight ? 1 : 0;
-			center = (sheet.HorizontallyCenter ? 1 : 0) | (sheet.VerticallyCenter ? 2 : 0);
+			SheetRead.SheetMode(workbook.GetSheetAt(sheetNo), ref order, ref center);
 			return errorNo = ErrorNo.Normal;
 		}
 		#endregion
@@ -596,13 +332,7 @@ namespace JalvoRia.VBReport.Xls
 				return null;
 			}
 			IConditionalFormatting f = scf.GetConditionalFormattingAt(index);
-			CellRangeAddress[] ranges = f.GetFormattingRanges();
-			ConditionalFormatting cf = new ConditionalFormatting();
-			if (ranges.Length > 0)
-			{
-				CellRangeAddress r = ranges[0];
-				cf.cellPosition = new CellPosition(r.FirstColumn, r.FirstRow, r.LastColumn, r.LastRow);
-			}
+			ConditionalFormatting cf = SheetRead.FirstRange(f);
 			for (int i = 0; i < f.NumberOfRules; i++)
 			{
 				IConditionalFormattingRule rule = f.GetRule(i);
@@ -661,16 +391,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				return null;
 			}
-			List<IHyperlink> links = workbook.GetSheetAt(sheetNo).GetHyperlinkList();
-			if (index < 0 || index >= links.Count)
-			{
-				return null;
-			}
-			IHyperlink l = links[index];
-			Hyperlink h = new Hyperlink();
-			h.cellPosition = new CellPosition(l.FirstColumn, l.FirstRow, l.LastColumn, l.LastRow);
-			h.hyperlink = l.Address;
-			return h;
+			return SheetRead.GetHyperlink(workbook.GetSheetAt(sheetNo), index);
 		}
 		#endregion
 	}

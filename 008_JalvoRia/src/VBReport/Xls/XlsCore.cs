@@ -54,19 +54,11 @@ using NPOI.SS.Util;
 
 namespace JalvoRia.VBReport.Xls
 {
-	public partial class XlsCore : IDisposable
+	public partial class XlsCore : ReportCore, IDisposable
 	{
-		private const int checkWord = 800912677;
-
-		private readonly int coreCheckWord;
-		private bool disposed;
 		private HSSFWorkbook workbook;
 		private string bookFileName;
 		private int sheetNo;
-		private ErrorNo errorNo = ErrorNo.Normal;
-		private string temporaryPath;
-		private VarNameMode varNameMode;
-		private VarInsertMode varInsertMode;
 		private readonly Dictionary<NPOI.SS.UserModel.ISheet, XlsVarName> varNameCache = new Dictionary<NPOI.SS.UserModel.ISheet, XlsVarName>();
 
 		// read cursor of GetReadBin
@@ -77,14 +69,8 @@ namespace JalvoRia.VBReport.Xls
 		private string streamFileName;
 		private readonly List<KeyValuePair<int, string>> restoredSheets = new List<KeyValuePair<int, string>>();
 
-		public XlsCore(int checkWord)
+		public XlsCore(int checkWord) : base(checkWord, ErrorNo.Normal)
 		{
-			coreCheckWord = checkWord;
-		}
-
-		private bool IsValid()
-		{
-			return coreCheckWord == checkWord && !disposed;
 		}
 
 		private bool IsOpen()
@@ -115,11 +101,6 @@ namespace JalvoRia.VBReport.Xls
 		#endregion
 
 		#region properties
-		public ErrorNo ErrorNo
-		{
-			get { return errorNo; }
-		}
-
 		public HSSFWorkbook Workbook
 		{
 			get { return IsValid() ? workbook : null; }
@@ -130,23 +111,6 @@ namespace JalvoRia.VBReport.Xls
 			get { return IsOpen() ? workbook.GetSheetAt(sheetNo) : null; }
 		}
 
-		public string TemporaryPath
-		{
-			get { return temporaryPath; }
-			set { temporaryPath = value; }
-		}
-
-		public VarNameMode VarNameMode
-		{
-			get { return varNameMode; }
-			set { varNameMode = value; }
-		}
-
-		public VarInsertMode VarInsertMode
-		{
-			get { return varInsertMode; }
-			set { varInsertMode = value; }
-		}
 
 		public int SheetCount
 		{
@@ -305,28 +269,13 @@ namespace JalvoRia.VBReport.Xls
 		#region sheets
 		public string SheetName2(int no)
 		{
-			if (!IsOpen() || no < 0 || no >= workbook.NumberOfSheets)
-			{
-				return "";
-			}
-			return workbook.GetSheetName(no);
+			return IsOpen() ? SheetRead.SheetName(workbook, no) : "";
 		}
 
 		/// <summary>Number of the sheet named (case-insensitive), or -1.</summary>
 		public int SheetNo2(string name)
 		{
-			if (!IsOpen() || name == null)
-			{
-				return -1;
-			}
-			for (int i = 0; i < workbook.NumberOfSheets; i++)
-			{
-				if (string.Compare(workbook.GetSheetName(i), name, StringComparison.OrdinalIgnoreCase) == 0)
-				{
-					return i;
-				}
-			}
-			return -1;
+			return IsOpen() ? SheetRead.SheetNo(workbook, name) : -1;
 		}
 
 		/// <summary>Copies a sheet to the end of the book under a new name; returns its number or -1.</summary>

@@ -18,42 +18,27 @@ using NPOI.XSSF.UserModel.Extensions;
 using System;
 using System.Collections.Generic;
 using System.Drawing;
-using System.Globalization;
 using System.IO;
-using System.Text.RegularExpressions;
 
 namespace JalvoRia.VBReport.Xlsx
 {
-    public partial class XlsxCore : System.IDisposable
+    public partial class XlsxCore : ReportCore, System.IDisposable
     {
-        private const int checkWord = 800912677;
         private const int _MAX_BUILTINFMT = 163;
 
-        private readonly int coreCheckWord;
-        private bool disposed;
         private XlsxBookInfo xlsxBookInfo = new XlsxBookInfo();
-        private ErrorNo errorNo = ErrorNo.NC;
         private string cellString = "A1";
         private Stream serializeStream;
         private XlsxSerializer sourceXlsx;
         private XlsxSerializer actualXlsx;
-        private string temporaryPath;
-        private VarNameMode varNameMode;
-        private VarInsertMode varInsertMode;
         private bool clearVarNameFlg = true;
         private readonly Dictionary<int, XlsxVarName> varNames = new Dictionary<int, XlsxVarName>();
         private List<ICell> readCells;
         private int shapeIndex;
 
-        public XlsxCore(int checkWord)
+        public XlsxCore(int checkWord) : base(checkWord, ErrorNo.NC)
         {
-            coreCheckWord = checkWord;
             Initialize(true);
-        }
-
-        private bool IsValid()
-        {
-            return coreCheckWord == checkWord && !disposed;
         }
 
         private bool IsOpen()
@@ -93,29 +78,6 @@ namespace JalvoRia.VBReport.Xlsx
         }
 
         #region properties
-        public ErrorNo ErrorNo
-        {
-            get { return errorNo; }
-        }
-
-        public string TemporaryPath
-        {
-            get { return temporaryPath; }
-            set { temporaryPath = value; }
-        }
-
-        public VarNameMode VarNameMode
-        {
-            get { return varNameMode; }
-            set { varNameMode = value; }
-        }
-
-        public VarInsertMode VarInsertMode
-        {
-            get { return varInsertMode; }
-            set { varInsertMode = value; }
-        }
-
         /// <summary>When true (the default) variable-name cells ("**Name") read as empty.</summary>
         public bool ClearVarNameFlg
         {
@@ -263,22 +225,13 @@ namespace JalvoRia.VBReport.Xlsx
         #region sheets
         public string SheetName2(int no)
         {
-            if (!IsOpen() || no < 0 || no >= Book.NumberOfSheets)
-                return "";
-            return Book.GetSheetName(no);
+            return IsOpen() ? SheetRead.SheetName(Book, no) : "";
         }
 
         /// <summary>Number of the sheet named (case-insensitive), or -1.</summary>
         public int SheetNo2(string name)
         {
-            if (!IsOpen() || name == null)
-                return -1;
-            for (int i = 0; i < Book.NumberOfSheets; i++)
-            {
-                if (string.Compare(Book.GetSheetName(i), name, StringComparison.OrdinalIgnoreCase) == 0)
-                    return i;
-            }
-            return -1;
+            return IsOpen() ? SheetRead.SheetNo(Book, name) : -1;
         }
         #endregion
 
@@ -340,26 +293,14 @@ namespace JalvoRia.VBReport.Xlsx
             if (varNames.TryGetValue(xlsxBookInfo.sheetNo, out names))
                 return names;
             names = new XlsxVarName();
-            ISheet sheet = CurrentSheet;
-            for (int r = sheet.FirstRowNum; r <= sheet.LastRowNum; r++)
+            foreach (ICell c in SheetRead.VarNameCells(CurrentSheet))
             {
-                IRow row = sheet.GetRow(r);
-                if (row == null)
-                    continue;
-                foreach (ICell c in row)
-                {
-                    if (c.CellType != CellType.String)
-                        continue;
-                    string s = c.StringCellValue.Trim();
-                    if (!xlsxBookInfo.xlsxBookData.IsKeyword(s))
-                        continue;
-                    XlsxVarNameDef def = new XlsxVarNameDef();
-                    def.name = s;
-                    def.sx = c.ColumnIndex;
-                    def.sy = c.RowIndex;
-                    def.xf = c.CellStyle.Index;
-                    names.SearchVarNameNo(def, true);
-                }
+                XlsxVarNameDef def = new XlsxVarNameDef();
+                def.name = c.StringCellValue.Trim();
+                def.sx = c.ColumnIndex;
+                def.sy = c.RowIndex;
+                def.xf = c.CellStyle.Index;
+                names.SearchVarNameNo(def, true);
             }
             varNames[xlsxBookInfo.sheetNo] = names;
             return names;
@@ -524,15 +465,7 @@ namespace JalvoRia.VBReport.Xlsx
             XSSFColor fc = f.GetXSSFColor();
             byte[] rgb = (fc == null || fc.IsAuto) ? null : ColorBytes(fc);
             color = rgb == null ? 0 : (int)Tools.RGB(rgb[0], rgb[1], rgb[2]);
-            style = (f.IsBold ? 1 : 0) | (f.IsItalic ? 2 : 0) | (f.IsStrikeout ? 4 : 0);
-            switch (f.Underline)
-            {
-                case FontUnderlineType.Single: underLine = 1; break;
-                case FontUnderlineType.Double: underLine = 2; break;
-                case FontUnderlineType.SingleAccounting: underLine = 3; break;
-                case FontUnderlineType.DoubleAccounting: underLine = 4; break;
-                default: underLine = 0; break;
-            }
+            SheetRead.FontStyle(f, ref style, ref underLine);
             return errorNo = ErrorNo.Normal;
         }
 
@@ -541,19 +474,8 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return errorNo;
-            ISheet sheet = CurrentSheet;
-            header = HeaderFooterText(sheet.Header.Left, sheet.Header.Center, sheet.Header.Right);
-            footer = HeaderFooterText(sheet.Footer.Left, sheet.Footer.Center, sheet.Footer.Right);
+            SheetRead.HeaderFooter(CurrentSheet, ref header, ref footer);
             return errorNo = ErrorNo.Normal;
-        }
-
-        private static string HeaderFooterText(string left, string center, string right)
-        {
-            string s = "";
-            if (!string.IsNullOrEmpty(left)) s += "&L" + left;
-            if (!string.IsNullOrEmpty(center)) s += "&C" + center;
-            if (!string.IsNullOrEmpty(right)) s += "&R" + right;
-            return s;
         }
 
         /// <summary>Highest attribute (XF) index, a start index (0) and the highest font index.</summary>
@@ -577,29 +499,14 @@ namespace JalvoRia.VBReport.Xlsx
             if (ci == null)
                 ci = new CellAttrInfo();
             XSSFCellStyle s = (XSSFCellStyle)Book.GetCellStyleAt(no);
-            ci.ifnt = s.FontIndex;
-            ci.ifmt = s.DataFormat;
-            ci.fLocked = s.IsLocked ? 1 : 0;
-            ci.fHidden = s.IsHidden ? 1 : 0;
-            ci.alc = (int)s.Alignment;
-            ci.fWrap = s.WrapText ? 1 : 0;
-            ci.alcV = (int)s.VerticalAlignment;
+            SheetRead.Attr(s, ci);
             ci.trot = s.Rotation;
             ci.alcO = ci.trot == 0xFF ? 1 : 0;
-            ci.cIndent = s.Indention;
-            ci.fShrinkToFit = s.ShrinkToFit ? 1 : 0;
-            ci.dgLeft = (int)s.BorderLeft;
-            ci.dgRight = (int)s.BorderRight;
-            ci.dgTop = (int)s.BorderTop;
-            ci.dgBottom = (int)s.BorderBottom;
-            ci.dgDiag = (int)s.BorderDiagonalLineStyle;
-            ci.grbitDiag = (int)s.BorderDiagonal;
             ci.icvLeft = PaletteIndex(s.GetBorderColor(BorderSide.LEFT), 64);
             ci.icvRight = PaletteIndex(s.GetBorderColor(BorderSide.RIGHT), 64);
             ci.icvTop = PaletteIndex(s.GetBorderColor(BorderSide.TOP), 64);
             ci.icvBottom = PaletteIndex(s.GetBorderColor(BorderSide.BOTTOM), 64);
             ci.icvDiag = ci.dgDiag > 0 ? PaletteIndex(s.DiagonalBorderXSSFColor, 64) : 0;
-            ci.fls = (int)s.FillPattern;
             ci.icvFore = PaletteIndex(s.FillForegroundXSSFColor, 64);
             ci.icvBack = PaletteIndex(s.FillBackgroundXSSFColor, 65);
             return errorNo = ErrorNo.Normal;
@@ -608,10 +515,7 @@ namespace JalvoRia.VBReport.Xlsx
         /// <summary>Number format text of format index ifmt ("" when there is none).</summary>
         public string GetFormat(int ifmt)
         {
-            if (!IsOpen() || ifmt < 0 || ifmt > short.MaxValue)
-                return "";
-            string s = Book.CreateDataFormat().GetFormat((short)ifmt);
-            return s ?? "";
+            return IsOpen() ? SheetRead.GetFormat(Book, ifmt) : "";
         }
 
         /// <summary>Attribute (XF) number set for a whole column, or -1.</summary>
@@ -619,10 +523,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return -1;
-            ICellStyle cs = CurrentSheet.GetColumnStyle(col);
-            if (cs == null || cs.Index == 0)
-                return -1;
-            return cs.Index;
+            return SheetRead.ColXfNo(CurrentSheet, col, 0);
         }
         #endregion
 
@@ -642,18 +543,7 @@ namespace JalvoRia.VBReport.Xlsx
                 return;
             }
             if (readIndex == 0 || readCells == null)
-            {
-                readCells = new List<ICell>();
-                ISheet sheet = CurrentSheet;
-                for (int r = sheet.FirstRowNum; r <= sheet.LastRowNum; r++)
-                {
-                    IRow row = sheet.GetRow(r);
-                    if (row == null)
-                        continue;
-                    foreach (ICell c in row)
-                        readCells.Add(c);
-                }
-            }
+                readCells = SheetRead.Cells(CurrentSheet);
             if (readIndex < 0 || readIndex >= readCells.Count)
             {
                 nextIndex = 0;
@@ -661,45 +551,11 @@ namespace JalvoRia.VBReport.Xlsx
             }
             ICell cell = readCells[readIndex];
             nextIndex = readIndex + 1;
-            x = cell.ColumnIndex;
-            y = cell.RowIndex;
-            xfno = cell.CellStyle.Index;
-            s = "";
-            dbl = 0;
-            num = 0;
-            formula = "";
-            CellType t = cell.CellType;
-            if (t == CellType.Formula)
+            if (SheetRead.ReadCell(cell, ref x, ref y, ref xfno, ref s, ref type, ref dbl, ref num, ref formula) == CellType.String
+                && clearVarNameFlg && xlsxBookInfo.xlsxBookData.IsKeyword(s.Trim()))
             {
-                formula = cell.CellFormula;
-                t = cell.CachedFormulaResultType;
-            }
-            switch (t)
-            {
-                case CellType.Numeric:
-                    type = 2;
-                    dbl = cell.NumericCellValue;
-                    break;
-                case CellType.String:
-                    type = 1;
-                    s = cell.StringCellValue ?? "";
-                    if (clearVarNameFlg && xlsxBookInfo.xlsxBookData.IsKeyword(s.Trim()))
-                    {
-                        s = "";
-                        type = 0;
-                    }
-                    break;
-                case CellType.Boolean:
-                    type = 1;
-                    s = cell.BooleanCellValue ? "TRUE" : "FALSE";
-                    break;
-                case CellType.Error:
-                    type = 1;
-                    s = NPOI.SS.Formula.Eval.ErrorEval.GetText(cell.ErrorCellValue);
-                    break;
-                default:
-                    type = 0;
-                    break;
+                s = "";
+                type = 0;
             }
         }
 
@@ -713,79 +569,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsValid())
                 return "";
-            if (fmt == null)
-                fmt = "";
-            string[] sections = SplitSections(fmt);
-            if (type == 1)
-            {
-                if (sections.Length >= 4)
-                {
-                    changeColor = SectionColor(sections[3]);
-                    string sec = Regex.Replace(sections[3], @"\[[^\]]*\]", "");
-                    return sec.Replace("@", s ?? "").Replace("\"", "");
-                }
-                return s ?? "";
-            }
-            string section = sections.Length == 0 ? "" :
-                (dbl > 0 || sections.Length == 1) ? sections[0] :
-                (dbl < 0) ? sections[1] :
-                (sections.Length >= 3 ? sections[2] : sections[0]);
-            changeColor = SectionColor(section);
-            isDateTime = fmt.Length > 0 && DateUtil.IsADateFormat(ifmt, fmt);
-            try
-            {
-                DataFormatter formatter = new DataFormatter(CultureInfo.CurrentCulture);
-                string f = fmt.Length == 0 ? "General" : fmt;
-                if (f == "General" && doubleMode)
-                    return dbl.ToString("R", CultureInfo.CurrentCulture);
-                return formatter.FormatRawCellContents(dbl, ifmt, f);
-            }
-            catch (Exception)
-            {
-                return dbl.ToString(CultureInfo.CurrentCulture);
-            }
-        }
-
-        private static string[] SplitSections(string fmt)
-        {
-            List<string> list = new List<string>();
-            int start = 0;
-            bool quote = false;
-            for (int i = 0; i < fmt.Length; i++)
-            {
-                char c = fmt[i];
-                if (c == '"') quote = !quote;
-                else if (c == '\\') i++;
-                else if (c == ';' && !quote)
-                {
-                    list.Add(fmt.Substring(start, i - start));
-                    start = i + 1;
-                }
-            }
-            if (fmt.Length > 0)
-                list.Add(fmt.Substring(start));
-            return list.ToArray();
-        }
-
-        /// <summary>Palette index of a [Colour] or [ColorN] in a format section, or -1.</summary>
-        private static int SectionColor(string section)
-        {
-            Match m = Regex.Match(section, @"\[(Black|White|Red|Green|Blue|Yellow|Magenta|Cyan|Color\s*(\d+))\]", RegexOptions.IgnoreCase);
-            if (!m.Success)
-                return -1;
-            if (m.Groups[2].Success)
-                return int.Parse(m.Groups[2].Value, CultureInfo.InvariantCulture) + 7;
-            switch (m.Groups[1].Value.ToLowerInvariant())
-            {
-                case "black": return 8;
-                case "white": return 9;
-                case "red": return 10;
-                case "green": return 11;
-                case "blue": return 12;
-                case "yellow": return 13;
-                case "magenta": return 14;
-                default: return 15;
-            }
+            return SheetRead.FormatCellData(type, s, dbl, fmt, ifmt, doubleMode, ref changeColor, ref isDateTime);
         }
         #endregion
 
@@ -811,15 +595,9 @@ namespace JalvoRia.VBReport.Xlsx
             return rects;
         }
 
-        private static readonly HashSet<string> BuiltInNames = new HashSet<string>(StringComparer.OrdinalIgnoreCase)
-        {
-            "Consolidate_Area", "Auto_Open", "Auto_Close", "Extract", "Database", "Criteria", "Print_Area",
-            "Print_Titles", "Recorder", "Data_Form", "Auto_Activate", "Auto_Deactivate", "Sheet_Title", "_FilterDatabase",
-        };
-
         private static bool IsBuiltInName(string name)
         {
-            return name.StartsWith("_xlnm.", StringComparison.OrdinalIgnoreCase) || BuiltInNames.Contains(name);
+            return name.StartsWith("_xlnm.", StringComparison.OrdinalIgnoreCase) || SheetRead.BuiltInNames.Contains(name);
         }
 
         /// <summary>Names defined in the book for the current sheet (not the built-in ones), or null.</summary>
@@ -827,17 +605,8 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return null;
-            List<string> names = new List<string>();
-            for (int i = 0; i < Book.NumberOfNames; i++)
-            {
-                IName n = Book.GetNameAt(i);
-                if (n.IsFunctionName || string.IsNullOrEmpty(n.NameName) || IsBuiltInName(n.NameName))
-                    continue;
-                if (n.SheetIndex >= 0 && n.SheetIndex != xlsxBookInfo.sheetNo)
-                    continue;
-                names.Add(n.NameName);
-            }
-            return names.Count == 0 ? null : names.ToArray();
+            return SheetRead.RangeNames(Book, xlsxBookInfo.sheetNo,
+                n => n.IsFunctionName || string.IsNullOrEmpty(n.NameName) || IsBuiltInName(n.NameName));
         }
 
         /// <summary>The ranges a name refers to (X, Y first column and row; Width, Height last ones), or null.</summary>
@@ -845,39 +614,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen() || string.IsNullOrEmpty(name))
                 return null;
-            for (int i = 0; i < Book.NumberOfNames; i++)
-            {
-                IName n = Book.GetNameAt(i);
-                if (string.Compare(n.NameName, name, StringComparison.OrdinalIgnoreCase) != 0)
-                    continue;
-                if (n.SheetIndex >= 0 && n.SheetIndex != xlsxBookInfo.sheetNo)
-                    continue;
-                return RangesOf(n.RefersToFormula);
-            }
-            return null;
-        }
-
-        private static Rectangle[] RangesOf(string refersTo)
-        {
-            if (string.IsNullOrEmpty(refersTo))
-                return null;
-            List<Rectangle> list = new List<Rectangle>();
-            foreach (string part in refersTo.Split(','))
-            {
-                try
-                {
-                    string p = part.Trim();
-                    int bang = p.LastIndexOf('!');
-                    if (bang >= 0)
-                        p = p.Substring(bang + 1);
-                    CellRangeAddress r = CellRangeAddress.ValueOf(p);
-                    list.Add(new Rectangle(r.FirstColumn, r.FirstRow, r.LastColumn, r.LastRow));
-                }
-                catch (Exception)
-                {
-                }
-            }
-            return list.Count == 0 ? null : list.ToArray();
+            return SheetRead.NameRangePos(Book, xlsxBookInfo.sheetNo, name);
         }
 
         /// <summary>Print areas of the current sheet (X, Y first column and row; Width, Height last ones), or null.</summary>
@@ -885,7 +622,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return null;
-            return RangesOf(Book.GetPrintArea(xlsxBookInfo.sheetNo));
+            return SheetRead.RangesOf(Book.GetPrintArea(xlsxBookInfo.sheetNo));
         }
 
         public ErrorNo GetBreakCount(ref int vCount, ref int hCount)
@@ -902,9 +639,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return errorNo;
-            int[] b = CurrentSheet.ColumnBreaks;
-            for (int i = 0; i < count && i < b.Length && i < vBreak.Length; i++)
-                vBreak[i] = b[i];
+            SheetRead.CopyBreaks(CurrentSheet.ColumnBreaks, vBreak, count);
             return errorNo = ErrorNo.Normal;
         }
 
@@ -913,9 +648,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return errorNo;
-            int[] b = CurrentSheet.RowBreaks;
-            for (int i = 0; i < count && i < b.Length && i < hBreak.Length; i++)
-                hBreak[i] = b[i];
+            SheetRead.CopyBreaks(CurrentSheet.RowBreaks, hBreak, count);
             return errorNo = ErrorNo.Normal;
         }
         #endregion
@@ -926,11 +659,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return errorNo;
-            IPrintSetup ps = CurrentSheet.PrintSetup;
-            paperKind = ps.PaperSize;
-            scale = ps.Scale <= 0 ? 100 : ps.Scale;
-            orientation = ps.Landscape ? 2 : 1;
-            resolution = ps.HResolution;
+            SheetRead.PageMode(CurrentSheet, ref paperKind, ref scale, ref orientation, ref resolution);
             return errorNo = ErrorNo.Normal;
         }
 
@@ -939,11 +668,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return errorNo;
-            int kind = CurrentSheet.PrintSetup.PaperSize;
-            height = 0;
-            width = 0;
-            name = Enum.IsDefined(typeof(System.Drawing.Printing.PaperKind), kind)
-                ? ((System.Drawing.Printing.PaperKind)kind).ToString() : "";
+            SheetRead.PaperSize(CurrentSheet, ref height, ref width, ref name);
             return errorNo = ErrorNo.Normal;
         }
 
@@ -952,14 +677,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return errorNo;
-            ISheet sheet = CurrentSheet;
-            margin = new Rectangle(
-                (int)Math.Round(sheet.GetMargin(MarginType.LeftMargin) * 254),
-                (int)Math.Round(sheet.GetMargin(MarginType.TopMargin) * 254),
-                (int)Math.Round(sheet.GetMargin(MarginType.RightMargin) * 254),
-                (int)Math.Round(sheet.GetMargin(MarginType.BottomMargin) * 254));
-            header = (short)Math.Round(sheet.GetMargin(MarginType.HeaderMargin) * 25.4);
-            footer = (short)Math.Round(sheet.GetMargin(MarginType.FooterMargin) * 25.4);
+            SheetRead.Margin(CurrentSheet, ref margin, ref header, ref footer);
             return errorNo = ErrorNo.Normal;
         }
 
@@ -968,9 +686,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return errorNo;
-            ISheet sheet = CurrentSheet;
-            order = sheet.PrintSetup.LeftToRight ? 1 : 0;
-            center = (sheet.HorizontallyCenter ? 1 : 0) | (sheet.VerticallyCenter ? 2 : 0);
+            SheetRead.SheetMode(CurrentSheet, ref order, ref center);
             return errorNo = ErrorNo.Normal;
         }
 
@@ -1028,13 +744,7 @@ namespace JalvoRia.VBReport.Xlsx
             if (index < 0 || index >= scf.NumConditionalFormattings)
                 return null;
             IConditionalFormatting f = scf.GetConditionalFormattingAt(index);
-            CellRangeAddress[] ranges = f.GetFormattingRanges();
-            ConditionalFormatting cf = new ConditionalFormatting();
-            if (ranges.Length > 0)
-            {
-                CellRangeAddress r = ranges[0];
-                cf.cellPosition = new CellPosition(r.FirstColumn, r.FirstRow, r.LastColumn, r.LastRow);
-            }
+            ConditionalFormatting cf = SheetRead.FirstRange(f);
             for (int i = 0; i < f.NumberOfRules; i++)
             {
                 XSSFConditionalFormattingRule rule = (XSSFConditionalFormattingRule)f.GetRule(i);
@@ -1126,14 +836,7 @@ namespace JalvoRia.VBReport.Xlsx
         {
             if (!IsOpen())
                 return null;
-            List<IHyperlink> links = CurrentSheet.GetHyperlinkList();
-            if (index < 0 || index >= links.Count)
-                return null;
-            IHyperlink l = links[index];
-            Hyperlink h = new Hyperlink();
-            h.cellPosition = new CellPosition(l.FirstColumn, l.FirstRow, l.LastColumn, l.LastRow);
-            h.hyperlink = l.Address;
-            return h;
+            return SheetRead.GetHyperlink(CurrentSheet, index);
         }
         #endregion
 

@@ -46,14 +46,8 @@ Public Class Pop3MailReceiving
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If client IsNot Nothing Then
-            Try
-                If client.IsConnected Then client.Disconnect(True)
-            Catch
-            End Try
-            client.Dispose()
-            client = Nothing
-        End If
+        SmtpMailSending.Close(client)
+        client = Nothing
     End Sub
 End Class
 End Namespace

@@ -47,14 +47,18 @@ Public Class SmtpMailSending
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If client IsNot Nothing Then
-            Try
-                If client.IsConnected Then client.Disconnect(True)
-            Catch
-            End Try
-            client.Dispose()
-            client = Nothing
-        End If
+        SmtpMailSending.Close(client)
+        client = Nothing
+    End Sub
+
+    ''' <summary>Logs off (its errors ignored) and frees a POP3 or SMTP connection; nothing when there is none.</summary>
+    Friend Shared Sub Close(client As MailKit.MailService)
+        If client Is Nothing Then Return
+        Try
+            If client.IsConnected Then client.Disconnect(True)
+        Catch
+        End Try
+        client.Dispose()
     End Sub
 End Class
 End Namespace

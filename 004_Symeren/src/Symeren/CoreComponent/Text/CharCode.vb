@@ -56,27 +56,20 @@ Public Class CharCode
     End Function
 
     Private Shared Function CountSjis(b As Byte()) As Integer
-        Dim count As Integer = 0
-        Dim i As Integer = 0
-        While i < b.Length - 1
-            Dim c As Integer = b(i)
-            If ((c >= &H81 AndAlso c <= &H9F) OrElse (c >= &HE0 AndAlso c <= &HFC)) AndAlso
-               ((b(i + 1) >= &H40 AndAlso b(i + 1) <= &H7E) OrElse (b(i + 1) >= &H80 AndAlso b(i + 1) <= &HFC)) Then
-                count += 2
-                i += 2
-            Else
-                i += 1
-            End If
-        End While
-        Return count
+        Return CountPairs(b, Function(c, t) ((c >= &H81 AndAlso c <= &H9F) OrElse (c >= &HE0 AndAlso c <= &HFC)) AndAlso
+                                            ((t >= &H40 AndAlso t <= &H7E) OrElse (t >= &H80 AndAlso t <= &HFC)))
     End Function
 
     Private Shared Function CountEucJp(b As Byte()) As Integer
+        Return CountPairs(b, Function(c, t) ((c >= &HA1 AndAlso c <= &HFE) OrElse c = &H8E) AndAlso t >= &HA1 AndAlso t <= &HFE)
+    End Function
+
+    ' The bytes of the lead/trail pairs that isPair takes, read from the start; a byte that starts no pair is skipped.
+    Private Shared Function CountPairs(b As Byte(), isPair As Func(Of Integer, Integer, Boolean)) As Integer
         Dim count As Integer = 0
         Dim i As Integer = 0
         While i < b.Length - 1
-            Dim c As Integer = b(i)
-            If ((c >= &HA1 AndAlso c <= &HFE) OrElse c = &H8E) AndAlso b(i + 1) >= &HA1 AndAlso b(i + 1) <= &HFE Then
+            If isPair(b(i), b(i + 1)) Then
                 count += 2
                 i += 2
             Else
