@@ -990,7 +990,7 @@ Public Class frmKensaku
                         ' Matches any line that contains the SKU text, including longer SKUs that
                         ' contain it.
                         If strLine.Contains(SKU) Then
-                            Dim Year As String = strFile.Split("\")(strFile.Split("\").Length - 1)
+                            Dim Year As String = Path.GetFileName(strFile)
                             ' The file name must start with a 10-character date, one separator and
                             ' an 8-character time. The price is the second tab field. A shorter
                             ' name throws, and the error is only logged.
@@ -1035,7 +1035,7 @@ Public Class frmKensaku
                             If Count < 30 Then
                                 If strLine.Contains(SKU) Then
                                     ' The parent folder name is shown as the change date.
-                                    Dim Year As String = strFile.Split("\")(strFile.Split("\").Length - 2)
+                                    Dim Year As String = Path.GetFileName(Path.GetDirectoryName(strFile))
                                     ' ";" separates lines in the log, and ":::::" stands for a
                                     ' literal ";". Replacing in this order keeps escaped
                                     ' semicolons.

@@ -241,7 +241,7 @@ Partial Public Class frmMain
                     ' The compacted copy replaces the live file. LastCompDate is only updated if
                     ' every step up to here succeeds; an exception skips it and the next exit
                     ' tries again.
-                    File.Copy(UtilSymeren.SymerenFolder & "\CompTemp\SymerenDataBase.mdb", UtilSymeren.SymerenFolder & "\SymerenDataBase.mdb", True)
+                    File.Copy(UtilSymeren.SymerenFolder & "\CompTemp\SymerenDataBase.mdb", UtilSymeren.SymerenFolder & "\SymerenDatabase.mdb", True)
                     If Directory.Exists(UtilSymeren.SymerenFolder & "\CompTemp") Then
                         Directory.Delete(UtilSymeren.SymerenFolder & "\CompTemp", True)
                     End If
@@ -386,8 +386,7 @@ Partial Public Class frmMain
 
             UtilAzure.MainFrm = Me
             Me.Text = UtilSymeren.getName()
-            ' The database must sit next to the executable. The different capitalisation used
-            ' elsewhere points to the same file, because Windows file names ignore case.
+            ' The database must sit next to the executable.
             If File.Exists(My.Application.Info.DirectoryPath.ToString & "\SymerenDatabase.mdb") Then
                 UtilSymeren.SymerenFolder = My.Application.Info.DirectoryPath.ToString
             Else

@@ -98,7 +98,6 @@ Partial Public Class frmMain
                 Dim fnt As Font = New Font(txtSymerenTusin.SelectionFont.FontFamily, txtSymerenTusin.SelectionFont.Size, txtSymerenTusin.SelectionFont.Style Or FontStyle.Bold)
                 txtSymerenTusin.SelectionFont = fnt
                 txtSymerenTusin.SelectedText = channelTitle & " 新着情報" & vbCrLf
-                fnt.Dispose()
                 txtSymerenTusin.AppendText(channelLink & vbCrLf & vbCrLf)
 
                 For Each st In symerenTusinList
@@ -111,7 +110,6 @@ Partial Public Class frmMain
                         txtSymerenTusin.SelectionFont = fnt1
                         txtSymerenTusin.SelectedText = str
                         txtSymerenTusin.AppendText(st.link & vbCrLf & vbCrLf)
-                        fnt1.Dispose()
                     Else
                         txtSymerenTusin.AppendText(str)
                         txtSymerenTusin.AppendText(st.link & vbCrLf & vbCrLf)

@@ -389,7 +389,7 @@ Partial Public Class frmMain
             fbdlg.ShowNewFolderButton = False
             If fbdlg.ShowDialog() = DialogResult.OK Then
                 selectFolder = fbdlg.SelectedPath
-                mdbFileName = SymerenFolder & "\SymerenDataBase.mdb"
+                mdbFileName = SymerenFolder & "\SymerenDatabase.mdb"
                 repFileName = SymerenFolder & "\SymerenReport.xls"
                 ' The database file is required for a restore. The report workbook is optional and
                 ' is only copied back when present in the chosen folder.

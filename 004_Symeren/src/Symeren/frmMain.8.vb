@@ -37,7 +37,7 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
-            If ex.ToString().Contains("インデックスが配列の境界外です") Then
+            If TypeOf ex Is IndexOutOfRangeException Then
                 MsgBox("バックアップが無い場所を選びました。バックアップの日付が表示してある場所を選択してください。", MsgBoxStyle.OkOnly, "せど楽")
             End If
             ProcessError(ex, String.Empty, MethodBase.GetCurrentMethod.Name + " エラー発生")

@@ -34,7 +34,7 @@ Public Class frmMdbBreak
             Dname = "\SymerenDataBase.mdb"
             ' Dname carries the leading backslash. Example: an app folder C:\App gives
             ' C:\App\BackUp\SymerenDataBase.mdb, which is copied over
-            ' C:\App\SymerenDataBase.mdb.
+            ' C:\App\SymerenDatabase.mdb.
             Fname = My.Application.Info.DirectoryPath.ToString & "\BackUp" & Dname
             If System.IO.File.Exists(Fname) Then
                 Dim CreateTime As Date
@@ -44,7 +44,7 @@ Public Class frmMdbBreak
                 If vbYes = MsgBox(Fmsg, vbYesNo, "確認メッセージ") Then
                     ' Overwrite is True so the corrupt file is replaced. If the copy throws, the
                     ' Catch block closes the form without setting blEndOK.
-                    System.IO.File.Copy(Fname, My.Application.Info.DirectoryPath.ToString & Dname, True)
+                    System.IO.File.Copy(Fname, My.Application.Info.DirectoryPath.ToString & "\SymerenDatabase.mdb", True)
                     MsgBox("自動リストアしました。せど楽を再起動させて、起動するかご確認ください。" & vbNewLine _
                          & "その後、操作マニュアルの【Ｑ＆Ａ】のＱ１２を参照してください。")
                     UtilSymeren.ErrorLog("自動リストア：自動リストアしました。", False)
@@ -105,7 +105,7 @@ Public Class frmMdbBreak
                 If vbYes = MsgBox("以下の場所のデータベースが選択されました。" & vbNewLine & vbNewLine _
                                 & selectedDatabase & vbNewLine & vbNewLine _
                                 & "リストアしますか？", vbYesNo, "確認メッセージ") Then
-                    System.IO.File.Copy(selectedDatabase, My.Application.Info.DirectoryPath.ToString & "\SymerenDataBase.mdb", True)
+                    System.IO.File.Copy(selectedDatabase, My.Application.Info.DirectoryPath.ToString & "\SymerenDatabase.mdb", True)
                     MsgBox("手動リストアしました。せど楽が起動するかご確認ください。")
                     UtilSymeren.ErrorLog("手動リストア：手動リストアしました。", False)
                     blEndOK = True
