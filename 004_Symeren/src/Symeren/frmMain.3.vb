@@ -514,7 +514,7 @@ Partial Public Class frmMain
                 For Each backup As String In backupFiles
                     If System.IO.File.Exists(backup & "\BackupPrice.txt") Then
                         Dim aaa As DateTime = File.GetLastWriteTime(backup & "\BackupPrice.txt")
-                        Dim path As String = backup.Replace(UtilSymeren.SymerenFolder & "\BackUp\", "")
+                        Dim path As String = System.IO.Path.GetFileName(backup)
                         ' The folder name is read as yyyyMMdd, so "20210701" shows as 2021/07/01
                         ' plus the time BackupPrice.txt was last written. This needs at least five
                         ' items already in DropDownItems.
