@@ -129,7 +129,7 @@ namespace QuestPDF.Elements
         };
     }
 
-    /// <summary>Text of one style (its first run's), wrapped at word boundaries to the width.</summary>
+    /// <summary>Text of one style (its first run's), wrapped at word boundaries to the width; a word wider than that is cut within it.</summary>
     internal sealed class Texto : Element
     {
         private readonly List<Segmento> _segmentos = [];
@@ -165,6 +165,15 @@ namespace QuestPDF.Elements
                     else
                     {
                         atual = tentativa;
+                    }
+                    // A word wider than the cell is cut after the last character that fits, as QuestPDF does.
+                    while (atual.Length > 1 && ctx.Medida.MeasureString(atual, fonte).Width > largura)
+                    {
+                        var n = atual.Length - 1;
+                        while (n > 1 && ctx.Medida.MeasureString(atual[..n], fonte).Width > largura)
+                            n--;
+                        linhas.Add(atual[..n]);
+                        atual = atual[n..];
                     }
                 }
                 linhas.Add(atual);

@@ -233,6 +233,9 @@ public class TrabalhosTests
         Assert.Contains(linhas, l => l.Contains("Lugar: 3"));
         Assert.Contains(talao.Elementos, e => e is QrTalao q && q.Conteudo.Contains("D1-000001/2026"));
         Assert.Contains(talao.Elementos, e => e is CorteTalao);
+        // The logo of the station's company (cfb) opens the ticket as its thermal raster.
+        var logo = Assert.Single(talao.Elementos.OfType<ImagemTalao>()).Imagem;
+        Assert.Equal(a.Get<Logos>().Termico("cfb", ContextoImpressao.Pontos(80))!.Pontos, logo.Pontos);
     }
 
     [Fact]
@@ -249,7 +252,9 @@ public class TrabalhosTests
 
         Assert.StartsWith("MANIFESTOREGULAR-", Path.GetFileName(caminho));
         using var pdf = PdfSharp.Pdf.IO.PdfReader.Open(caminho, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import);
-        Assert.True(pdf.PageCount >= 2);
+        // Each number is wider than its column and wraps onto a second line within it, so the
+        // 60 rows fill 3 pages (on one line each they would fit in 2).
+        Assert.Equal(3, pdf.PageCount);
         File.Delete(caminho);
     }
 }
