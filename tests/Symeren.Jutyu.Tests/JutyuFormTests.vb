@@ -57,7 +57,7 @@ Public Class JutyuFormTests
     ''' Raises the control's event as Windows does (OnClick / OnKeyDown). A message box that the
     ''' handler opens (its error path) is closed and fails the test with its text.
     ''' </summary>
-    Private Shared Sub Raise(c As Control, method As String, e As EventArgs)
+    Friend Shared Sub Raise(c As Control, method As String, e As EventArgs)
         Dim shown As New List(Of String)
         Using watch As New Windows.Forms.Timer With {.Interval = 200}
             AddHandler watch.Tick,

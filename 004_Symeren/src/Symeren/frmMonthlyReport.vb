@@ -135,13 +135,13 @@ Public Class frmMonthlyReport
         Parameters.Sonota = IIf(txtSonota.Text.Trim = "", 0, txtSonota.Text.Trim)
 
         '諸経費合計
-        SatuSyokeihi = "\" & CInt(IIf(txtKompo.Text.Trim = "", 0, txtKompo.Text.Trim)) +
+        SatuSyokeihi = CInt(IIf(txtKompo.Text.Trim = "", 0, txtKompo.Text.Trim)) +
             CInt(IIf(txtSouryou.Text.Trim = "", 0, txtSouryou.Text.Trim))
         ' "#,###" formats 1500 as "1,500" but 0 as an empty string, so a zero total shows only
         ' "\".
         cReport.Cell("D44").Value = "\" & SatuSyokeihi.ToString("#,###")
 
-        TukiSyokeihi = "\" & CInt(IIf(txtAMP.Text.Trim = "", 0, txtAMP.Text.Trim)) +
+        TukiSyokeihi = CInt(IIf(txtAMP.Text.Trim = "", 0, txtAMP.Text.Trim)) +
              CInt(IIf(txtKeitai.Text.Trim = "", 0, txtKeitai.Text.Trim)) +
              CInt(IIf(txtKotu.Text.Trim = "", 0, txtKotu.Text.Trim)) +
              CInt(IIf(txtTool.Text.Trim = "", 0, txtTool.Text.Trim)) +
