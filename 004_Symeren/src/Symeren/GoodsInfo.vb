@@ -1184,10 +1184,11 @@ Partial Public Class GoodsInfo
 
     End Function
     ''' <summary>
-    ''' The products that the catalog holds for an ASIN, JAN or UPC code (the kind is told by getIdType).
+    ''' The products that the catalog holds for an ASIN, JAN or UPC code (the kind is told by getIdType),
+    ''' searched on the seller's API (SP-API or MWS), whose answer ListMatchingProductsResponse reads.
     ''' </summary>
     Public Shared Function getProductsForId(code As String) As List(Of Product)
-        Dim response As String = UtilAzure.SearchCatalogItems(code, getIdType(code))
+        Dim response As String = GetMWSResponseBody(6, "", False, code, getIdType(code))
         Return New ListMatchingProductsResponse(response, code).Products
     End Function
     ''' <summary>

@@ -1,0 +1,86 @@
+Imports System.Reflection
+Imports Newtonsoft.Json.Linq
+Imports Symeren
+
+''' <summary>
+''' エクセルファイルからの更新 (frmExcelUpload) as a user runs it: テンプレート出力 to the desktop, the template
+''' filled in and read back by Amazon・せど楽に反映, which sends the feed to the backend stand-in and writes goods.
+''' </summary>
+<Collection("jutyu")>
+Public Class ExcelUploadTests
+
+    Private ReadOnly fx As JutyuFixture
+
+    Public Sub New(fixture As JutyuFixture)
+        fx = fixture
+    End Sub
+
+    ''' <summary>Clicks the button and answers each message box it opens (はい to a question, else OK); returns their texts.</summary>
+    Private Shared Function ClickAndAnswer(c As Control) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim answered As New HashSet(Of Form)
+        Using watch As New Windows.Forms.Timer With {.Interval = 200}
+            AddHandler watch.Tick,
+                Sub()
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox") AndAlso answered.Add(x)).ToList()
+                        Dim fields As FieldInfo() = f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
+                        shown.Add(String.Join(" ", fields.Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
+                        Dim question As Boolean = fields.Any(Function(fi) fi.FieldType Is GetType(MessageBoxButtons) AndAlso CType(fi.GetValue(f), MessageBoxButtons) = MessageBoxButtons.YesNo)
+                        f.DialogResult = If(question, DialogResult.Yes, DialogResult.OK)
+                    Next
+                End Sub
+            watch.Start()
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+            Application.DoEvents()
+        End Using
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub TheShippedTemplateFilledInAddsUpdatesAndDeletesOnAmazonAndInGoods()
+        File.WriteAllText(Path.Combine(fx.DataDir, "market", "catalog.json"),
+            "[{""Asin"":""4101010013"",""Title"":""こころ (新潮文庫)"",""Ean"":""9784101010014"",""ProductGroup"":""Book""}," &
+            "{""Asin"":""B00TESTJAN"",""Title"":""テスト用品"",""Ean"":""4901234567894"",""ProductGroup"":""Home""}]", New UTF8Encoding(False))
+        ' Two of the seller's listings, in goods and on Amazon.
+        Dim listed As New List(Of Goods)
+        For Each sku As String In {"EU-UPD", "EU-DEL"}
+            listed.Add(New Goods With {.SKU = sku, .Title = "こころ", .ProductId = "4101010013", .ProductIdType = 1, .CurrentPrice = 800,
+                                       .Quantity = 1, .Condition = 3, .OverSeaShip = 11, .ExhibitDate = Today, .Yobi = "", .Media = ""})
+            listed.Last().addDB()
+        Next
+        UtilSymeren.ExhibitUpload(listed, "EntryGoods.txt", False)
+        ' The template as the build puts it beside the program.
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ExcelUpload_Template.xls"), Path.Combine(fx.WorkDir, "ExcelUpload_Template.xls"), True)
+        Dim desktop As String = Path.Combine(fx.WorkDir, "Desktop")
+        Directory.CreateDirectory(desktop)
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", desktop)
+
+        ' As frmMain's menu opens it.
+        Dim form As New frmExcelUpload()
+        form.Show()
+        Application.DoEvents()
+        Dim find = Function(name As String) form.Controls.Find(name, True).Single()
+        ClickAndAnswer(find("btnTemplateOut"))
+        Dim template As String = Path.Combine(desktop, "ExcelUpload_Template.xls")
+        ' Filled in and saved as the window reads it (tab-separated text, Shift_JIS): two new, one update, one delete.
+        File.AppendAllText(template, String.Join(vbCrLf, {
+            "1||EU-NEW1|500|1200|3|帯付き|4101010013||11|する|1|1000|5000||||自己発送",
+            "1||EU-NEW2||1500|11|||4901234567894|11|しない|2||||||自己発送",
+            "0||EU-UPD||980|||4101010013||||||||||自己発送",
+            "-1||EU-DEL|||||4101010013||||||||||自己発送"}).Replace("|", vbTab) & vbCrLf, Encoding.GetEncoding("shift-jis"))
+        find("txtAmazonFile").Text = template
+        Dim shown As List(Of String) = ClickAndAnswer(find("btnExec"))
+        form.Dispose()
+
+        Assert.Contains("処理件数合計は 4 件です。", shown.First())
+        Assert.Contains("ファイル取込処理は完了しました。", shown.Last())
+        Dim stored = Function(sku As String) DataBase.dbGoods.getGoodsListBySKU(sku)
+        Assert.Equal({"こころ (新潮文庫)", "1200", "500", "3"}, {stored("EU-NEW1").Single()}.SelectMany(Function(g) {g.Title, CStr(g.CurrentPrice), CStr(g.PurchasePrice), CStr(g.Condition)}).ToArray())
+        Assert.Equal({"B00TESTJAN", "2", "True"}, {stored("EU-NEW2").Single()}.SelectMany(Function(g) {g.ProductId, CStr(g.Quantity), CStr(g.NotPriceChange)}).ToArray())
+        Assert.Equal(980, stored("EU-UPD").Single().CurrentPrice)
+        Assert.Empty(stored("EU-DEL"))
+        ' The seller's listings on Amazon (the backend stand-in) after the feed.
+        Dim prices = JArray.Parse(File.ReadAllText(fx.MarketFile("listings.json"))).ToDictionary(Function(l) CStr(l("Sku")), Function(l) CInt(l("Price")))
+        Assert.Equal({"EU-NEW1:1200", "EU-NEW2:1500", "EU-UPD:980"}, prices.OrderBy(Function(p) p.Key).Select(Function(p) p.Key & ":" & p.Value).ToArray())
+    End Sub
+End Class
