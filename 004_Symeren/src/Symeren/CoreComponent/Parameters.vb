@@ -353,7 +353,7 @@ Public Class Parameters
     End Property
     Public Shared Property FBAOrderTimeout As Integer
         Get
-            Return Int(0)
+            Return Int(10)
         End Get
         Set(value As Integer)
             Store(value)
@@ -617,7 +617,7 @@ Public Class Parameters
     End Property
     Public Shared Property PickingIndex As String
         Get
-            Return Str("")
+            Return Str("連番")
         End Get
         Set(value As String)
             Store(value)

@@ -126,7 +126,7 @@ CREATE TABLE Environment (
   MailSigneture MEMO, OrderConfirmNewGreeting MEMO, OrderConfirmRepGreeting MEMO,
   DeliveryGreeting MEMO, DeliveryYamato MEMO, DeliverySagawa MEMO, DeliverySashi MEMO,
   DeliveryYupack MEMO, DeliveryExpress500 MEMO, DeliveryOther MEMO,
-  DeliveryMailDefault LONG DEFAULT 0, JudgeNoStock LONG DEFAULT 0,
+  DeliveryMailDefault LONG DEFAULT 1, JudgeNoStock LONG DEFAULT 0,
   CPUnderPriceFlg YESNO DEFAULT 0, CPUnderPrice LONG DEFAULT 0,
   CPSecandPriceChkFlg YESNO DEFAULT 0, CPSecandPriceChk LONG DEFAULT 0,
   CPIgnoreSellerFlg YESNO DEFAULT 0,
@@ -137,17 +137,20 @@ CREATE TABLE Environment (
   StoreJudge06 DOUBLE DEFAULT 0, StoreJudge07 DOUBLE DEFAULT 0, StoreJudge08 DOUBLE DEFAULT 0, StoreJudge09 DOUBLE DEFAULT 0, StoreJudge10 DOUBLE DEFAULT 0,
   CPCompRanking3 LONG DEFAULT 0, CPCondition3 LONG DEFAULT 0, CPCompRanking4 LONG DEFAULT 0, CPCondition4 LONG DEFAULT 0,
   CPConditionMatch4 LONG DEFAULT 0, CPUnconditionalPeriod LONG DEFAULT 0,
-  OSMargePrint YESNO DEFAULT 0, OSLabelPrintFlg YESNO DEFAULT 0, OSLabelPrintSheet LONG DEFAULT 0,
+  OSMargePrint YESNO DEFAULT 0, OSLabelPrintFlg YESNO DEFAULT 0, OSLabelPrintSheet LONG DEFAULT 100,
   OSMultiOrder YESNO DEFAULT 0, OSTranDetail YESNO DEFAULT 0, OSGreeting MEMO, OSSheetSigneture MEMO,
   OCommentFlg YESNO DEFAULT 0, OComment MEMO, OSKUFlg YESNO DEFAULT 0, OSKUPrefix TEXT(50),
-  OOverSeaFlg YESNO DEFAULT 0, OOverSeaSelect LONG DEFAULT 0, OCondition LONG DEFAULT 0, OLowPrice LONG DEFAULT 0,
+  OOverSeaFlg YESNO DEFAULT 0, OOverSeaSelect LONG DEFAULT 11, OCondition LONG DEFAULT 3, OLowPrice LONG DEFAULT 0,
   OOverSeaPriceFlg YESNO DEFAULT 0, OOverSeaPrice LONG DEFAULT 0,
   OMobileMailSend YESNO DEFAULT 0, OMobileMeilAddress1 TEXT(255), OMobileMeilAddress2 TEXT(255),
-  OOrderProcAutoFlg YESNO DEFAULT 0, OOrderProcState LONG DEFAULT 0, OAMPUserID TEXT(255), OAMPPassWd TEXT(255),
+  OOrderProcAutoFlg YESNO DEFAULT 0, OOrderProcState LONG DEFAULT 1, OAMPUserID TEXT(255), OAMPPassWd TEXT(255),
   AllLowPrice YESNO DEFAULT 0, LimitRateFlg YESNO DEFAULT 0, LimitRate LONG DEFAULT 0,
   DeliveryClickPost MEMO, DeliveryYuPacket MEMO, DeliveryOther2 MEMO, DeliveryOther3 MEMO
 );
 -- Its one row: no mail account, no automatic checks (interval at the program's minimum, 30).
+-- Columns that a window shows in a fixed list start at the window's own default (the designer's
+-- choice, the first item, or what its 0-branch names): carrier 1, label sheet 100 (ゆうメール),
+-- condition 3, overseas 11, order flow 1, SKU prefix １．YYYYMMDD.
 INSERT INTO Environment (MailAccount, MailPassWd, MailAddress, SMTPServer, POPServer, MailCheckInterval,
   MailCheckTime02, MailCheckTime03, MailCheckTime04, MailSigneture, OrderConfirmNewGreeting, OrderConfirmRepGreeting,
   DeliveryGreeting, DeliveryYamato, DeliverySagawa, DeliverySashi, DeliveryYupack, DeliveryExpress500, DeliveryOther,
@@ -158,7 +161,7 @@ VALUES ('', '', '', '', '', 30,
   '1899-12-30 00:00:00', '1899-12-30 00:00:00', '1899-12-30 00:00:00', '', '', '',
   '', '', '', '', '', '', '',
   '', '', '', '', '', '', '',
-  '', '', '', '', '', '',
+  '', '１．YYYYMMDD', '', '', '', '',
   '', '', '', '');
 
 CREATE TABLE [Parameters] (
