@@ -317,7 +317,7 @@ Partial Public Class UtilSymeren
 
         Try
 
-            Dim strURL As String = "https://www.amazon.co.jp/s?k=" & asin
+            Dim strURL As String = UtilAzure.VendorUrl("https://www.amazon.co.jp/s?k=") & asin
 
             Dim WebBrowser As New WebBrowser
             Dim strNewASIN As String = ""
