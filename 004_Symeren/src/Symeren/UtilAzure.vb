@@ -125,10 +125,11 @@ Public Class UtilAzure
     ''' <summary>
     ''' Setting VendorServer (appSettings in srk.exe.config): when it holds a base address such as
     ''' http://127.0.0.1:5091/, every vendor host is reached there as <base><host>/<path>; when it is
-    ''' empty or missing, the URL stays as written.
+    ''' empty or missing, the URL stays as written. The setting named by key (VendorFtpServer for the
+    ''' FTP host, e.g. ftp://127.0.0.1:2121/) works the same way.
     ''' </summary>
-    Public Shared Function VendorUrl(ByVal url As String) As String
-        Dim server As String = System.Configuration.ConfigurationManager.AppSettings("VendorServer")
+    Public Shared Function VendorUrl(ByVal url As String, Optional ByVal key As String = "VendorServer") As String
+        Dim server As String = System.Configuration.ConfigurationManager.AppSettings(key)
         If String.IsNullOrEmpty(server) Then Return url
         Return server.TrimEnd("/"c) & "/" & url.Substring(url.IndexOf("://") + 3)
     End Function

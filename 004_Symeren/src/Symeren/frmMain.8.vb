@@ -368,7 +368,7 @@ Partial Public Class frmMain
         Dim sr As StreamReader
         Dim ms As Stream
         Try
-            Dim fi As New IO.FileInfo(SymerenFolder & "\SymerenDataBase.mdb")
+            Dim fi As New IO.FileInfo(SymerenFolder & "\SymerenDatabase.mdb")
             Dim filesize As Long = fi.Length
 
             If mode = 0 Then
@@ -397,7 +397,7 @@ Partial Public Class frmMain
             If Not IO.Directory.Exists(SymerenFolder & "\" & todayFolderName) Then
                 IO.Directory.CreateDirectory(SymerenFolder & "\" & todayFolderName)
             End If
-            File.Copy(SymerenFolder & "\SymerenDataBase.mdb",
+            File.Copy(SymerenFolder & "\SymerenDatabase.mdb",
                             SymerenFolder & "\" & todayFolderName & "\SymerenDataBase.mdb", True)
 
             Dim uploadFolder() As String = {"EntryGoods_Log", "PriceChange_Log", "ExcelUpload_Log",
@@ -479,7 +479,7 @@ Partial Public Class frmMain
 
             client.Credentials = cr
             client.UploadFile(
-                "ftp://ftp.tool-portal.example/www/symeren/user_database/" & todayFolderName & ".zip",
+                UtilAzure.VendorUrl("ftp://ftp.tool-portal.example/www/symeren/user_database/" & todayFolderName & ".zip", "VendorFtpServer"),
                 My.Application.Info.DirectoryPath & "\" & todayFolderName & ".zip")
             client.Dispose()
 
