@@ -334,7 +334,6 @@ Public Class frmSelvotroSyosaiSettei
         ' button position are set for the remaining controls.
         Me.Size = New Size(785, 510)
 
-        btnClose.Location = New Point(690, 446)
         grpKakakusettei.Visible = False
         lblSinpin_midasi.Visible = False
         cmbSinpin_rate.Visible = False
@@ -350,12 +349,25 @@ Public Class frmSelvotroSyosaiSettei
         lblsallerID.Visible = False
         txtSellerID.Visible = False
         btnSellerIDTest.Visible = False
+        ' Placed after the groups are hidden: Mono moves this bottom-anchored button up when the
+        ' auto-sized window shrinks for them, and the tab pages would cover it.
+        btnClose.Location = New Point(690, 446)
         If SelvotroSyuppinFrm.isFBA Then
             lblFBAJikohassou.Text = "　FBA"
         Else
             lblFBAJikohassou.Text = "自己発送"
         End If
         lblFBAJikohassou.Visible = True
+
+        ' Mono lays a button's text out 4 pixels in from each edge and leaves out a line that does
+        ' not fit whole: the 16-pixel line of these 23-pixel buttons needs a pixel more above and below.
+        Dim ctls As New List(Of Control)(Me.Controls.Cast(Of Control))
+        Dim ci As Integer = 0
+        Do While ci < ctls.Count
+            ctls.AddRange(ctls(ci).Controls.Cast(Of Control))
+            If TypeOf ctls(ci) Is Button Then ctls(ci).Padding = New Padding(-3, -1, -3, -1)
+            ci += 1
+        Loop
     End Sub
 
     ''' <summary>

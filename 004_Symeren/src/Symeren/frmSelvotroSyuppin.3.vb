@@ -83,6 +83,8 @@ Partial Public Class frmSelvotroSyuppin
     ''' グリッドの列幅をセットします。
     ''' </summary>
     Private Sub setHeader()
+        ' Mono's grid makes its columns only when bound, not when the first Add gives the list its item type.
+        If dgvInputData.Columns.Count = 0 Then dgvInputData.DataSource = Nothing : dgvInputData.DataSource = datasource
         dgvInputData.Columns("入力").Width = 130
         dgvInputData.Columns("SKU").Width = 120
         dgvInputData.Columns("ｶﾃｺﾞﾘｰ").Width = 60
@@ -182,7 +184,11 @@ Partial Public Class frmSelvotroSyuppin
                 tmpSGI.GD.SKU = tmpSGI.SKU
 
                 setSGI(tmpSGI)
+                ' Without its empty last row while the item goes in: Mono's grid would move onto that row
+                ' when the list gets its first item, and add a blank item there.
+                dgvInputData.AllowUserToAddRows = False
                 datasource.Add(tmpSGI)
+                dgvInputData.AllowUserToAddRows = True
 
                 setHeader()
                 init()
@@ -594,8 +600,8 @@ Partial Public Class frmSelvotroSyuppin
 
         For Each row As DataGridViewRow In dgvInputData.Rows
             ' Cells(1) is the SKU column. The selected row is left out so the row being edited is
-            ' not reported as its own duplicate; at least one row must be selected.
-            If Not row.Cells(1).Value Is Nothing AndAlso row.Cells(1).Value.ToString.Trim = strTmpSKUNo.Trim AndAlso dgvInputData.SelectedRows(0).Index <> row.Index Then
+            ' not reported as its own duplicate (Mono's SelectedRows leaves out the empty last row).
+            If Not row.Cells(1).Value Is Nothing AndAlso row.Cells(1).Value.ToString.Trim = strTmpSKUNo.Trim AndAlso Not row.Selected Then
                 isInuputNow = True
                 Exit For
             End If

@@ -67,6 +67,10 @@ Partial Public Class frmSelvotroSyuppin
     End Sub
 
     Private Sub dgvInputData_SelectionChanged(sender As Object, e As EventArgs) Handles dgvInputData.SelectionChanged
+        ' Mono's SelectedRows leaves out the empty last row, and selecting that row in code leaves the row
+        ' selected before it selected too: that one is deselected, as Windows does with MultiSelect off.
+        Dim isNewRowSelected As Boolean = dgvInputData.NewRowIndex >= 0 AndAlso dgvInputData.Rows(dgvInputData.NewRowIndex).Selected
+        If isNewRowSelected AndAlso dgvInputData.SelectedRows.Count = 1 AndAlso Not dgvInputData.SelectedRows(0).IsNewRow Then dgvInputData.SelectedRows(0).Selected = False
         If dgvInputData.SelectedRows.Count = 1 AndAlso dgvInputData.SelectedRows(0).Cells(0).Value IsNot Nothing AndAlso dgvInputData.SelectedRows(0).Cells(0).Value.ToString.Trim <> "" Then
             btnTuika.Text = "新規"
 
@@ -169,7 +173,7 @@ Partial Public Class frmSelvotroSyuppin
             End If
 
 
-        ElseIf (dgvInputData.SelectedRows.Count = 1 AndAlso dgvInputData.SelectedRows(0).Cells(0).Value Is Nothing) OrElse
+        ElseIf isNewRowSelected OrElse (dgvInputData.SelectedRows.Count = 1 AndAlso dgvInputData.SelectedRows(0).Cells(0).Value Is Nothing) OrElse
             (dgvInputData.SelectedRows.Count = 1 AndAlso dgvInputData.SelectedRows(0).Cells(0).Value IsNot Nothing AndAlso dgvInputData.SelectedRows(0).Cells(0).Value.ToString.Trim = "") Then
             ' A selected row with an empty first cell resets the input fields.
             init()
@@ -385,7 +389,7 @@ Partial Public Class frmSelvotroSyuppin
             If dgvInputData.SelectedRows.Count = 1 AndAlso dgvInputData.SelectedRows(0).Cells(0).Value IsNot Nothing AndAlso
             MsgBoxResult.Yes = MsgBox("選択した行を削除しますか？", MsgBoxStyle.YesNo, "確認メッセージ") Then
                 ' After the removal, the last row is selected so the form shows that row's state.
-                dgvInputData.Rows.RemoveAt(dgvInputData.SelectedRows(0).Index)
+                datasource.RemoveAt(dgvInputData.SelectedRows(0).Index)
                 dgvInputData.Rows(dgvInputData.Rows.Count - 1).Selected = True
             End If
         Catch ex As Exception

@@ -1,0 +1,233 @@
+Imports System.Reflection
+Imports MailKit.Net.Smtp
+Imports MimeKit
+Imports Symeren
+
+''' <summary>
+''' 疾風出品 (frmSelvotroSyuppin) opened as frmMain's 疾風出品 button opens it once its licence flag has let it
+''' through, with its buttons clicked as a user clicks them and each message box answered with its first
+''' button (はい / OK): codes listed with 追加, changed, fetched from the backend stand-in and uploaded, and
+''' codes read from the 疾風 checker's mails at the POP3 stand-in.
+''' </summary>
+<Collection("jutyu")>
+Public Class SelvotroSyuppinTests
+    Implements IClassFixture(Of MailServerFixture)
+    Implements IDisposable
+
+    Private ReadOnly fx As JutyuFixture
+    Private ReadOnly mail As MailServerFixture
+    Private form As frmSelvotroSyuppin
+
+    Public Sub New(fixture As JutyuFixture, mailServer As MailServerFixture)
+        fx = fixture
+        mail = mailServer
+        ' A seller on SP-API, as 情報設定 leaves one that may open 疾風出品.
+        UtilSymeren.SpApiOAuthFlag = True
+        UtilSymeren.SpApiRefreshToken = "Atzr|test-refresh-token"
+        Parameters.SelvotroSGIs = ""
+        File.WriteAllText(Path.Combine(fx.DataDir, "market", "catalog.json"),
+            "[{""Asin"":""4101010013"",""Title"":""こころ (新潮文庫)"",""Ean"":""9784101010014"",""Isbn"":""4101010013"",""SalesRank"":1200," &
+            """Offers"":[{""SellerId"":""A2OTHER"",""Condition"":""Used"",""SubCondition"":""Good"",""Price"":300,""Shipping"":350}]}," &
+            "{""Asin"":""4003101014"",""Title"":""坊っちゃん (岩波文庫)"",""Ean"":""9784003101018"",""Isbn"":""4003101014"",""SalesRank"":800," &
+            """Offers"":[{""SellerId"":""A3OTHER"",""Condition"":""Used"",""SubCondition"":""VeryGood"",""Price"":480,""Shipping"":350}]}," &
+            "{""Asin"":""B00TESTJAN"",""Title"":""テスト用品"",""Ean"":""4901234567894"",""ProductGroup"":""Home"",""SalesRank"":5000," &
+            """Offers"":[{""SellerId"":""A4OTHER"",""Condition"":""New"",""SubCondition"":""New"",""Price"":1980,""Shipping"":0}]}]", New UTF8Encoding(False))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+        UtilSymeren.SpApiOAuthFlag = False
+        UtilSymeren.SpApiRefreshToken = ""
+        UtilSymeren.SyuppinLimitList.Clear()
+    End Sub
+
+    ''' <summary>As frmMain.btnQuatetiaSyuppin_Click: New frmSelvotroSyuppin(Me), self-shipping, remembered, shown.</summary>
+    Private Sub Open()
+        form = New frmSelvotroSyuppin(fx.MainForm)
+        fx.MainForm.SelvotroSyuppinFrm = form
+        form.isFBA = False
+        form.Show()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>
+    ''' Clicks the control as Windows does (OnClick). While its handler runs, each message box is answered
+    ''' with its first button and its text returned; another window that opens is handed to onWindow once.
+    ''' </summary>
+    Private Shared Function Click(c As Control, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim busy As Boolean
+        Using watch As New Windows.Forms.Timer With {.Interval = 200}
+            AddHandler watch.Tick,
+                Sub()
+                    If busy Then Return
+                    busy = True
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Except(before).ToList()
+                        If f.GetType().Name.Contains("MessageBox") Then
+                            shown.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).
+                                Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
+                            f.Controls.OfType(Of Button)().First().PerformClick()
+                        ElseIf onWindow IsNot Nothing Then
+                            before.Add(f)
+                            onWindow(f)
+                        End If
+                    Next
+                    busy = False
+                End Sub
+            watch.Start()
+            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+            Application.DoEvents()
+        End Using
+        Return shown
+    End Function
+
+    Private Function Click(name As String, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
+        Return Click(Ctl(Of Control)(form, name), onWindow)
+    End Function
+
+    Private Function Grid() As DataGridView
+        Return Ctl(Of DataGridView)(form, "dgvInputData")
+    End Function
+
+    ''' <summary>The listed rows (the empty last row left out): the named column of each.</summary>
+    Private Function Column(name As String) As String()
+        Return Grid().Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(name).Value)).ToArray()
+    End Function
+
+    ''' <summary>A row clicked with the mouse: it becomes the current and only selected row.</summary>
+    Private Sub SelectRow(index As Integer)
+        Grid().CurrentCell = Grid().Rows(index).Cells(0)
+        Application.DoEvents()
+    End Sub
+
+    Private Sub Add(code As String)
+        Ctl(Of TextBox)(form, "txtInput").Text = code
+        Assert.Empty(Click("btnTuika"))
+    End Sub
+
+    <Fact>
+    Public Sub CodesAddedFetchedAndUploaded()
+        Dim desktop As String = Path.Combine(fx.WorkDir, "Desktop")
+        Directory.CreateDirectory(desktop)
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", desktop)
+        Parameters.isQuatetiaCsv = True
+        Open()
+
+        ' A code listed and deleted again, then a JAN with hyphens, an ISBN-10 and a JAN to be deleted.
+        Add("4901234567894")
+        SelectRow(0)
+        Assert.Contains("削除しますか", Click("btnSakujo").Single())
+        Assert.Empty(Column("入力"))
+        For Each code In {"978-4-10-101001-4", "4003101014", "4901234567894"}
+            Add(code)
+        Next
+
+        ' 修正・保存 and 削除 on the row selected; after 修正 the empty last row takes the next code (an ASIN).
+        SelectRow(1)
+        Assert.Equal("4003101014", Ctl(Of TextBox)(form, "txtInput").Text)
+        Ctl(Of TextBox)(form, "txtKakaku").Text = "1500"
+        Assert.Contains("修正しますか", Click("btnHozon").Single())
+        Add("b00testjan")
+        SelectRow(2)
+        Assert.Contains("削除しますか", Click("btnSakujo").Single())
+        Assert.Equal({"9784101010014", "4003101014", "B00TESTJAN"}, Column("入力"))
+        Assert.Equal({"", "1500", ""}, Column("価格"))
+        Assert.Equal(3, Column("SKU").Distinct().Count())
+
+        ' データ取得: each row's product and its competitors' prices from the stand-in; the price set by hand stays.
+        Assert.Contains("データ取得完了", Click("btnDataGet").Last())
+        Assert.Equal({"4101010013", "4003101014", "B00TESTJAN"}, Column("ASIN"))
+        Assert.Equal({"300+350", "480+350", "1980+0"}, Column("他１価格"))
+        Assert.Equal("1500", Column("価格")(1))
+        Assert.All(Column("価格"), Sub(p) Assert.True(CInt(p) > 0))
+
+        ' Closed with the rows kept, and opened again with them.
+        Dim skus As String() = Column("SKU")
+        Dim prices As String() = Column("価格")
+        Click(Ctl(Of Control)(form, "btnClose"))
+        Assert.Contains("4003101014", Parameters.SelvotroSGIs)
+        Open()
+        Assert.Equal(skus, Column("SKU"))
+
+        ' The block list (frmMain's SyuppinLimitList) stops the upload; without it the rows go up.
+        UtilSymeren.SyuppinLimitList.Add("4003101014")
+        Assert.Contains("出品禁止ASIN", Click("btnUpload").Single())
+        Assert.Equal(3, Column("SKU").Length)
+        UtilSymeren.SyuppinLimitList.Clear()
+        Dim shown As List(Of String) = Click("btnUpload")
+        Assert.Contains("3件アップロードします", shown.First())
+        Assert.Contains("3件のデータを、アマゾンへアップロードしました", shown.Last())
+        Assert.Empty(Column("SKU"))
+
+        Dim listings As String = File.ReadAllText(fx.MarketFile("listings.json"))
+        Dim exported As String() = File.ReadAllLines(Directory.GetFiles(desktop, "QuatetiaEntry_*.xls").Single(), Encoding.GetEncoding(932))
+        For i As Integer = 0 To 2
+            Dim stored As Goods = DataBase.dbGoods.getGoodsListBySKU(skus(i)).Single()
+            Assert.Equal(CInt(prices(i)), CInt(stored.CurrentPrice))
+            Assert.Contains("""" & skus(i) & """", listings)
+            Assert.Contains(exported, Function(l) l.Split(vbTab)(1) = skus(i))
+        Next
+    End Sub
+
+    ''' <summary>A mail of the 疾風 checker: per item a 購入 line with its condition, a rank line with its category and the code.</summary>
+    Private Sub SendCheckerMail(ParamArray items As String())
+        Dim message As New MimeMessage()
+        message.From.Add(MailboxAddress.Parse("checker@example.jp"))
+        message.To.Add(MailboxAddress.Parse("quatetia@example.jp"))
+        message.Subject = "せど楽チェッカー　検索結果"
+        message.Body = New TextPart("plain") With {.Text = String.Join(vbCrLf, items)}
+        Using smtp As New SmtpClient()
+            smtp.Connect("127.0.0.1", mail.SmtpPort, MailKit.Security.SecureSocketOptions.None)
+            smtp.Send(message)
+            smtp.Disconnect(True)
+        End Using
+        ' The mailbox is read after the last mail's date: the next one comes a second later.
+        Threading.Thread.Sleep(1100)
+    End Sub
+
+    <Fact>
+    Public Sub CodesReadFromTheCheckersMails()
+        SendCheckerMail("購入:良い", "ランキング:1200位(本)", "入力：9784101010014", "購入:新品", "ランキング:80位(ＣＤ)", "ASIN:B00TESTJAN")
+        Open()
+
+        ' 詳細設定: the mailbox saved, then tested.
+        Dim tested As New List(Of String)
+        Click("btnSyousaiSettei",
+              Sub(settei)
+                  Ctl(Of TextBox)(settei, "txtMailAddress").Text = "quatetia@example.jp"
+                  Ctl(Of TextBox)(settei, "txtMailPassword").Text = "secret"
+                  Ctl(Of TextBox)(settei, "txtPopServer").Text = "127.0.0.1"
+                  Ctl(Of TextBox)(settei, "txtPopPort").Text = CStr(mail.Pop3Port)
+                  tested.AddRange(Click(Ctl(Of Control)(settei, "btnMailHozon")))
+                  tested.AddRange(Click(Ctl(Of Control)(settei, "btnMailTest")))
+                  Click(Ctl(Of Control)(settei, "btnClose"))
+              End Sub)
+        Assert.Equal(3, tested.Count)
+        Assert.Contains("保存されました", tested(0))
+        Assert.Contains("成功しました", tested(2))
+        Assert.Equal({"quatetia@example.jp", "127.0.0.1", CStr(mail.Pop3Port)}, {Parameters.QuatetiaMailAddress, Parameters.QuatetiaPopServer, CStr(Parameters.QuatetiaPopPort)})
+
+        ' メール受信取得 reads the mails not read yet, each item under its tab (category・condition).
+        Ctl(Of ComboBox)(form, "cmbGene").SelectedItem = "本"
+        Assert.Contains("終了しました", Click("BtnMailR").Last())
+        Assert.Equal({"9784101010014", "B00TESTJAN"}, Column("入力"))
+        Assert.Equal({"本", "ＣＤ"}, Column("ｶﾃｺﾞﾘｰ"))
+        Assert.Equal({"Ｕ良", "新品"}, Column("せど楽ｺﾝﾃﾞｨｼｮﾝ"))
+        SendCheckerMail("購入:可", "ランクなし", "ASIN:4003101014")
+        Click("BtnMailR")
+        Assert.Equal({"9784101010014", "B00TESTJAN", "4003101014"}, Column("入力"))
+        Assert.Equal("Ｕ可", Column("せど楽ｺﾝﾃﾞｨｼｮﾝ")(2))
+
+        ' 全受信取得 reads every mail again.
+        Ctl(Of CheckBox)(form, "chkMailAll").Checked = True
+        Assert.Contains("終了しました", Click("BtnMailAllR").Last())
+        Assert.Equal({"9784101010014", "B00TESTJAN", "4003101014", "9784101010014", "B00TESTJAN", "4003101014"}, Column("入力"))
+    End Sub
+End Class
