@@ -6,14 +6,18 @@ Imports Symeren
 ''' The program as it stands behind its licence check (frmMain.init): its folder holding
 ''' SymerenDatabase.mdb made from the shipped schema and the report template, the connection, the
 ''' settings (Parameters.Init, dbEnvironment), a seller on the MWS route, and the backend stand-in
-''' (stubs/SymerenBackend) at the VendorServer address of App.config, on a fresh data folder.
+''' (stubs/SymerenBackend) at the VendorServer address of App.config, with its SMTP server on SmtpPort,
+''' on a fresh data folder.
 ''' MainForm is the frmMain that the order window is opened with; its constructor, which runs the
-''' licence check, is not run, only its running-job tables are made.
+''' licence check, is not run, only its Form part and its running-job tables are made; as init does,
+''' it is stored as the running main window (UtilAzure.MainFrm).
 ''' </summary>
 Public Class JutyuFixture
     Implements IDisposable
 
     Public Const SellerId As String = "A1JUTYUTEST"
+    ''' <summary>SMTP port of the backend stand-in's mail server.</summary>
+    Public Const SmtpPort As Integer = 2525
     Public ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "symeren-jutyu-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly DataDir As String = Path.Combine(Path.GetTempPath(), "symeren-jutyu-backend-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly MainForm As frmMain
@@ -34,17 +38,43 @@ Public Class JutyuFixture
 
         Dim baseUrl As New Uri(ConfigurationManager.AppSettings("VendorServer"))
         Directory.CreateDirectory(Path.Combine(DataDir, "market", SellerId))
-        server = New BackendStandIn(DataDir, baseUrl)
+        server = New BackendStandIn(DataDir, baseUrl, SmtpPort)
 
         MainForm = CType(FormatterServices.GetUninitializedObject(GetType(frmMain)), frmMain)
         GC.SuppressFinalize(MainForm)
+        ' Its Form part is made, so that other threads can hand it work (Invoke) once it has a handle.
+        GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(MainForm, Nothing)
         MainForm.processingDic = New Concurrent.ConcurrentDictionary(Of String, Integer)
         MainForm.lastExecTimeDic = New Concurrent.ConcurrentDictionary(Of String, Date)
+        ' As init does for the assembly srk.
+        UtilSymeren.SystemName = 18
+        UtilAzure.MainFrm = MainForm
     End Sub
 
     ''' <summary>The seller's marketplace file (orders.json, schedules.json) of the backend stand-in.</summary>
     Public Function MarketFile(name As String) As String
         Return Path.Combine(DataDir, "market", SellerId, name)
+    End Function
+
+    ''' <summary>
+    ''' Puts an order into the seller's marketplace (orders.json of the backend stand-in): a merchant-fulfilled
+    ''' one (MFN), which a scheduled order report (schedules.json) picks up, or one that Amazon shipped (AFN).
+    ''' </summary>
+    Public Sub MarketOrder(id As String, sku As String, buyer As String, Optional channel As String = "MFN")
+        File.WriteAllText(MarketFile("schedules.json"), "[{""ReportType"":""_GET_ORDER_REPORT_DATA_SHIPPING_"",""Interval"":""_15_MINUTES_""}]")
+        Dim order As String = "{""OrderId"":""" & id & """,""OrderItemId"":""" & id.Replace("-", "") & """,""PurchaseDate"":""" & Now.AddHours(-1).ToString("yyyy-MM-ddTHH:mm:ss") & """," &
+                """BuyerEmail"":""buyer@example.com"",""BuyerName"":""" & buyer & """,""Sku"":""" & sku & """,""Title"":""本 " & sku & """,""Quantity"":1," &
+                """ItemPrice"":1280,""ShippingPrice"":350,""RecipientName"":""" & buyer & """,""Address1"":""千代田1-1"",""City"":""千代田区""," &
+                """State"":""東京都"",""PostalCode"":""100-0001"",""Country"":""JP"",""Channel"":""" & channel & """,""ShipDate"":""" & Now.AddMinutes(-30).ToString("yyyy-MM-ddTHH:mm:ss") & """}"
+        Dim ordersFile As String = MarketFile("orders.json")
+        Dim orders As String = If(File.Exists(ordersFile), File.ReadAllText(ordersFile).Trim(), "[]")
+        File.WriteAllText(ordersFile, orders.TrimEnd("]"c) & If(orders = "[]", "", ",") & order & "]", New UTF8Encoding(False))
+    End Sub
+
+    ''' <summary>The scheduled report made of the orders not reported yet counts as taken by an earlier fetch.</summary>
+    Public Function TakenEarlier() As Long
+        Parameters.LastReportID = UtilAzure.ExcuteGetReportIdListMwsApi(90).Max(Function(r) r.ReportID)
+        Return Parameters.LastReportID
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

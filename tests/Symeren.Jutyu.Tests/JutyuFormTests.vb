@@ -208,27 +208,6 @@ Public Class JutyuFormTests
         Assert.StartsWith(other.CustomerName & " 様", sheet)
     End Sub
 
-    ''' <summary>
-    ''' Puts a merchant-fulfilled order into the seller's marketplace (orders.json of the backend stand-in),
-    ''' where a scheduled order report (schedules.json) picks it up.
-    ''' </summary>
-    Private Sub MarketOrder(id As String, sku As String, buyer As String)
-        File.WriteAllText(fx.MarketFile("schedules.json"), "[{""ReportType"":""_GET_ORDER_REPORT_DATA_SHIPPING_"",""Interval"":""_15_MINUTES_""}]")
-        Dim order As String = "{""OrderId"":""" & id & """,""OrderItemId"":""" & id.Replace("-", "") & """,""PurchaseDate"":""" & Now.AddHours(-1).ToString("yyyy-MM-ddTHH:mm:ss") & """," &
-                """BuyerEmail"":""buyer@example.com"",""BuyerName"":""" & buyer & """,""Sku"":""" & sku & """,""Title"":""本 " & sku & """,""Quantity"":1," &
-                """ItemPrice"":1280,""ShippingPrice"":350,""RecipientName"":""" & buyer & """,""Address1"":""千代田1-1"",""City"":""千代田区""," &
-                """State"":""東京都"",""PostalCode"":""100-0001"",""Country"":""JP"",""Channel"":""MFN""}"
-        Dim ordersFile As String = fx.MarketFile("orders.json")
-        Dim orders As String = If(File.Exists(ordersFile), File.ReadAllText(ordersFile).Trim(), "[]")
-        File.WriteAllText(ordersFile, orders.TrimEnd("]"c) & If(orders = "[]", "", ",") & order & "]", New UTF8Encoding(False))
-    End Sub
-
-    ''' <summary>The scheduled report made of the orders not reported yet counts as taken by an earlier fetch.</summary>
-    Private Shared Function TakenEarlier() As Long
-        Parameters.LastReportID = UtilAzure.ExcuteGetReportIdListMwsApi(90).Max(Function(r) r.ReportID)
-        Return Parameters.LastReportID
-    End Function
-
     ''' <summary>Lets the order fetch run on BackgroundWorker1 until the window has taken its result.</summary>
     Private Sub WaitForTheFetch()
         Dim worker As BackgroundWorker = Member(Of BackgroundWorker)("BackgroundWorker1")
@@ -245,10 +224,10 @@ Public Class JutyuFormTests
 
     <Fact>
     Public Sub ReceiveTakesTheOrdersOfTheNewReportsFromTheBackend()
-        MarketOrder("503-1111111-1111111", "SKU-OLD", "古川 一郎")
-        Dim earlier As Long = TakenEarlier()
+        fx.MarketOrder("503-1111111-1111111", "SKU-OLD", "古川 一郎")
+        Dim earlier As Long = fx.TakenEarlier()
         ' A new order comes in after that.
-        MarketOrder("503-2222222-2222222", "SKU-NEW", "新井 花子")
+        fx.MarketOrder("503-2222222-2222222", "SKU-NEW", "新井 花子")
         Open()
 
         Click("btnRecieve")
@@ -266,9 +245,9 @@ Public Class JutyuFormTests
 
     <Fact>
     Public Sub GetAllOrdersTakesEveryOrderOfTheChosenDaysAgain()
-        MarketOrder("503-3333333-3333333", "SKU-A", "青木 一郎")
-        MarketOrder("503-4444444-4444444", "SKU-B", "石田 花子")
-        Dim earlier As Long = TakenEarlier()
+        fx.MarketOrder("503-3333333-3333333", "SKU-A", "青木 一郎")
+        fx.MarketOrder("503-4444444-4444444", "SKU-B", "石田 花子")
+        Dim earlier As Long = fx.TakenEarlier()
         Open()
 
         ' frmZenJutu asks for the days: 2, then 受注開始.

@@ -295,7 +295,7 @@ Public Class Sales
         End If
 
         RaiseEvent Message("納品書を" & printOrders.Count & "枚印刷しました。（" & strMethodString & "）")
-        frmMain.OperationLog("S:納品書を" & printOrders.Count & "枚印刷しました。" & strMethodString & "：" & Parameters.NohinshoSize & " 余白(上)" & Parameters.NohinshoMarginTop & " 余白(左)" & Parameters.NohinshoMarginLeft)
+        MainFrm.OperationLog("S:納品書を" & printOrders.Count & "枚印刷しました。" & strMethodString & "：" & Parameters.NohinshoSize & " 余白(上)" & Parameters.NohinshoMarginTop & " 余白(左)" & Parameters.NohinshoMarginLeft)
 
     End Sub
 

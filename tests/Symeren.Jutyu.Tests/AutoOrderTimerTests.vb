@@ -1,0 +1,85 @@
+Imports System.Reflection
+Imports Symeren
+
+''' <summary>
+''' The automatic order job: one tick of frmMain's 60-second Timer (Timer_Elapsed), raised on a
+''' thread-pool thread as System.Timers raises it, with the order check (MailCheckFlg01) on and its
+''' schedule (exemanage ExecID 1) due.
+''' </summary>
+<Collection("jutyu")>
+Public Class AutoOrderTimerTests
+    Implements IDisposable
+
+    Private ReadOnly fx As JutyuFixture
+
+    Public Sub New(fixture As JutyuFixture)
+        fx = fixture
+        UtilSymeren.WriteDB("Delete * From OrderByReport")
+        DataBase.dbEnvironment.Update()
+        fx.MainForm.processingDic.Clear()
+        fx.MainForm.lastExecTimeDic.Clear()
+    End Sub
+
+    ''' <summary>The seller's marketplace is left empty, so that its orders reach no other test's fetch.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Path.GetDirectoryName(fx.MarketFile("orders.json")), True)
+        Directory.CreateDirectory(Path.GetDirectoryName(fx.MarketFile("orders.json")))
+    End Sub
+
+    Private Shared Function Stored(orderId As String) As DataRow
+        Dim ds As DataSet = UtilSymeren.ReadDB("Select * From OrderByReport", "OrderByReport")
+        Return ds.Tables(0).Rows.Cast(Of DataRow)().FirstOrDefault(Function(r) CStr(r("OrderID")).Trim() = orderId)
+    End Function
+
+    <Fact>
+    Public Sub OneTickFetchesPrintsAndMailsTheNewOrders()
+        With DataBase.dbEnvironment.Environment
+            .MailCheckFlg01 = True
+            ' 自動処理: fetch, print the delivery slips, send the confirmation mails.
+            .OOrderProcAutoFlg = True
+            .OOrderProcState = 1
+            .SMTPServer = "127.0.0.1"
+            .MailAccount = "shop"
+            .MailPassWd = UtilSymeren.EncryptString("secret")
+            .MailAddress = "shop@example.jp"
+        End With
+        Parameters.intB = JutyuFixture.SmtpPort
+        Parameters.SmtpUseSsl = False
+        Parameters.bolBeforePOP = False
+        Parameters.bolA = False
+        ' Minutes, as the FBA orders window sets it.
+        Parameters.FBAOrderTimeout = 10
+        ' No due time stored yet: the first tick runs at once.
+        UtilSymeren.WriteDB("Delete * From exemanage Where ExecID = 1")
+        fx.MarketOrder("503-5000000-0000000", "SKU-T0", "古川 一郎")
+        fx.TakenEarlier()
+        fx.MarketOrder("503-5000001-0000001", "SKU-T1", "新井 花子")
+        fx.MarketOrder("503-5000002-0000002", "SKU-T2", "青木 次郎")
+        fx.MarketOrder("503-5000003-0000003", "SKU-T3", "石田 三郎", "AFN")
+        ' The timer as frmMain_Load makes it. OperationLog hands its request for the hidden LogBrowser
+        ' to the window's thread: this one, which has its handle and pumps its messages during the tick.
+        fx.MainForm.Timer = New Timers.Timer(60 * 1000)
+        GetType(frmMain).GetProperty("LogBrowser", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(fx.MainForm, New WebBrowser())
+        Assert.NotEqual(IntPtr.Zero, fx.MainForm.Handle)
+
+        Dim handler As MethodInfo = GetType(frmMain).GetMethod("Timer_Elapsed", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim tick = Threading.Tasks.Task.Run(Sub() handler.Invoke(fx.MainForm, {fx.MainForm.Timer, Nothing}))
+        Dim deadline As Date = Now.AddMinutes(3)
+        Do Until tick.Wait(20) OrElse Now > deadline
+            Application.DoEvents()
+        Loop
+        Assert.True(tick.IsCompleted)
+
+        For Each id As String In {"503-5000001-0000001", "503-5000002-0000002"}
+            Assert.True(CBool(Stored(id)("isDeliverySheetPrint")), id)
+            Assert.True(CBool(Stored(id)("isOrderMailSend")), id)
+        Next
+        Assert.Null(Stored("503-5000000-0000000"))
+        Assert.Equal("FBA", CStr(Stored("503-5000003-0000003")("Status")))
+        Assert.Equal(2, Directory.GetFiles(Path.Combine(fx.DataDir, "mail", "buyer@example.com")).Length)
+        ' The next due time is stored and the timer runs again.
+        Assert.True(CDate(UtilSymeren.ReadDB("Select ExecTime From exemanage Where ExecID = 1", "exemanage").Tables(0).Rows(0)(0)) > Now)
+        Assert.True(fx.MainForm.Timer.Enabled)
+        fx.MainForm.Timer.Dispose()
+    End Sub
+End Class
