@@ -59,7 +59,8 @@ Public Class AutoOrderTimerTests
         ' The timer as frmMain_Load makes it. OperationLog hands its request for the hidden LogBrowser
         ' to the window's thread: this one, which has its handle and pumps its messages during the tick.
         fx.MainForm.Timer = New Timers.Timer(60 * 1000)
-        GetType(frmMain).GetProperty("LogBrowser", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(fx.MainForm, New WebBrowser())
+        Dim browser As PropertyInfo = GetType(frmMain).GetProperty("LogBrowser", BindingFlags.Instance Or BindingFlags.NonPublic)
+        browser.SetValue(fx.MainForm, Activator.CreateInstance(browser.PropertyType))
         Assert.NotEqual(IntPtr.Zero, fx.MainForm.Handle)
 
         Dim handler As MethodInfo = GetType(frmMain).GetMethod("Timer_Elapsed", BindingFlags.Instance Or BindingFlags.NonPublic)

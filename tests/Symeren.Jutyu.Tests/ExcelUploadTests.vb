@@ -41,7 +41,8 @@ Public Class ExcelUploadTests
         File.WriteAllText(Path.Combine(fx.DataDir, "market", "catalog.json"),
             "[{""Asin"":""4101010013"",""Title"":""こころ (新潮文庫)"",""Ean"":""9784101010014"",""ProductGroup"":""Book""}," &
             "{""Asin"":""B00TESTJAN"",""Title"":""テスト用品"",""Ean"":""4901234567894"",""ProductGroup"":""Home""}]", New UTF8Encoding(False))
-        ' Two of the seller's listings, in goods and on Amazon.
+        ' Two of the seller's listings, in goods and on Amazon (no other test's listings).
+        File.Delete(fx.MarketFile("listings.json"))
         Dim listed As New List(Of Goods)
         For Each sku As String In {"EU-UPD", "EU-DEL"}
             listed.Add(New Goods With {.SKU = sku, .Title = "こころ", .ProductId = "4101010013", .ProductIdType = 1, .CurrentPrice = 800,

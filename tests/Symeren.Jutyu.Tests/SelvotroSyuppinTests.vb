@@ -25,6 +25,8 @@ Public Class SelvotroSyuppinTests
         UtilSymeren.SpApiOAuthFlag = True
         UtilSymeren.SpApiRefreshToken = "Atzr|test-refresh-token"
         Parameters.SelvotroSGIs = ""
+        ' No listings of the seller's from another test: they would show as its own offers.
+        File.Delete(fx.MarketFile("listings.json"))
         File.WriteAllText(Path.Combine(fx.DataDir, "market", "catalog.json"),
             "[{""Asin"":""4101010013"",""Title"":""こころ (新潮文庫)"",""Ean"":""9784101010014"",""Isbn"":""4101010013"",""SalesRank"":1200," &
             """Offers"":[{""SellerId"":""A2OTHER"",""Condition"":""Used"",""SubCondition"":""Good"",""Price"":300,""Shipping"":350}]}," &
