@@ -112,7 +112,9 @@ Public Class frmMWSUploadStatus
         End Try
     End Sub
 
-    Private Sub frmMWSUploadStatus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    ' On Shown: under Mono, Load comes before the window belongs to this thread, so the worker's Invoke would
+    ' run on the worker itself and draw beside this thread.
+    Private Sub frmMWSUploadStatus_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         btnUpdate_Click(sender, e)
     End Sub
 

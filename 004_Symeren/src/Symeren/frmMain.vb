@@ -44,10 +44,11 @@ Partial Public Class frmMain
 
     ''' <summary>
     ''' This is the ANSI entry point. It returns 0 when no top-level window matches, and Nothing for
-    ''' the class name matches any class.
+    ''' the class name matches any class. The strings go as LPStr: Mono cannot pass a Declare's ByVal String
+    ''' (VBByRefStr) when it is Nothing or holds Japanese.
     ''' </summary>
     Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" _
-        (ByVal lpClassName As String, ByVal lpWindowName As String) As Int32
+        (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Int32
 
 
     Public PriceChgFrm As frmPriceChgMWS
