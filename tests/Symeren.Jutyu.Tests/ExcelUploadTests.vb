@@ -15,27 +15,6 @@ Public Class ExcelUploadTests
         fx = fixture
     End Sub
 
-    ''' <summary>Clicks the button and answers each message box it opens (はい to a question, else OK); returns their texts.</summary>
-    Private Shared Function ClickAndAnswer(c As Control) As List(Of String)
-        Dim shown As New List(Of String)
-        Dim answered As New HashSet(Of Form)
-        Using watch As New Windows.Forms.Timer With {.Interval = 200}
-            AddHandler watch.Tick,
-                Sub()
-                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox") AndAlso answered.Add(x)).ToList()
-                        Dim fields As FieldInfo() = f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic)
-                        shown.Add(String.Join(" ", fields.Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
-                        Dim question As Boolean = fields.Any(Function(fi) fi.FieldType Is GetType(MessageBoxButtons) AndAlso CType(fi.GetValue(f), MessageBoxButtons) = MessageBoxButtons.YesNo)
-                        f.DialogResult = If(question, DialogResult.Yes, DialogResult.OK)
-                    Next
-                End Sub
-            watch.Start()
-            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
-            Application.DoEvents()
-        End Using
-        Return shown
-    End Function
-
     <Fact>
     Public Sub TheShippedTemplateFilledInAddsUpdatesAndDeletesOnAmazonAndInGoods()
         File.WriteAllText(Path.Combine(fx.DataDir, "market", "catalog.json"),
@@ -61,7 +40,7 @@ Public Class ExcelUploadTests
         form.Show()
         Application.DoEvents()
         Dim find = Function(name As String) form.Controls.Find(name, True).Single()
-        ClickAndAnswer(find("btnTemplateOut"))
+        JutyuFixture.Click(find("btnTemplateOut"))
         Dim template As String = Path.Combine(desktop, "ExcelUpload_Template.xls")
         ' Filled in and saved as the window reads it (tab-separated text, Shift_JIS): two new, one update, one delete.
         File.AppendAllText(template, String.Join(vbCrLf, {
@@ -70,7 +49,7 @@ Public Class ExcelUploadTests
             "0||EU-UPD||980|||4101010013||||||||||自己発送",
             "-1||EU-DEL|||||4101010013||||||||||自己発送"}).Replace("|", vbTab) & vbCrLf, Encoding.GetEncoding("shift-jis"))
         find("txtAmazonFile").Text = template
-        Dim shown As List(Of String) = ClickAndAnswer(find("btnExec"))
+        Dim shown As List(Of String) = JutyuFixture.Click(find("btnExec"))
         form.Dispose()
 
         Assert.Contains("処理件数合計は 4 件です。", shown.First())

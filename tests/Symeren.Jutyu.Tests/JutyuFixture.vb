@@ -77,6 +77,38 @@ Public Class JutyuFixture
         Return Parameters.LastReportID
     End Function
 
+    ''' <summary>
+    ''' Clicks the control as Windows does (OnClick). While its handler runs, each message box is answered
+    ''' with its first button and its text returned; another window that opens is handed to onWindow once.
+    ''' </summary>
+    Public Shared Function Click(c As Control, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim busy As Boolean
+        Using watch As New Windows.Forms.Timer With {.Interval = 200}
+            AddHandler watch.Tick,
+                Sub()
+                    If busy Then Return
+                    busy = True
+                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Except(before).ToList()
+                        If f.GetType().Name.Contains("MessageBox") Then
+                            shown.Add(String.Join(" ", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                                Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
+                            f.Controls.OfType(Of Button)().First().PerformClick()
+                        ElseIf onWindow IsNot Nothing Then
+                            before.Add(f)
+                            onWindow(f)
+                        End If
+                    Next
+                    busy = False
+                End Sub
+            watch.Start()
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+            Application.DoEvents()
+        End Using
+        Return shown
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = oldDir
         server.Dispose()

@@ -58,40 +58,8 @@ Public Class SelvotroSyuppinTests
         Return CType(f.Controls.Find(name, True).Single(), T)
     End Function
 
-    ''' <summary>
-    ''' Clicks the control as Windows does (OnClick). While its handler runs, each message box is answered
-    ''' with its first button and its text returned; another window that opens is handed to onWindow once.
-    ''' </summary>
-    Private Shared Function Click(c As Control, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
-        Dim shown As New List(Of String)
-        Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Dim busy As Boolean
-        Using watch As New Windows.Forms.Timer With {.Interval = 200}
-            AddHandler watch.Tick,
-                Sub()
-                    If busy Then Return
-                    busy = True
-                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Except(before).ToList()
-                        If f.GetType().Name.Contains("MessageBox") Then
-                            shown.Add(String.Join(" ", f.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).
-                                Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
-                            f.Controls.OfType(Of Button)().First().PerformClick()
-                        ElseIf onWindow IsNot Nothing Then
-                            before.Add(f)
-                            onWindow(f)
-                        End If
-                    Next
-                    busy = False
-                End Sub
-            watch.Start()
-            GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
-            Application.DoEvents()
-        End Using
-        Return shown
-    End Function
-
     Private Function Click(name As String, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
-        Return Click(Ctl(Of Control)(form, name), onWindow)
+        Return JutyuFixture.Click(Ctl(Of Control)(form, name), onWindow)
     End Function
 
     Private Function Grid() As DataGridView
@@ -153,7 +121,7 @@ Public Class SelvotroSyuppinTests
         ' Closed with the rows kept, and opened again with them.
         Dim skus As String() = Column("SKU")
         Dim prices As String() = Column("価格")
-        Click(Ctl(Of Control)(form, "btnClose"))
+        JutyuFixture.Click(Ctl(Of Control)(form, "btnClose"))
         Assert.Contains("4003101014", Parameters.SelvotroSGIs)
         Open()
         Assert.Equal(skus, Column("SKU"))
@@ -207,9 +175,9 @@ Public Class SelvotroSyuppinTests
                   Ctl(Of TextBox)(settei, "txtMailPassword").Text = "secret"
                   Ctl(Of TextBox)(settei, "txtPopServer").Text = "127.0.0.1"
                   Ctl(Of TextBox)(settei, "txtPopPort").Text = CStr(mail.Pop3Port)
-                  tested.AddRange(Click(Ctl(Of Control)(settei, "btnMailHozon")))
-                  tested.AddRange(Click(Ctl(Of Control)(settei, "btnMailTest")))
-                  Click(Ctl(Of Control)(settei, "btnClose"))
+                  tested.AddRange(JutyuFixture.Click(Ctl(Of Control)(settei, "btnMailHozon")))
+                  tested.AddRange(JutyuFixture.Click(Ctl(Of Control)(settei, "btnMailTest")))
+                  JutyuFixture.Click(Ctl(Of Control)(settei, "btnClose"))
               End Sub)
         Assert.Equal(3, tested.Count)
         Assert.Contains("保存されました", tested(0))
