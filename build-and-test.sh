@@ -14,13 +14,20 @@ if ! dotnet build Symeren.sln -nologo -v q -clp:ErrorsOnly > "$log" 2>&1; then
 fi
 nuget=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 xunit48="$nuget/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
+# One X server for every net48 test project, on a free display, stopped at the end whatever happens.
+xpid=""
+trap '[ -n "$xpid" ] && kill "$xpid" 2>/dev/null' EXIT
 for proj in tests/*/*.csproj tests/*/*.vbproj; do
   [ -f "$proj" ] || continue
   grep -q "$(basename "$proj")" Symeren.sln || continue   # not in the build yet
   name=$(basename "$proj" | sed 's/\.[a-z]*proj$//')
   if grep -q '<TargetFramework>net48' "$proj"; then
     dll=$(dirname "$proj")/bin/Debug/net48/$name.dll
-    out=$( (cd "$(dirname "$dll")" && env $monoenv xvfb-run -a mono "$xunit48" "$(basename "$dll")" -noshadow) 2>&1 ) || rc=1
+    if [ -z "$xpid" ]; then
+      exec 3< <(Xvfb -displayfd 1 -nolisten tcp -screen 0 1280x1024x24 2>/dev/null & echo "pid $!")
+      read -r _ xpid <&3; read -r display <&3; export DISPLAY=":$display"
+    fi
+    out=$( (cd "$(dirname "$dll")" && env $monoenv mono "$xunit48" "$(basename "$dll")" -noshadow) 2>&1 ) || rc=1
     echo "$out" | grep -vE '^\s*$' | tail -n 20
     line=$(echo "$out" | grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' | tail -n 1)
     if [ -z "$line" ]; then echo "$name: no test summary"; rc=1; failed=$((failed + 1)); continue; fi

@@ -39,16 +39,21 @@ Public Class JutyuFixture
         Dim baseUrl As New Uri(ConfigurationManager.AppSettings("VendorServer"))
         Directory.CreateDirectory(Path.Combine(DataDir, "market", SellerId))
         server = New BackendStandIn(DataDir, baseUrl, SmtpPort)
-
-        MainForm = CType(FormatterServices.GetUninitializedObject(GetType(frmMain)), frmMain)
-        GC.SuppressFinalize(MainForm)
-        ' Its Form part is made, so that other threads can hand it work (Invoke) once it has a handle.
-        GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(MainForm, Nothing)
-        MainForm.processingDic = New Concurrent.ConcurrentDictionary(Of String, Integer)
-        MainForm.lastExecTimeDic = New Concurrent.ConcurrentDictionary(Of String, Date)
-        ' As init does for the assembly srk.
-        UtilSymeren.SystemName = 18
-        UtilAzure.MainFrm = MainForm
+        ' A setup that fails after this point stops the stand-in, which xunit would not dispose.
+        Try
+            MainForm = CType(FormatterServices.GetUninitializedObject(GetType(frmMain)), frmMain)
+            GC.SuppressFinalize(MainForm)
+            ' Its Form part is made, so that other threads can hand it work (Invoke) once it has a handle.
+            GetType(Form).GetConstructor(Type.EmptyTypes).Invoke(MainForm, Nothing)
+            MainForm.processingDic = New Concurrent.ConcurrentDictionary(Of String, Integer)
+            MainForm.lastExecTimeDic = New Concurrent.ConcurrentDictionary(Of String, Date)
+            ' As init does for the assembly srk.
+            UtilSymeren.SystemName = 18
+            UtilAzure.MainFrm = MainForm
+        Catch
+            server.Dispose()
+            Throw
+        End Try
     End Sub
 
     ''' <summary>The seller's marketplace file (orders.json, schedules.json) of the backend stand-in.</summary>

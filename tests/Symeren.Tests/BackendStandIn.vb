@@ -40,7 +40,10 @@ Public Class BackendStandIn
                 End If
                 Exit Do
             Catch ex As Exception When TypeOf ex Is WebException OrElse TypeOf ex Is SocketException
-                If Now > deadline OrElse server.HasExited Then Throw New InvalidOperationException("backend stand-in did not start", ex)
+                If Now > deadline OrElse server.HasExited Then
+                    Dispose()
+                    Throw New InvalidOperationException("backend stand-in did not start", ex)
+                End If
                 Threading.Thread.Sleep(200)
             End Try
         Loop
