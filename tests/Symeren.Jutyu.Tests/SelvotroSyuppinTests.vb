@@ -125,6 +125,10 @@ Public Class SelvotroSyuppinTests
         Assert.Contains("4003101014", Parameters.SelvotroSGIs)
         Open()
         Assert.Equal(skus, Column("SKU"))
+        ' A code listed and deleted again before the upload: the list can still be emptied.
+        Add("4901234567894")
+        SelectRow(3)
+        Assert.Contains("削除しますか", Click("btnSakujo").Single())
 
         ' The block list (frmMain's SyuppinLimitList) stops the upload; without it the rows go up.
         UtilSymeren.SyuppinLimitList.Add("4003101014")
@@ -135,6 +139,11 @@ Public Class SelvotroSyuppinTests
         Assert.Contains("3件アップロードします", shown.First())
         Assert.Contains("3件のデータを、アマゾンへアップロードしました", shown.Last())
         Assert.Empty(Column("SKU"))
+        ' 新規 (the block list left its row selected), then 追加 lists the next code.
+        Assert.Empty(Click("btnTuika"))
+        Add("4003101014")
+        Assert.Equal({"4003101014"}, Column("入力"))
+        Assert.Equal(2, Grid().Rows.Count)
 
         Dim listings As String = File.ReadAllText(fx.MarketFile("listings.json"))
         Dim exported As String() = File.ReadAllLines(Directory.GetFiles(desktop, "QuatetiaEntry_*.xls").Single(), Encoding.GetEncoding(932))

@@ -389,7 +389,11 @@ Partial Public Class frmSelvotroSyuppin
             If dgvInputData.SelectedRows.Count = 1 AndAlso dgvInputData.SelectedRows(0).Cells(0).Value IsNot Nothing AndAlso
             MsgBoxResult.Yes = MsgBox("選択した行を削除しますか？", MsgBoxStyle.YesNo, "確認メッセージ") Then
                 ' After the removal, the last row is selected so the form shows that row's state.
+                ' Without the empty last row while the item goes out: Mono's grid would move its current cell onto
+                ' that row and keep it there on a row no longer in the grid, and a later Clear or move of it throws.
+                dgvInputData.AllowUserToAddRows = False
                 datasource.RemoveAt(dgvInputData.SelectedRows(0).Index)
+                dgvInputData.AllowUserToAddRows = True
                 dgvInputData.Rows(dgvInputData.Rows.Count - 1).Selected = True
             End If
         Catch ex As Exception
