@@ -350,6 +350,7 @@ Public Class frmJutyuFBA
                     order.MailBody = txtMsg.Text.Replace("?", "-")
                     order.MailBody = createMailBody(order, CStr(1))
                 End If
+                order.Subject = ReplaceTag(order.Subject, order)
                 list.Add(order)
             Next
             FBAOrderMailBatchSend(list)

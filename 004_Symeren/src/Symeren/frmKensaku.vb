@@ -986,7 +986,7 @@ Public Class frmKensaku
                 ' Scans every *PriceChange.txt under PriceChange_Log, including subfolders.
                 Dim strFiles As String() = System.IO.Directory.GetFiles(UtilSymeren.SymerenFolder & "\PriceChange_Log", "*PriceChange.txt", SearchOption.AllDirectories)
                 For Each strFile In strFiles
-                    For Each strLine In My.Computer.FileSystem.ReadAllText(strFile, System.Text.Encoding.GetEncoding("shift-jis")).Split(vbCrLf)
+                    For Each strLine In My.Computer.FileSystem.ReadAllText(strFile, System.Text.Encoding.GetEncoding("shift-jis")).Split({vbCrLf, vbLf}, StringSplitOptions.None)
                         ' Matches any line that contains the SKU text, including longer SKUs that
                         ' contain it.
                         If strLine.Contains(SKU) Then
@@ -1031,7 +1031,7 @@ Public Class frmKensaku
                 Count = 0
                 For Each strFile In strFiles
                     If Count < 30 Then
-                        For Each strLine In My.Computer.FileSystem.ReadAllText(strFile, System.Text.Encoding.GetEncoding("shift-jis")).Split(vbCrLf)
+                        For Each strLine In My.Computer.FileSystem.ReadAllText(strFile, System.Text.Encoding.GetEncoding("shift-jis")).Split({vbCrLf, vbLf}, StringSplitOptions.None)
                             If Count < 30 Then
                                 If strLine.Contains(SKU) Then
                                     ' The parent folder name is shown as the change date.

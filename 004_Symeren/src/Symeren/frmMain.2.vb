@@ -429,6 +429,10 @@ Partial Public Class frmMain
         Me.btnUpdate.ForeColor = System.Drawing.Color.Black
         Me.btnUpdate.Location = New System.Drawing.Point(294, 290)
         Me.btnUpdate.Name = "btnUpdate"
+        ' Mono lays a button's text out 4 pixels in from each edge and leaves out a line that does not
+        ' fit whole: the 12 pixels left in this 20-pixel button are a pixel short, so one more is
+        ' given above and below.
+        Me.btnUpdate.Padding = New System.Windows.Forms.Padding(0, -1, 0, -1)
         Me.btnUpdate.Size = New System.Drawing.Size(40, 20)
         Me.btnUpdate.TabIndex = 9
         Me.btnUpdate.Text = "更新"
