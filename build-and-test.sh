@@ -14,7 +14,8 @@ if ! dotnet build Symeren.sln -nologo -v q -clp:ErrorsOnly > "$log" 2>&1; then
 fi
 nuget=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 xunit48="$nuget/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
-# One X server for every net48 test project, on a free display, stopped at the end whatever happens.
+# One X server for every net48 test project, on a free display, stopped at the end whatever happens;
+# -noreset: a test whose child process was the only client would otherwise leave it resetting as the next connects.
 xpid=""
 trap '[ -n "$xpid" ] && kill "$xpid" 2>/dev/null' EXIT
 for proj in tests/*/*.csproj tests/*/*.vbproj; do
@@ -24,7 +25,7 @@ for proj in tests/*/*.csproj tests/*/*.vbproj; do
   if grep -q '<TargetFramework>net48' "$proj"; then
     dll=$(dirname "$proj")/bin/Debug/net48/$name.dll
     if [ -z "$xpid" ]; then
-      exec 3< <(Xvfb -displayfd 1 -nolisten tcp -screen 0 1280x1024x24 2>/dev/null & echo "pid $!")
+      exec 3< <(Xvfb -displayfd 1 -nolisten tcp -noreset -screen 0 1280x1024x24 2>/dev/null & echo "pid $!")
       read -r _ xpid <&3; read -r display <&3; export DISPLAY=":$display"
     fi
     out=$( (cd "$(dirname "$dll")" && env $monoenv mono "$xunit48" "$(basename "$dll")" -noshadow) 2>&1 ) || rc=1
