@@ -3,6 +3,9 @@ using System.Text.Json.Nodes;
 using Microsoft.Extensions.DependencyInjection;
 using Sfb.Domain.Abstractions;
 
+// Failures marked through /admin/falhas hold for any device of the one server: the tests run one after another.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Sfb.Infrastructure.Tests;
 
 /// <summary>
