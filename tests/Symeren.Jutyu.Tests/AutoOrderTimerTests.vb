@@ -20,10 +20,8 @@ Public Class AutoOrderTimerTests
         fx.MainForm.lastExecTimeDic.Clear()
     End Sub
 
-    ''' <summary>The seller's marketplace is left empty, so that its orders reach no other test's fetch.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Path.GetDirectoryName(fx.MarketFile("orders.json")), True)
-        Directory.CreateDirectory(Path.GetDirectoryName(fx.MarketFile("orders.json")))
+        fx.EmptyMarket()
     End Sub
 
     Private Shared Function Stored(orderId As String) As DataRow
@@ -33,20 +31,13 @@ Public Class AutoOrderTimerTests
 
     <Fact>
     Public Sub OneTickFetchesPrintsAndMailsTheNewOrders()
+        JutyuFixture.UseSmtp()
         With DataBase.dbEnvironment.Environment
             .MailCheckFlg01 = True
             ' 自動処理: fetch, print the delivery slips, send the confirmation mails.
             .OOrderProcAutoFlg = True
             .OOrderProcState = 1
-            .SMTPServer = "127.0.0.1"
-            .MailAccount = "shop"
-            .MailPassWd = UtilSymeren.EncryptString("secret")
-            .MailAddress = "shop@example.jp"
         End With
-        Parameters.intB = JutyuFixture.SmtpPort
-        Parameters.SmtpUseSsl = False
-        Parameters.bolBeforePOP = False
-        Parameters.bolA = False
         ' Minutes, as the FBA orders window sets it.
         Parameters.FBAOrderTimeout = 10
         ' No due time stored yet: the first tick runs at once.

@@ -26,31 +26,15 @@ Public Class JutyuFBATests
 
     ''' <summary>The seller's marketplace and the buyer's mailbox are left empty for the other tests.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
+        JutyuFixture.CloseForms()
         Parameters.isSPAPI = False
-        Directory.Delete(Path.GetDirectoryName(fx.MarketFile("orders.json")), True)
-        Directory.CreateDirectory(Path.GetDirectoryName(fx.MarketFile("orders.json")))
+        fx.EmptyMarket()
         EmptyMailbox()
     End Sub
 
-    Private Shared Function Ctl(f As Form, name As String) As Control
-        Return f.Controls.Find(name, True).Single()
-    End Function
-
     <Fact>
     Public Sub MailSendSendsTheSubjectThePreviewShows()
-        With DataBase.dbEnvironment.Environment
-            .SMTPServer = "127.0.0.1"
-            .MailAccount = "shop"
-            .MailPassWd = UtilSymeren.EncryptString("secret")
-            .MailAddress = "shop@example.jp"
-        End With
-        Parameters.intB = JutyuFixture.SmtpPort
-        Parameters.SmtpUseSsl = False
-        Parameters.bolBeforePOP = False
-        Parameters.bolA = False
+        JutyuFixture.UseSmtp()
         ' A seller registered on SP-API, whom the window lets in without its notice.
         Parameters.isSPAPI = True
         fx.MarketOrder("503-6000001-0000001", "SKU-F1", "石田 三郎", "AFN")
@@ -62,24 +46,24 @@ Public Class JutyuFBATests
         Application.DoEvents()
 
         ' 全注文取得: 2 days, 受注開始, and 閉じる once it is done.
-        JutyuFixture.Click(Ctl(form, "btnZenjutyu"))
+        JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(form, "btnZenjutyu"))
         Dim zen As frmFBAZenJutu = Application.OpenForms.OfType(Of frmFBAZenJutu)().Single()
-        CType(Ctl(zen, "cmbDays"), ComboBox).SelectedItem = "2"
-        JutyuFixture.Click(Ctl(zen, "btnJutyu"))
+        JutyuFixture.Ctl(Of ComboBox)(zen, "cmbDays").SelectedItem = "2"
+        JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(zen, "btnJutyu"))
         Dim deadline As Date = Now.AddSeconds(120)
-        Do Until Ctl(zen, "btnJutyu").Enabled OrElse Now > deadline
+        Do Until JutyuFixture.Ctl(Of Control)(zen, "btnJutyu").Enabled OrElse Now > deadline
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         Loop
-        JutyuFixture.Click(Ctl(zen, "btnCancel"))
-        Dim lstOrder As ListBox = CType(Ctl(form, "lstOrder"), ListBox)
+        JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(zen, "btnCancel"))
+        Dim lstOrder As ListBox = JutyuFixture.Ctl(Of ListBox)(form, "lstOrder")
         Assert.Equal(2, lstOrder.Items.Count)
 
         ' The shipped example title, both orders selected: the preview, then the mails.
-        JutyuFixture.Click(Ctl(form, "btnMsgRestore"))
+        JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(form, "btnMsgRestore"))
         lstOrder.SetSelected(1, True)
-        Dim preview As List(Of String) = JutyuFixture.Click(Ctl(form, "btnDispPreview"))
-        JutyuFixture.Click(Ctl(form, "btnMsgSend"))
+        Dim preview As List(Of String) = JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(form, "btnDispPreview"))
+        JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(form, "btnMsgSend"))
 
         Dim subjects As List(Of String) = Directory.GetFiles(Path.Combine(fx.DataDir, "mail", "buyer@example.com")).
             Select(Function(m) MimeMessage.Load(m).Subject).ToList()

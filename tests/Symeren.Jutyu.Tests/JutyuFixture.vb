@@ -114,6 +114,38 @@ Public Class JutyuFixture
         Return shown
     End Function
 
+    ''' <summary>The seller's marketplace is left empty, so that its orders reach no other test's fetch.</summary>
+    Public Sub EmptyMarket()
+        Directory.Delete(Path.GetDirectoryName(MarketFile("orders.json")), True)
+        Directory.CreateDirectory(Path.GetDirectoryName(MarketFile("orders.json")))
+    End Sub
+
+    ''' <summary>The shop's mail account, sending through the stand-in's SMTP server (no SSL, no POP before SMTP).</summary>
+    Public Shared Sub UseSmtp()
+        With DataBase.dbEnvironment.Environment
+            .SMTPServer = "127.0.0.1"
+            .MailAccount = "shop"
+            .MailPassWd = UtilSymeren.EncryptString("secret")
+            .MailAddress = "shop@example.jp"
+        End With
+        Parameters.intB = SmtpPort
+        Parameters.SmtpUseSsl = False
+        Parameters.bolBeforePOP = False
+        Parameters.bolA = False
+    End Sub
+
+    ''' <summary>The control of that name anywhere in the window.</summary>
+    Public Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>Every window a test left open is closed.</summary>
+    Public Shared Sub CloseForms()
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = oldDir
         server.Dispose()

@@ -31,9 +31,7 @@ Public Class JutyuFormTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
+        JutyuFixture.CloseForms()
         Application.DoEvents()
     End Sub
 

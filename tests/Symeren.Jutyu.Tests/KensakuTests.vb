@@ -16,9 +16,7 @@ Public Class KensakuTests
 
     ''' <summary>金額履歴表示 moves the current folder to the program's; the other tests work in the fixture's.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
+        JutyuFixture.CloseForms()
         Environment.CurrentDirectory = fx.WorkDir
     End Sub
 

@@ -33,10 +33,6 @@ Public Class MonthlyReportTests
         Return form
     End Function
 
-    Private Shared Function Ctl(Of T As Control)(form As Form, name As String) As T
-        Return CType(form.Controls.Find(name, True).Single(), T)
-    End Function
-
     <Fact>
     Public Sub ShowMakesTheMonthsSumsFromTheGoodsRowsAndKeepsTheExpenses()
         Dim month As Date = New Date(Today.Year, Today.Month, 1).AddMonths(-1)
@@ -47,11 +43,11 @@ Public Class MonthlyReportTests
         AddGoods("MR-NOW", "", Today, Today, 5000, 1, 700, 0)
 
         Dim form As frmMonthlyReport = Open()
-        Ctl(Of ComboBox)(form, "cmbMonth").SelectedItem = month.ToString("yyyy年MM月")
+        JutyuFixture.Ctl(Of ComboBox)(form, "cmbMonth").SelectedItem = month.ToString("yyyy年MM月")
         For Each box In {"txtKompo:50", "txtSouryou:150", "txtAMP:1000", "txtKeitai:", "txtKotu:", "txtTool:", "txtJinken:", "txtSonota:"}
-            Ctl(Of TextBox)(form, box.Split(":"c)(0)).Text = box.Split(":"c)(1)
+            JutyuFixture.Ctl(Of TextBox)(form, box.Split(":"c)(0)).Text = box.Split(":"c)(1)
         Next
-        JutyuFormTests.Raise(Ctl(Of Control)(form, "btnHyoji"), "OnClick", EventArgs.Empty)
+        JutyuFormTests.Raise(JutyuFixture.Ctl(Of Control)(form, "btnHyoji"), "OnClick", EventArgs.Empty)
 
         Assert.Contains(Application.OpenForms.Cast(Of Form)(), Function(f) TypeOf f Is frmPreview AndAlso f.Visible)
         Dim report = CType(GetType(frmMonthlyReport).GetProperty("CellReport1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), JalvoRia.VBReport.CellReport)
@@ -79,9 +75,7 @@ Public Class MonthlyReportTests
         form.Close()
         Parameters.Init()
         form = Open()
-        Assert.Equal({"50", "150", "1000", "0"}, {"txtKompo", "txtSouryou", "txtAMP", "txtKeitai"}.Select(Function(n) Ctl(Of TextBox)(form, n).Text).ToArray())
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
+        Assert.Equal({"50", "150", "1000", "0"}, {"txtKompo", "txtSouryou", "txtAMP", "txtKeitai"}.Select(Function(n) JutyuFixture.Ctl(Of TextBox)(form, n).Text).ToArray())
+        JutyuFixture.CloseForms()
     End Sub
 End Class

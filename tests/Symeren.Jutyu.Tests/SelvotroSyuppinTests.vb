@@ -37,9 +37,7 @@ Public Class SelvotroSyuppinTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
+        JutyuFixture.CloseForms()
         UtilSymeren.SpApiOAuthFlag = False
         UtilSymeren.SpApiRefreshToken = ""
         UtilSymeren.SyuppinLimitList.Clear()
@@ -54,16 +52,12 @@ Public Class SelvotroSyuppinTests
         Application.DoEvents()
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
-        Return CType(f.Controls.Find(name, True).Single(), T)
-    End Function
-
     Private Function Click(name As String, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
-        Return JutyuFixture.Click(Ctl(Of Control)(form, name), onWindow)
+        Return JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(form, name), onWindow)
     End Function
 
     Private Function Grid() As DataGridView
-        Return Ctl(Of DataGridView)(form, "dgvInputData")
+        Return JutyuFixture.Ctl(Of DataGridView)(form, "dgvInputData")
     End Function
 
     ''' <summary>The listed rows (the empty last row left out): the named column of each.</summary>
@@ -78,7 +72,7 @@ Public Class SelvotroSyuppinTests
     End Sub
 
     Private Sub Add(code As String)
-        Ctl(Of TextBox)(form, "txtInput").Text = code
+        JutyuFixture.Ctl(Of TextBox)(form, "txtInput").Text = code
         Assert.Empty(Click("btnTuika"))
     End Sub
 
@@ -101,8 +95,8 @@ Public Class SelvotroSyuppinTests
 
         ' 修正・保存 and 削除 on the row selected; after 修正 the empty last row takes the next code (an ASIN).
         SelectRow(1)
-        Assert.Equal("4003101014", Ctl(Of TextBox)(form, "txtInput").Text)
-        Ctl(Of TextBox)(form, "txtKakaku").Text = "1500"
+        Assert.Equal("4003101014", JutyuFixture.Ctl(Of TextBox)(form, "txtInput").Text)
+        JutyuFixture.Ctl(Of TextBox)(form, "txtKakaku").Text = "1500"
         Assert.Contains("修正しますか", Click("btnHozon").Single())
         Add("b00testjan")
         SelectRow(2)
@@ -121,7 +115,7 @@ Public Class SelvotroSyuppinTests
         ' Closed with the rows kept, and opened again with them.
         Dim skus As String() = Column("SKU")
         Dim prices As String() = Column("価格")
-        JutyuFixture.Click(Ctl(Of Control)(form, "btnClose"))
+        JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(form, "btnClose"))
         Assert.Contains("4003101014", Parameters.SelvotroSGIs)
         Open()
         Assert.Equal(skus, Column("SKU"))
@@ -180,13 +174,13 @@ Public Class SelvotroSyuppinTests
         Dim tested As New List(Of String)
         Click("btnSyousaiSettei",
               Sub(settei)
-                  Ctl(Of TextBox)(settei, "txtMailAddress").Text = "quatetia@example.jp"
-                  Ctl(Of TextBox)(settei, "txtMailPassword").Text = "secret"
-                  Ctl(Of TextBox)(settei, "txtPopServer").Text = "127.0.0.1"
-                  Ctl(Of TextBox)(settei, "txtPopPort").Text = CStr(mail.Pop3Port)
-                  tested.AddRange(JutyuFixture.Click(Ctl(Of Control)(settei, "btnMailHozon")))
-                  tested.AddRange(JutyuFixture.Click(Ctl(Of Control)(settei, "btnMailTest")))
-                  JutyuFixture.Click(Ctl(Of Control)(settei, "btnClose"))
+                  JutyuFixture.Ctl(Of TextBox)(settei, "txtMailAddress").Text = "quatetia@example.jp"
+                  JutyuFixture.Ctl(Of TextBox)(settei, "txtMailPassword").Text = "secret"
+                  JutyuFixture.Ctl(Of TextBox)(settei, "txtPopServer").Text = "127.0.0.1"
+                  JutyuFixture.Ctl(Of TextBox)(settei, "txtPopPort").Text = CStr(mail.Pop3Port)
+                  tested.AddRange(JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(settei, "btnMailHozon")))
+                  tested.AddRange(JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(settei, "btnMailTest")))
+                  JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(settei, "btnClose"))
               End Sub)
         Assert.Equal(3, tested.Count)
         Assert.Contains("保存されました", tested(0))
@@ -194,7 +188,7 @@ Public Class SelvotroSyuppinTests
         Assert.Equal({"quatetia@example.jp", "127.0.0.1", CStr(mail.Pop3Port)}, {Parameters.QuatetiaMailAddress, Parameters.QuatetiaPopServer, CStr(Parameters.QuatetiaPopPort)})
 
         ' メール受信取得 reads the mails not read yet, each item under its tab (category・condition).
-        Ctl(Of ComboBox)(form, "cmbGene").SelectedItem = "本"
+        JutyuFixture.Ctl(Of ComboBox)(form, "cmbGene").SelectedItem = "本"
         Assert.Contains("終了しました", Click("BtnMailR").Last())
         Assert.Equal({"9784101010014", "B00TESTJAN"}, Column("入力"))
         Assert.Equal({"本", "ＣＤ"}, Column("ｶﾃｺﾞﾘｰ"))
@@ -205,7 +199,7 @@ Public Class SelvotroSyuppinTests
         Assert.Equal("Ｕ可", Column("せど楽ｺﾝﾃﾞｨｼｮﾝ")(2))
 
         ' 全受信取得 reads every mail again.
-        Ctl(Of CheckBox)(form, "chkMailAll").Checked = True
+        JutyuFixture.Ctl(Of CheckBox)(form, "chkMailAll").Checked = True
         Assert.Contains("終了しました", Click("BtnMailAllR").Last())
         Assert.Equal({"9784101010014", "B00TESTJAN", "4003101014", "9784101010014", "B00TESTJAN", "4003101014"}, Column("入力"))
     End Sub

@@ -20,9 +20,7 @@ Public Class User32Tests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         UtilSymeren.SpApiOAuthFlag = False
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Dispose()
-        Next
+        JutyuFixture.CloseForms()
         Application.DoEvents()
     End Sub
 
