@@ -84,14 +84,16 @@ Public Class SelvotroSyuppinTests
         Parameters.isQuatetiaCsv = True
         Open()
 
-        ' A code listed and deleted again, then a JAN with hyphens, an ISBN-10 and a JAN to be deleted.
+        ' A code listed and deleted again, then a JAN with hyphens, an ISBN-10 and a JAN to be deleted, this one after a
+        ' click on the empty last row (the row the window asks for), which lists no item of its own.
         Add("4901234567894")
         SelectRow(0)
         Assert.Contains("削除しますか", Click("btnSakujo").Single())
         Assert.Empty(Column("入力"))
-        For Each code In {"978-4-10-101001-4", "4003101014", "4901234567894"}
-            Add(code)
-        Next
+        Add("978-4-10-101001-4")
+        Add("4003101014")
+        SelectRow(Grid().NewRowIndex)
+        Add("4901234567894")
 
         ' 修正・保存 and 削除 on the row selected; after 修正 the empty last row takes the next code (an ASIN).
         SelectRow(1)

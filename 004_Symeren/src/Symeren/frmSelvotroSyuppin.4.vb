@@ -66,6 +66,20 @@ Partial Public Class frmSelvotroSyuppin
         txtInput.Focus()
     End Sub
 
+    ''' <summary>
+    ''' The items' grid (dgvInputData). It is read-only, so Windows raises UserAddedRow for no row. Mono's grid raises it
+    ''' when its current cell moves onto the empty last row, and its base method adds a blank item to the list for that row,
+    ''' which the grid keeps as an item: that is left out. Without that item the list's position cannot follow the cell onto the
+    ''' row, and the grid moves the cell back to the last item row; it is put on the empty last row again.
+    ''' </summary>
+    Friend Class InputDataGridView
+        Inherits DataGridView
+
+        Protected Overrides Sub OnUserAddedRow(e As DataGridViewRowEventArgs)
+            If CurrentCellAddress.Y <> NewRowIndex Then CurrentCell = Rows(NewRowIndex).Cells(CurrentCellAddress.X)
+        End Sub
+    End Class
+
     Private Sub dgvInputData_SelectionChanged(sender As Object, e As EventArgs) Handles dgvInputData.SelectionChanged
         ' Mono's SelectedRows leaves out the empty last row, and selecting that row in code leaves the row
         ' selected before it selected too: that one is deselected, as Windows does with MultiSelect off.

@@ -11,7 +11,7 @@ Partial Class frmSelvotroSyuppin
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSelvotroSyuppin))
-        Me.dgvInputData = New System.Windows.Forms.DataGridView()
+        Me.dgvInputData = New InputDataGridView()
         Me.tabComment = New System.Windows.Forms.TabControl()
         Me.txtInput = New System.Windows.Forms.TextBox()
         Me.btnTuika = New System.Windows.Forms.Button()
