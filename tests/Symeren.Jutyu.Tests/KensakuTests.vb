@@ -34,7 +34,7 @@ Public Class KensakuTests
         fx.MainForm.KensakuFrm = form
         form.Show()
         Application.DoEvents()
-        Dim ctl = Function(name As String) form.Controls.Find(name, True).Single()
+        Dim ctl = Function(name As String) JutyuFixture.Ctl(Of Control)(form, name)
 
         For Each item As String() In {({"KS-A1", "1293"}), ({"KS-B2", "777"})}
             CType(ctl("rdoSKU"), RadioButton).Checked = True
