@@ -2449,8 +2449,8 @@ namespace JalvoRia.VBReport
 			int attrCount = 0;
 			int fontCount = 0;
 			xlsCore.GetAttrCount(ref attrCount,ref cellDataInfoIndex,ref fontCount);
-			// Attributes and fonts are re-read only when their counts changed. The format table is
-			// not rebuilt here, unlike the xlsx path.
+			// Attributes, formats and fonts are re-read only when their counts changed, as in the
+			// xlsx path.
 			if(vd.attrCount != attrCount || vd.fontCount != fontCount){
 				vd.attrInfo.Clear();
 				vd.attrCount = attrCount;
@@ -2462,6 +2462,12 @@ namespace JalvoRia.VBReport
 					if(ci.ifmt > formatCount){
 						formatCount = ci.ifmt;
 					}
+				}
+
+				// フォーマット文字列
+				vd.formatArray = new string[formatCount+1];
+				for(int i=0 ; i<=formatCount ; i++){
+					vd.formatArray[i] = xlsCore.GetFormat(i);
 				}
 
 				vd.fontInfo.Clear();
@@ -2869,7 +2875,7 @@ namespace JalvoRia.VBReport
 					if(cellSizeX != cellEndX || cellSizeY != cellEndY){
 						vd.attrCount++;
 						attrIndex = vd.attrCount;
-						vd.attrInfo.Add(ci);
+						vd.attrInfo.Add(ci.CopyTo());
 					}
 
 					CellData cd = new CellData();
