@@ -486,8 +486,7 @@ namespace JalvoRia.VBReport
 
         private ErrorNo SheetReportSaveAs2(string fileName, int version)
         {
-            Save(fileName);
-            return 0;
+            return Save(fileName);
         }
 
         /// <summary>
@@ -514,8 +513,7 @@ namespace JalvoRia.VBReport
 
         private ErrorNo SheetReportSaveAs(string fileName, int version)
         {
-            Save(fileName);
-            return 0;
+            return Save(fileName);
         }
 
         /// <summary>
