@@ -36,6 +36,7 @@ public sealed class DadosMestreSource
     private JsonObject? _dados;
     private DateTimeOffset? _loadedAt;
     private Task<JsonObject>? _pending;
+    private int _geracao;
 
     public DadosMestreSource(ApiV1Client client, IDeviceSessionStore session, IClock clock, string caminhoCache) =>
         (na, nb, nc, nd) = (client, session, clock, caminhoCache);
@@ -58,6 +59,9 @@ public sealed class DadosMestreSource
         {
             _dados = null;
             _loadedAt = null;
+            // A download still in flight belongs to the old generation and no longer stores anything.
+            _geracao++;
+            _pending = null;
         }
     }
 
@@ -92,6 +96,8 @@ public sealed class DadosMestreSource
 
     private async Task<JsonObject> DownloadAsync(CancellationToken ct)
     {
+        // Called under _lock from CarregarAsync.
+        var geracao = _geracao;
         try
         {
             var etag = await nb.LerDadosEtagAsync(ct);
@@ -100,21 +106,43 @@ public sealed class DadosMestreSource
             if (response.NotModified)
             {
                 if (await LerCacheAsync(ct) is { } emCache)
-                    return Guardar(emCache);
+                    return GuardarSeAtual(emCache, geracao);
                 response = await na.GetAsync("dados", null, true, ct);
             }
             var dados = response.DataMap;
-            await EscreverCacheAsync(dados, ct);
-            // The ETag is saved even if the cache write was swallowed. A later 304 with no
-            // readable cache falls back to the unconditional request above.
-            await nb.GuardarDadosEtagAsync(response.Etag, ct);
-            return Guardar(dados);
+            if (Atual(geracao))
+            {
+                await EscreverCacheAsync(dados, ct);
+                // The ETag is saved even if the cache write was swallowed. A later 304 with no
+                // readable cache falls back to the unconditional request above.
+                await nb.GuardarDadosEtagAsync(response.Etag, ct);
+            }
+            return GuardarSeAtual(dados, geracao);
         }
         finally
         {
             // _pending is cleared on failure too, so the next call starts a new download.
-            lock (_lock) _pending = null;
+            lock (_lock)
+            {
+                if (geracao == _geracao)
+                    _pending = null;
+            }
         }
+    }
+
+    private bool Atual(int geracao)
+    {
+        lock (_lock) return geracao == _geracao;
+    }
+
+    private JsonObject GuardarSeAtual(JsonObject dados, int geracao)
+    {
+        lock (_lock)
+        {
+            if (geracao == _geracao)
+                Guardar(dados);
+        }
+        return dados;
     }
 
     private JsonObject Guardar(JsonObject dados)
