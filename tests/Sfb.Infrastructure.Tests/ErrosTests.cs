@@ -180,13 +180,26 @@ public class ErrosTests
         await using var a = await Ambiente.AtivoAsync();
         var comprovativo = Path.Combine(a.Raiz, "talao.png");
         await File.WriteAllBytesAsync(comprovativo, [0x89, 0x50, 0x4E, 0x47]);
+        var recibo = Path.Combine(a.Raiz, "recibo.pdf");
+        var foto = Path.Combine(a.Raiz, "foto.jpg");
+        await File.WriteAllBytesAsync(recibo, [1]);
+        await File.WriteAllBytesAsync(foto, [2]);
         a.Get<ApiV1Options>().BaseUrl = $"http://127.0.0.1:{PortaFechada()}/api/v1/";
+        var uuid = Guid.NewGuid().ToString();
+        NovoDeposito Deposito(params string[] anexos) => new(uuid, 7, 1, [1], 100, "2026-03-10", "T-1", "Ana Costa", "",
+            comprovativo, [.. anexos.Select(f => new AnexoDeposito(f, ""))]);
 
-        var resultado = await a.Get<DepositosService>().RegistarAsync(new NovoDeposito(Guid.NewGuid().ToString(), 7, 1, [1],
-            100, "2026-03-10", "T-1", "Ana Costa", "", comprovativo, []));
+        var resultado = await a.Get<DepositosService>().RegistarAsync(Deposito(recibo, foto));
 
         Assert.True(resultado.Erro!.IsNetwork);
-        Assert.Single(await a.Get<DepositosService>().PendentesLocaisAsync());
+        var guardado = Assert.Single(await a.Get<DepositosService>().PendentesLocaisAsync());
+
+        // Sent again from the same form, with the first attachment swapped for another photo of the
+        // same name as the second: the journal's copy of the second keeps its own content.
+        var outraFoto = Path.Combine(Directory.CreateDirectory(Path.Combine(a.Raiz, "outra")).FullName, "foto.jpg");
+        await File.WriteAllBytesAsync(outraFoto, [3]);
+        await a.Get<DepositosService>().RegistarAsync(Deposito(foto, outraFoto));
+        Assert.Equal([2], await File.ReadAllBytesAsync(guardado.Anexos[1].Caminho));
     }
 
     [Fact]

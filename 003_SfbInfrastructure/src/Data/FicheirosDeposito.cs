@@ -40,8 +40,14 @@ public sealed class FicheirosDeposito(AppPaths paths) : IFicheirosDeposito
         {
             var a = deposito.Anexos[i];
             // The index prefix keeps attachments with equal names apart, e.g. anexo0_a.pdf and
-            // anexo1_a.pdf.
-            anexos.Add(a with { Caminho = await copiar(a.Caminho, $"anexo{i}_{Path.GetFileName(a.Caminho)}") });
+            // anexo1_a.pdf. A new file skips indices whose name is already taken in the folder.
+            var n = i;
+            while (!Path.GetFullPath(a.Caminho).StartsWith(pasta + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase)
+                   && File.Exists(Path.Combine(pasta, $"anexo{n}_{Path.GetFileName(a.Caminho)}")))
+            {
+                n++;
+            }
+            anexos.Add(a with { Caminho = await copiar(a.Caminho, $"anexo{n}_{Path.GetFileName(a.Caminho)}") });
         }
 
         return deposito with { ComprovativoCaminho = comprovativo, Anexos = anexos };
