@@ -216,8 +216,12 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
         await CarregarAsync();
     }
 
+    /// <summary>Muda em cada bloqueio, para um carregamento anterior não repor os dados.</summary>
+    private int _geracao;
+
     private void Bloquear()
     {
+        _geracao++;
         Autorizado = false;
         EmEdicao = null;
         LinhaSelecionada = null;
@@ -234,12 +238,19 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
         // AoMostrarAsync authorises the screen again.
         if (!Autorizado) return;
 
+        var geracao = _geracao;
         Estado = ControllerState.Loading;
         try
         {
             // LerAsync assigns the sets one by one. If a read throws part-way through, the sets
             // already assigned keep their new rows and the rest keep what they had before.
             await LerAsync();
+            // If the screen was blocked during the read, the rows are discarded again.
+            if (geracao != _geracao)
+            {
+                if (!Autorizado) Bloquear();
+                return;
+            }
             // The state is set only after every set is read, because it depends on the row count
             // of the selected set.
             AtualizarEstado();
@@ -247,6 +258,11 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
         }
         catch (Exception ex)
         {
+            if (geracao != _geracao)
+            {
+                if (!Autorizado) Bloquear();
+                return;
+            }
             MensagemErro = ex.Message;
             Estado = ControllerState.Error;
         }
