@@ -102,9 +102,16 @@ public sealed partial class RelatoriosViewModel : PaginaViewModel
             Filtrar();
             Estado = _todas.Count == 0 ? ControllerState.Empty : ControllerState.Finish;
         }
-        catch (Exception ex) { MensagemErro = ex.Message; Estado = ControllerState.Error; }
-        // Runs after a failure too. _rows may still hold the previous type's sales, and the
-        // commands are re-evaluated against them.
+        catch (Exception ex)
+        {
+            _rows = [];
+            _todas = [];
+            Filtrar();
+            MensagemErro = ex.Message;
+            Estado = ControllerState.Error;
+        }
+        // Runs after a failure too. _rows is then empty, and the commands are re-evaluated
+        // against it.
         FecharVendasCommand.NotifyCanExecuteChanged();
         ManifestoCommand.NotifyCanExecuteChanged();
     }
