@@ -102,7 +102,7 @@ public sealed partial class VendaExpressoViewModel : VendaPassageiroViewModelBas
                 // is not Esgotado.
                 var estado = c.Nome == _assento.Lugar && _assento != AssentoExpresso.Esgotado
                     ? EstadoLugar.Selecionado
-                    : c.Estado == 1 ? EstadoLugar.Ocupado : EstadoLugar.Livre;
+                    : c.Estado == 1 ? EstadoLugar.Livre : EstadoLugar.Ocupado;
                 // O estado do camarote não fica só na cor: a dica escreve-o, para
                 // que a leitura não dependa da visão das cores.
                 return new LugarMapa(c.Nome, estado, Dica(Strings.CamaroteDica, c.Nome, estado), true);
