@@ -5,6 +5,7 @@ using System.CodeDom.Compiler;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
+using System.Globalization;
 using System.IO;
 using System.Text;
 using System.Web;
@@ -138,7 +139,7 @@ namespace JalvoRia.Svg
 				ImageConverter converter = new ImageConverter();
 				var imageBytes = (byte[])converter.ConvertTo(bm, typeof(byte[]));
 				string imageData = "data:" + GetImageMimeType(imageBytes) + ";base64," + Convert.ToBase64String(imageBytes);
-				writer.WriteLine(string.Format(@"<image x=""{0}"" y=""{1}"" width=""{2}"" height=""{3}"" xlink:href=""{4}"" />",
+				writer.WriteLine(string.Format(CultureInfo.InvariantCulture, @"<image x=""{0}"" y=""{1}"" width=""{2}"" height=""{3}"" xlink:href=""{4}"" />",
 						sx * pointFactorX,
 						sy * pointFactorY,
 						ex * pointFactorX,
@@ -154,7 +155,7 @@ namespace JalvoRia.Svg
 				// brushes throw InvalidCastException here.
 				SolidBrush b = (SolidBrush)brush;
 		
-				StringBuilder stringBuilder = new StringBuilder(string.Format(
+				StringBuilder stringBuilder = new StringBuilder(string.Format(CultureInfo.InvariantCulture,
 					@"x=""{0}"" y=""{1}"" width=""{2}"" height=""{3}"" fill=""{4}""",
 					sx * pointFactorX,
 					sy * pointFactorY,
@@ -170,14 +171,14 @@ namespace JalvoRia.Svg
 					{
 						// Only the translation parts (elements 4 and 5) are scaled to points; the
 						// 2x2 linear part is written as is, with at most six decimals.
-						stringBuilder.Append(string.Format(
+						stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 							@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 							transform.Elements[0],
 							transform.Elements[1],
 							transform.Elements[2],
 							transform.Elements[3],
 							transform.Elements[4] * pointFactorX,
-							transform.Elements[5] * pointFactorX));
+							transform.Elements[5] * pointFactorY));
 					}
 				}
 		
@@ -195,7 +196,7 @@ namespace JalvoRia.Svg
 			{ 
 				// Points are written as "x, y " pairs and the trailing space is trimmed below; an
 				// empty array gives an empty points attribute.
-				builder.Append(string.Format(@"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
+				builder.Append(string.Format(CultureInfo.InvariantCulture, @"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
 			}
 				
 			StringBuilder stringBuilder = new StringBuilder();
@@ -227,14 +228,14 @@ namespace JalvoRia.Svg
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 			
@@ -249,7 +250,7 @@ namespace JalvoRia.Svg
 			StringBuilder builder = new StringBuilder();
 			foreach (PointF point in pt)
 			{ 
-				builder.Append(string.Format(@"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
+				builder.Append(string.Format(CultureInfo.InvariantCulture, @"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
 			}
 				
 			StringBuilder stringBuilder = new StringBuilder();
@@ -276,14 +277,14 @@ namespace JalvoRia.Svg
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 			
@@ -301,7 +302,7 @@ namespace JalvoRia.Svg
 			StringBuilder builder = new StringBuilder();
 			foreach (Point point in pt)
 			{ 
-				builder.Append(string.Format(@"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
+				builder.Append(string.Format(CultureInfo.InvariantCulture, @"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
 			}
 				
 			StringBuilder stringBuilder = new StringBuilder();
@@ -329,14 +330,14 @@ namespace JalvoRia.Svg
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 			
@@ -351,7 +352,7 @@ namespace JalvoRia.Svg
 			StringBuilder builder = new StringBuilder();
 			foreach (PointF point in pt)
 			{ 
-				builder.Append(string.Format(@"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
+				builder.Append(string.Format(CultureInfo.InvariantCulture, @"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
 			}
 				
 			StringBuilder stringBuilder = new StringBuilder();
@@ -379,14 +380,14 @@ namespace JalvoRia.Svg
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 			
@@ -417,27 +418,27 @@ namespace JalvoRia.Svg
 			float pointFactorX = SvgDocument.PointFactor(pageUnit, dpiX);
 			float pointFactorY = SvgDocument.PointFactor(pageUnit, dpiY);
 			
-			StringBuilder stringBuilder = new StringBuilder(string.Format(
+			StringBuilder stringBuilder = new StringBuilder(string.Format(CultureInfo.InvariantCulture,
 				@"x1=""{0}"" y1=""{1}"" x2=""{2}"" y2=""{3}"" stroke=""{4}"" stroke-width=""{5}""",
 				x * pointFactorX,
 				y * pointFactorY,
 				width * pointFactorX,
 				height * pointFactorY,
 				GetHexColor(pen.Color),
-				((pen.Width * pointFactorX).ToString())));
+				((pen.Width * pointFactorX).ToString(CultureInfo.InvariantCulture))));
 		
 			if (transform != null)
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 		
@@ -459,27 +460,27 @@ namespace JalvoRia.Svg
 			float pointFactorX = SvgDocument.PointFactor(pageUnit, dpiX);
 			float pointFactorY = SvgDocument.PointFactor(pageUnit, dpiY);
 			
-			StringBuilder stringBuilder = new StringBuilder(string.Format(
+			StringBuilder stringBuilder = new StringBuilder(string.Format(CultureInfo.InvariantCulture,
 				@"x=""{0}"" y=""{1}"" width=""{2}"" height=""{3}"" fill=""none"" stroke=""{4}"" stroke-width=""{5}""",
 				x * pointFactorX,
 				y * pointFactorY,
 				width * pointFactorX,
 				height * pointFactorY,
 				GetHexColor(pen.Color),
-				(pen.Width * pointFactorX).ToString()));
+				(pen.Width * pointFactorX).ToString(CultureInfo.InvariantCulture)));
 		
 			if (transform != null)
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 		
@@ -494,31 +495,31 @@ namespace JalvoRia.Svg
 			StringBuilder builder = new StringBuilder();
 			foreach (Point point in pt)
 			{ 
-				builder.Append(string.Format(@"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
+				builder.Append(string.Format(CultureInfo.InvariantCulture, @"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
 			}
 
 			// A pen with zero alpha gets stroke-opacity 0, because the hex colour alone cannot
 			// express transparency.
 			string strOpacity = (pen.Color.A == 0) ? @" stroke-opacity=""0""" : "";
-			StringBuilder stringBuilder = new StringBuilder(string.Format(
+			StringBuilder stringBuilder = new StringBuilder(string.Format(CultureInfo.InvariantCulture,
 				@"fill=""none"" stroke=""{0}""{1} stroke-width=""{2}"" points=""{3}""",
 				GetHexColor(pen.Color),
 				strOpacity,
-				(pen.Width * pointFactorX).ToString(),
+				(pen.Width * pointFactorX).ToString(CultureInfo.InvariantCulture),
 				builder.ToString().TrimEnd()));
 			
 			if (transform != null)
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 			
@@ -533,29 +534,29 @@ namespace JalvoRia.Svg
 			StringBuilder builder = new StringBuilder();
 			foreach (PointF point in pt)
 			{ 
-				builder.Append(string.Format(@"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
+				builder.Append(string.Format(CultureInfo.InvariantCulture, @"{0}, {1} ", point.X * pointFactorX, point.Y * pointFactorY));
 			}
 
 			string strOpacity = (pen.Color.A == 0) ? @" stroke-opacity=""0""" : "";
-			StringBuilder stringBuilder = new StringBuilder(string.Format(
+			StringBuilder stringBuilder = new StringBuilder(string.Format(CultureInfo.InvariantCulture,
 				@"fill=""none"" stroke=""{0}""{1} stroke-width=""{2}"" points=""{3}""",
 				GetHexColor(pen.Color),
 				strOpacity,
-				(pen.Width * pointFactorX).ToString(),
+				(pen.Width * pointFactorX).ToString(CultureInfo.InvariantCulture),
 				builder.ToString().TrimEnd()));
 			
 			if (transform != null)
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 			
@@ -591,10 +592,10 @@ namespace JalvoRia.Svg
 			float pointFactorX = SvgDocument.PointFactor(pageUnit, dpiX);
 			float pointFactorY = SvgDocument.PointFactor(pageUnit, dpiY);
 			
-			StringBuilder stringBuilder = new StringBuilder(string.Format(
+			StringBuilder stringBuilder = new StringBuilder(string.Format(CultureInfo.InvariantCulture,
 				@"font-family=""{0}"" font-size=""{1}""",
 				HttpUtility.HtmlEncode(font.FontFamily.Name),
-				((int)font.Size * (72 / dpiY)).ToString()));
+				((int)font.Size * (72 / dpiY)).ToString(CultureInfo.InvariantCulture)));
 		
 			if (font.Bold)
 			{
@@ -616,7 +617,7 @@ namespace JalvoRia.Svg
 					GetHexColor(b.Color)));
 			}
 		
-			stringBuilder.Append(string.Format(
+			stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 				@" x=""{0}"" y=""{1}""",
 				x * pointFactorX,
 				(y + font.Size) * pointFactorY));
@@ -625,14 +626,14 @@ namespace JalvoRia.Svg
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 		
@@ -644,10 +645,10 @@ namespace JalvoRia.Svg
 			float pointFactorX = SvgDocument.PointFactor(pageUnit, dpiX);
 			float pointFactorY = SvgDocument.PointFactor(pageUnit, dpiY);
 			
-			StringBuilder stringBuilder = new StringBuilder(string.Format(
+			StringBuilder stringBuilder = new StringBuilder(string.Format(CultureInfo.InvariantCulture,
 				@"font-family=""{0}"" font-size=""{1}""",
 				HttpUtility.HtmlEncode(font.FontFamily.Name),
-				((int)font.Size * (72 / dpiY)).ToString()));
+				((int)font.Size * (72 / dpiY)).ToString(CultureInfo.InvariantCulture)));
 		
 			if (font.Bold)
 			{
@@ -667,7 +668,7 @@ namespace JalvoRia.Svg
 					GetHexColor(b.Color)));
 			}
 		
-			stringBuilder.Append(string.Format(
+			stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 				@" x=""{0}"" y=""{1}""",
 				x * pointFactorX,
 				(y + font.Size) * pointFactorY));
@@ -676,14 +677,14 @@ namespace JalvoRia.Svg
 			{
 				if (transform.OffsetX != 0 || transform.OffsetY != 0)
 				{
-					stringBuilder.Append(string.Format(
+					stringBuilder.Append(string.Format(CultureInfo.InvariantCulture,
 						@" transform=""matrix({0:0.######} {1:0.######} {2:0.######} {3:0.######} {4:0.######} {5:0.######})""",
 						transform.Elements[0],
 						transform.Elements[1],
 						transform.Elements[2],
 						transform.Elements[3],
 						transform.Elements[4] * pointFactorX,
-						transform.Elements[5] * pointFactorX));
+						transform.Elements[5] * pointFactorY));
 				}
 			}
 
@@ -715,7 +716,7 @@ namespace JalvoRia.Svg
 			float pointFactorY = SvgDocument.PointFactor(pageUnit, dpiY);
 			
 			string imageString = GetImageString(imageData);
-			writer.WriteLine(string.Format(@"<image x=""{0}"" y=""{1}"" width=""{2}"" height=""{3}"" xlink:href=""{4}"" />",
+			writer.WriteLine(string.Format(CultureInfo.InvariantCulture, @"<image x=""{0}"" y=""{1}"" width=""{2}"" height=""{3}"" xlink:href=""{4}"" />",
 					rectangle.X * pointFactorX,
 					rectangle.Y * pointFactorY,
 					rectangle.Width * pointFactorX,
@@ -731,7 +732,7 @@ namespace JalvoRia.Svg
 			string imageString = GetImageString(imageData);
 			// Without width and height the SVG viewer sizes the image from its own intrinsic
 			// dimensions.
-			writer.WriteLine(string.Format(@"<image x=""{0}"" y=""{1}"" xlink:href=""{2}"" />", 
+			writer.WriteLine(string.Format(CultureInfo.InvariantCulture, @"<image x=""{0}"" y=""{1}"" xlink:href=""{2}"" />", 
 				point.X * pointFactorX,
 				point.Y * pointFactorY,
 				imageString));

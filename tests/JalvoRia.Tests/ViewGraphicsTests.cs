@@ -120,18 +120,28 @@ namespace JalvoRia.Tests
         public void SvgWriterMakesAWellFormedPageWithItsDefaultPage()
         {
             MemoryStream output = new MemoryStream();
-            using (SvgDocument doc = new SvgDocument())
+            System.Globalization.CultureInfo culture = System.Globalization.CultureInfo.CurrentCulture;
+            // A culture that writes a decimal comma.
+            System.Globalization.CultureInfo.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+            try
             {
-                SvgPage page = doc.CreatePage(595, 842);
-                page.SheetName = "納品書";
-                SvgGraphics sg = page.GetGraphics();
-                ViewGraphics vg = new ViewGraphics(null, sg, GraphicsMode.Svg);
-                using (Font font = new Font("ＭＳ ゴシック", 12F))
+                using (SvgDocument doc = new SvgDocument())
                 {
-                    vg.FillRectangle(Brushes.Yellow, 10, 10, 100, 20);
-                    vg.DrawString("お届け先 <様>", font, Brushes.Black, 10F, 10F);
+                    SvgPage page = doc.CreatePage(595, 842);
+                    page.SheetName = "納品書";
+                    SvgGraphics sg = page.GetGraphics();
+                    ViewGraphics vg = new ViewGraphics(null, sg, GraphicsMode.Svg);
+                    using (Font font = new Font("ＭＳ ゴシック", 12F))
+                    {
+                        vg.FillRectangle(Brushes.Yellow, 10, 10, 100, 20);
+                        vg.DrawString("お届け先 <様>", font, Brushes.Black, 10F, 10F);
+                    }
+                    new SvgWriter(doc, output).Close(1);
                 }
-                new SvgWriter(doc, output).Close(1);
+            }
+            finally
+            {
+                System.Globalization.CultureInfo.CurrentCulture = culture;
             }
             string text = System.Text.Encoding.UTF8.GetString(output.ToArray());
             XDocument svg = XDocument.Parse(text.TrimStart('\uFEFF'));
@@ -142,6 +152,7 @@ namespace JalvoRia.Tests
             Assert.Equal("納品書", (string)symbol.Attribute("sheetname"));
             Assert.Contains("お届け先", symbol.ToString());
             Assert.DoesNotContain('\uFEFF', symbol.ToString());
+            Assert.Equal("7.5", (string)symbol.Element(ns + "rect").Attribute("x"));
         }
 
         /// <summary>An .xlsx with a variable name, a styled number, a merge and a sheet name in Japanese.</summary>
