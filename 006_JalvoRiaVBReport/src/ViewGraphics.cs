@@ -628,6 +628,8 @@ namespace JalvoRia.VBReport
             RectangleF textArea = GetTextArea(s, font, format);
             textArea.X += rect.X;
             textArea.Y += rect.Y;
+            if (textArea.Width < 0)
+              textArea = new RectangleF(rect.Right + textArea.Width, textArea.Y, -textArea.Width, textArea.Height);
             if (!textArea.IntersectsWith(rect))
               break;
             textArea.Intersect(rect);
@@ -1124,10 +1126,9 @@ namespace JalvoRia.VBReport
       if (!drawArea.IntersectsWith(clipArea))
         return;
       drawArea.Intersect(clipArea);
-      // RectangleF.IsEmpty is true when width or height is zero or less, so the zero-size start
-      // value is replaced rather than unioned. A union with it would stretch the bounds out to the
-      // origin.
-      if (rcBounds.IsEmpty)
+      // The all-zero start value is replaced rather than unioned. A union with it would stretch
+      // the bounds out to the origin.
+      if (rcBounds == RectangleF.Empty)
         rcBounds = drawArea;
       else
         rcBounds = RectangleF.Union(rcBounds, drawArea);
