@@ -124,7 +124,7 @@ namespace JalvoRia.Xls
                                 rule.dxf.icvRight = (short)((flag & 0x3f80) >> 7); 
                                 rule.dxf.grbitDiag = (short)((flag & 0xC000) >> 14);
 
-                                int flag2 = XlsBitConverter.ToInt32(buffer2, offset + 2); 
+                                int flag2 = XlsBitConverter.ToInt32(buffer2, offset + 4); 
                                 rule.dxf.icvTop = (short)(flag2 & 0x0000007f);
                                 rule.dxf.icvBottom = (short)((flag2 & 0x00003f80) >> 7); 
                                 rule.dxf.icvDiag = (short)((flag2 & 0x001fc000) >> 14);
