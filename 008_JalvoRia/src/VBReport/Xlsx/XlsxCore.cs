@@ -150,10 +150,9 @@ namespace JalvoRia.VBReport.Xlsx
 				shapeData.arrowSizeE  = (draw.ln.tailEnd_w != null ? ST_LineEndSizes.GetIndex(draw.ln.tailEnd_w) * 3 : 0);
 				shapeData.arrowSizeE += (draw.ln.tailEnd_len != null ? ST_LineEndSizes.GetIndex(draw.ln.tailEnd_len) : 0);
 				shapeData.isNoFill = draw.isNoFill;
-				// The second assignment overwrites the first, so only the srgb alpha decides
-				// isHalfCls.
+				// Either a scheme alpha or an srgb alpha sets isHalfCls.
 				shapeData.isHalfCls = draw.solidFill.schemeClr_alpha_val != 0;
-				shapeData.isHalfCls = draw.solidFill.srgbClr_alpha_val != 0;
+				shapeData.isHalfCls = shapeData.isHalfCls || draw.solidFill.srgbClr_alpha_val != 0;
 
 				if (draw.solidFill.schemeClr_val != 0) {
 					shapeData.fillColor = (int)GetSchemeColor( Tools.GetColorRGB(GetThemeSchemeColorFromIndex(draw.solidFill.schemeClr_val)), draw.solidFill.schemeClr_lumMod_val, draw.solidFill.schemeClr_lumOff_val, draw.solidFill.schemeClr_shade_val);
