@@ -57,6 +57,10 @@ namespace JalvoRia.Xlsx
             {
                 return matchPos;
             }
+            if (!isCreate)
+            {
+                return -1;
+            }
             return SortedAddChild(varNameDef, searchTable);
         }
 
