@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Text;
 using System.IO;
 using System.Drawing;
@@ -213,7 +214,7 @@ namespace JalvoRia.Svg
 
                 // The width and height fill both the pt size and the viewBox, so one user unit
                 // maps to one point. For example, 595 by 842 gives viewBox "0 0 595 842".
-                return String.Format("<svg width=\"{0}pt\" height=\"{1}pt\" viewBox=\"0 0 {0} {1}\" style=\"overflow: scroll\" version=\"{2}\" xmlns=\"http://www.w3.org/2000/svg\" xmlns:xlink=\"http://www.w3.org/1999/xlink\">\n{3}\n</svg>", this.paperSize.Width, this.paperSize.Height, this.version, this.data);
+                return String.Format(CultureInfo.InvariantCulture, "<svg width=\"{0}pt\" height=\"{1}pt\" viewBox=\"0 0 {0} {1}\" style=\"overflow: scroll\" version=\"{2}\" xmlns=\"http://www.w3.org/2000/svg\" xmlns:xlink=\"http://www.w3.org/1999/xlink\">\n{3}\n</svg>", this.paperSize.Width, this.paperSize.Height, this.version, this.data);
             }
             else
             {

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 using System.Web;
 
@@ -84,7 +85,7 @@ namespace JalvoRia.Svg
             }
 
             // The outer size comes from the first page only.
-            writer.WriteLine(String.Format("<svg width=\"{0}pt\" height=\"{1}pt\" version=\"{2}\" xmlns=\"http://www.w3.org/2000/svg\" xmlns:xlink=\"http://www.w3.org/1999/xlink\">", list[0].PaperSize.Width, list[0].PaperSize.Height, this.document.Version));
+            writer.WriteLine(String.Format(CultureInfo.InvariantCulture, "<svg width=\"{0}pt\" height=\"{1}pt\" version=\"{2}\" xmlns=\"http://www.w3.org/2000/svg\" xmlns:xlink=\"http://www.w3.org/1999/xlink\">", list[0].PaperSize.Width, list[0].PaperSize.Height, this.document.Version));
             writer.WriteLine(String.Format("<desc id=\"cellReportTotalPage\">{0}</desc>", list.Count));
 
             int i = 1;
@@ -92,7 +93,7 @@ namespace JalvoRia.Svg
             {
                 // Paper and sheet names are HTML-encoded so quotes or brackets cannot break the
                 // attribute. Page text and data streams are written without encoding.
-                writer.WriteLine(String.Format("<symbol viewbox=\"{0} {1} {2} {3}\" id=\"cellReportPage{4}\" papername=\"{5}\"  orientation=\"{6}\"  sheetname=\"{7}\">", 0, 0, page.PaperSize.Width, page.PaperSize.Height, i++, HttpUtility.HtmlEncode(page.PaperName), page.Orientation, HttpUtility.HtmlEncode(page.SheetName)));
+                writer.WriteLine(String.Format(CultureInfo.InvariantCulture, "<symbol viewbox=\"{0} {1} {2} {3}\" id=\"cellReportPage{4}\" papername=\"{5}\"  orientation=\"{6}\"  sheetname=\"{7}\">", 0, 0, page.PaperSize.Width, page.PaperSize.Height, i++, HttpUtility.HtmlEncode(page.PaperName), page.Orientation, HttpUtility.HtmlEncode(page.SheetName)));
                 writer.Write(page.GetPage());
                 writer.WriteLine("</symbol>");
             }
