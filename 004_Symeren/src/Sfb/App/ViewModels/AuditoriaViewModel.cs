@@ -147,6 +147,10 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
       try {
          var id = Selecionada?.Id;
          var pagina = await _log.PesquisarAsync(Filtro);
+         // The screen may have been locked while the search ran; its rows are then not shown.
+         if (!Desbloqueado) {
+            return;
+         }
          Linhas = pagina;
          // Restores the selection by Id after a reload, and it becomes null when that entry is no
          // longer in the results.
