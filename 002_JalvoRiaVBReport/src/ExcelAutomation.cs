@@ -1236,21 +1236,21 @@ namespace JalvoRia.VBReport
                         errNo = ErrorNo.PrintCanceled;
                         goto THEEND;
                     }
-                    PageSetup worksheet111 = worksheet2.PageSetup;
+                    PageSetup pageSetup = worksheet2.PageSetup;
                     // Each physical page is printed as its own job. This setting makes Excel's &P
                     // show the overall page number rather than the sheet's own page number.
-                    worksheet111.FirstPageNumber = startNo;
+                    pageSetup.FirstPageNumber = startNo;
 
                     string left, center, right, leftFooter, centerFooter, rightFooter;
                     // Each non-empty part gets its marker back, so that FormatHeaderFooter can
                     // work on one combined string and redistribute the parts. Empty parts add
                     // nothing.
-                    left = worksheet111.LeftHeader.Length != 0 ? "&L" + worksheet111.LeftHeader : "";
-                    center = worksheet111.CenterHeader.Length != 0 ? "&C" + worksheet111.CenterHeader : "";
-                    right = worksheet111.RightHeader.Length != 0 ? "&R" + worksheet111.RightHeader : "";
-                    leftFooter = worksheet111.LeftFooter.Length != 0 ? "&L" + worksheet111.LeftFooter : "";
-                    centerFooter = worksheet111.CenterFooter.Length != 0 ? "&C" + worksheet111.CenterFooter : "";
-                    rightFooter = worksheet111.RightFooter.Length != 0 ? "&R" + worksheet111.RightFooter : "";
+                    left = pageSetup.LeftHeader.Length != 0 ? "&L" + pageSetup.LeftHeader : "";
+                    center = pageSetup.CenterHeader.Length != 0 ? "&C" + pageSetup.CenterHeader : "";
+                    right = pageSetup.RightHeader.Length != 0 ? "&R" + pageSetup.RightHeader : "";
+                    leftFooter = pageSetup.LeftFooter.Length != 0 ? "&L" + pageSetup.LeftFooter : "";
+                    centerFooter = pageSetup.CenterFooter.Length != 0 ? "&C" + pageSetup.CenterFooter : "";
+                    rightFooter = pageSetup.RightFooter.Length != 0 ? "&R" + pageSetup.RightFooter : "";
                     FormatHeaderFooter(
                         left + center + right,
                         ref left, ref center, ref right,
@@ -1260,12 +1260,12 @@ namespace JalvoRia.VBReport
                         ref leftFooter, ref centerFooter, ref rightFooter,
                         document.Automation.AllPage);
 
-                    worksheet111.LeftHeader = left;
-                    worksheet111.CenterHeader = center;
-                    worksheet111.RightHeader = right;
-                    worksheet111.LeftFooter = leftFooter;
-                    worksheet111.CenterFooter = centerFooter;
-                    worksheet111.RightFooter = rightFooter;
+                    pageSetup.LeftHeader = left;
+                    pageSetup.CenterHeader = center;
+                    pageSetup.RightHeader = right;
+                    pageSetup.LeftFooter = leftFooter;
+                    pageSetup.CenterFooter = centerFooter;
+                    pageSetup.RightFooter = rightFooter;
 
                     // from == to, so each call prints a single page. Printing page by page lets
                     // the header numbering be reset before every page.
@@ -1379,16 +1379,16 @@ namespace JalvoRia.VBReport
                         errNo = ErrorNo.PrintCanceled;
                         goto THEEND;
                     }
-                    PageSetup worksheet111 = worksheet2.PageSetup;
-                    worksheet111.FirstPageNumber = startNo;
+                    PageSetup pageSetup = worksheet2.PageSetup;
+                    pageSetup.FirstPageNumber = startNo;
 
                     string left, center, right, leftFooter, centerFooter, rightFooter;
-                    left = worksheet111.LeftHeader.Length != 0 ? "&L" + worksheet111.LeftHeader : "";
-                    center = worksheet111.CenterHeader.Length != 0 ? "&C" + worksheet111.CenterHeader : "";
-                    right = worksheet111.RightHeader.Length != 0 ? "&R" + worksheet111.RightHeader : "";
-                    leftFooter = worksheet111.LeftFooter.Length != 0 ? "&L" + worksheet111.LeftFooter : "";
-                    centerFooter = worksheet111.CenterFooter.Length != 0 ? "&C" + worksheet111.CenterFooter : "";
-                    rightFooter = worksheet111.RightFooter.Length != 0 ? "&R" + worksheet111.RightFooter : "";
+                    left = pageSetup.LeftHeader.Length != 0 ? "&L" + pageSetup.LeftHeader : "";
+                    center = pageSetup.CenterHeader.Length != 0 ? "&C" + pageSetup.CenterHeader : "";
+                    right = pageSetup.RightHeader.Length != 0 ? "&R" + pageSetup.RightHeader : "";
+                    leftFooter = pageSetup.LeftFooter.Length != 0 ? "&L" + pageSetup.LeftFooter : "";
+                    centerFooter = pageSetup.CenterFooter.Length != 0 ? "&C" + pageSetup.CenterFooter : "";
+                    rightFooter = pageSetup.RightFooter.Length != 0 ? "&R" + pageSetup.RightFooter : "";
                     FormatHeaderFooter(
                         left + center + right,
                         ref left, ref center, ref right,
@@ -1398,12 +1398,12 @@ namespace JalvoRia.VBReport
                         ref leftFooter, ref centerFooter, ref rightFooter,
                         document.Automation.AllPage);
 
-                    worksheet111.LeftHeader = left;
-                    worksheet111.CenterHeader = center;
-                    worksheet111.RightHeader = right;
-                    worksheet111.LeftFooter = leftFooter;
-                    worksheet111.CenterFooter = centerFooter;
-                    worksheet111.RightFooter = rightFooter;
+                    pageSetup.LeftHeader = left;
+                    pageSetup.CenterHeader = center;
+                    pageSetup.RightHeader = right;
+                    pageSetup.LeftFooter = leftFooter;
+                    pageSetup.CenterFooter = centerFooter;
+                    pageSetup.RightFooter = rightFooter;
 
                     worksheet2.PrintOut(from, to, copies, false, document.Automation.PrinterName);
                     Thread.Sleep(1);

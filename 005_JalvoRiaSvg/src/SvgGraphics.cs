@@ -815,17 +815,17 @@ namespace JalvoRia.Svg
 						Metafile metafile = (Metafile)image;
 						using (Image imageA = new Bitmap(metafile.Width, metafile.Height, PixelFormat.Format32bppArgb))
 						{
-							using (Graphics grpN = Graphics.FromImage(imageA))
+							using (Graphics graphics = Graphics.FromImage(imageA))
 							{
-								grpN.PageUnit = GraphicsUnit.Pixel;
-								grpN.DrawImage(metafile, new Rectangle(0, 0, metafile.Width, metafile.Height));
+								graphics.PageUnit = GraphicsUnit.Pixel;
+								graphics.DrawImage(metafile, new Rectangle(0, 0, metafile.Width, metafile.Height));
 								
-								System.Drawing.Imaging.ImageCodecInfo jgpEncoder = GetEncoderInfo("image/png");
+								System.Drawing.Imaging.ImageCodecInfo pngEncoder = GetEncoderInfo("image/png");
 								using (MemoryStream stream = new MemoryStream())
 								{
 									// The early return sits inside the using blocks, so the
 									// bitmap, graphics and streams are still disposed.
-									imageA.Save(stream, jgpEncoder, null);
+									imageA.Save(stream, pngEncoder, null);
 									return "data:" + mimeType + ";base64," + Convert.ToBase64String(stream.ToArray());
 								}
 							}

@@ -60,7 +60,7 @@ namespace JalvoRia.Xlsx
             {
                 if (!String.IsNullOrEmpty(password))
                 {
-                    byte[] hedder = new byte[2];
+                    byte[] header = new byte[2];
                     try
                     {
                         using (FileStream readStream = new FileStream(fileName, FileMode.Open, FileAccess.Read))
@@ -69,7 +69,7 @@ namespace JalvoRia.Xlsx
                             {
                                 return false;
                             }
-                            readStream.Read(hedder, 0, 2);
+                            readStream.Read(header, 0, 2);
                         }
                     }
                     catch
@@ -77,7 +77,7 @@ namespace JalvoRia.Xlsx
                         return false;
                     }
 
-                    if (String.Compare(Encoding.GetEncoding("shift_jis").GetString(hedder), "ﾐﾏ") == 0)
+                    if (String.Compare(Encoding.GetEncoding("shift_jis").GetString(header), "ﾐﾏ") == 0)
                     {
                         Crypt crypt = new Crypt();
 

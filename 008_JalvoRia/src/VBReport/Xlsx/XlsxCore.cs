@@ -591,8 +591,8 @@ namespace JalvoRia.VBReport.Xlsx
 			if (cXf == null)
 				return p;
 
-			int mnime = xlsxBookInfo.xlsxSheetData.GetMergeCellCount();
-			for (int i = 0; i < mnime; i++) {
+			int mergeCellCount = xlsxBookInfo.xlsxSheetData.GetMergeCellCount();
+			for (int i = 0; i < mergeCellCount; i++) {
 				int lx = -1;
 				int ly = -1;
 				int rx = -1;
