@@ -245,7 +245,7 @@ namespace JalvoRia.VBReport
 				return reportDocumentName;
 			}
 			set{
-				reportDocumentName = (string)value;
+				reportDocumentName = value;
 			}
 		}
 
@@ -444,7 +444,7 @@ namespace JalvoRia.VBReport
 				return temporaryPath;
 			}
 			set{
-				temporaryPath = (string)value;
+				temporaryPath = value;
 			}
 		}
 
@@ -749,7 +749,7 @@ namespace JalvoRia.VBReport
 			if(reportInfoArray.Count == 0){
 				return;
 			}
-			ReportInfo ri = (ReportInfo)reportInfoArray[0];
+			ReportInfo ri = reportInfoArray[0];
 
 			if(excelFileType == ExcelFileType.Xls){
 				if(string.IsNullOrEmpty(fileName)){
@@ -826,7 +826,7 @@ namespace JalvoRia.VBReport
 		/// untouched. An empty reportInfoArray throws here.
 		/// </summary>
 		public void Save(Stream saveStream){
-			ReportInfo ri = (ReportInfo)reportInfoArray[0];
+			ReportInfo ri = reportInfoArray[0];
 
 			if(excelFileType == ExcelFileType.Xls){
 				using(JalvoRia.VBReport.Xls.XlsCore xlsCore = new JalvoRia.VBReport.Xls.XlsCore(coreCheckWord)){
@@ -883,7 +883,7 @@ namespace JalvoRia.VBReport
 			if(index >= reportInfoArray.Count){
 				return;
 			}
-			ReportInfo ri = (ReportInfo)reportInfoArray[index];
+			ReportInfo ri = reportInfoArray[index];
 			if(ri.isSaved){
 				return;
 			}
@@ -939,7 +939,7 @@ namespace JalvoRia.VBReport
             {
                 return;
             }
-            ReportInfo ri = (ReportInfo)reportInfoArray[index];
+            ReportInfo ri = reportInfoArray[index];
             if (ri.isSaved)
             {
                 return;
@@ -979,7 +979,7 @@ namespace JalvoRia.VBReport
 			if(index >= reportInfoArray.Count){
 				return;
 			}
-			ReportInfo ri = (ReportInfo)reportInfoArray[index];
+			ReportInfo ri = reportInfoArray[index];
 			if(ri.isSaved){
 				return;
 			}
@@ -1440,8 +1440,8 @@ namespace JalvoRia.VBReport
 					shapeInfo.angle = si.angle;
 					shapeInfo.yellowPoint1 = si.yellowPoint1;
 					shapeInfo.yellowPoint2 = si.yellowPoint2;
-					shapeInfo.rect = new Rectangle((int)pos.sx,(int)pos.sy,(int)pos.ex,(int)pos.ey);
-					shapeInfo.rectRelative = new Rectangle((int)pos.sxh,(int)pos.syv,(int)pos.exh,(int)pos.eyv);
+					shapeInfo.rect = new Rectangle(pos.sx,pos.sy,pos.ex,pos.ey);
+					shapeInfo.rectRelative = new Rectangle(pos.sxh,pos.syv,pos.exh,pos.eyv);
 
 					// A group is stored with drawType 5 and only its name; line, fill, text, and
 					// the limit checks are skipped for it.
@@ -1461,16 +1461,16 @@ namespace JalvoRia.VBReport
 						continue;
 					}
 					if(maxX <= pos.sx){
-						maxX = (int)pos.sx + 1;
+						maxX = pos.sx + 1;
 					}
 					if(maxY <= pos.sy){
-						maxY = (int)pos.sy + 1;
+						maxY = pos.sy + 1;
 					}
 					if(maxX <= pos.ex){
-						maxX = (int)pos.ex + 1;
+						maxX = pos.ex + 1;
 					}
 					if(maxY <= pos.ey){
-						maxY = (int)pos.ey + 1;
+						maxY = pos.ey + 1;
 					}
 					
 					#region line
@@ -1814,8 +1814,8 @@ namespace JalvoRia.VBReport
 			SetPaperSizeCommon(vd);
 			xlsCore.GetMargin(ref vd.marginOrg, ref headerMargin, ref footerMargin);
 			// Header and footer margins are stored multiplied by 10.
-			vd.headerOrg = ((int)headerMargin * 10);
-			vd.footerOrg = ((int)footerMargin * 10);
+			vd.headerOrg = (headerMargin * 10);
+			vd.footerOrg = (footerMargin * 10);
 			// Passing maxX and maxY, which are at least 0, gets the full area and extras. The
 			// value -1 is reserved for the data-only reload path.
 			Point cellArea = XlsGetData(xlsCore, vd, maxX, maxY, true);
@@ -2433,8 +2433,8 @@ namespace JalvoRia.VBReport
 			if(index >= reportInfoArray.Count){
 				return;
 			}
-			ReportInfo ri = (ReportInfo)reportInfoArray[index];
-			ViewData vd = (ViewData)viewDataArray[index];
+			ReportInfo ri = reportInfoArray[index];
+			ViewData vd = viewDataArray[index];
 			if(xlsCore == null){
 				xlsCore = new JalvoRia.VBReport.Xls.XlsCore(coreCheckWord);
                 xlsCore.ReadBook(ri.fileName);
@@ -2722,7 +2722,7 @@ namespace JalvoRia.VBReport
 				// Starting at mergeStart relies on mergeRect being sorted by row. The scan stops
 				// once a range starts below the current row.
 				for(i = mergeStart; i<mergeCount; i++){
-					Rectangle r = (Rectangle)mergeRect[i];
+					Rectangle r = mergeRect[i];
 					if(r.X <= cellSizeX && r.Width >= cellSizeX
 						&& r.Y <= cellSizeY && r.Height >= cellSizeY)
 					{
@@ -2803,7 +2803,7 @@ namespace JalvoRia.VBReport
 				cellEndY = cellSizeY;
 				int lineArea = 0;
 				for(i = mergeStart; i < mergeCount; i++){
-					Rectangle r = (Rectangle)mergeRect[i];
+					Rectangle r = mergeRect[i];
 					if(lineArea < r.Height){
 						lineArea = r.Height;
 					}
@@ -2826,7 +2826,7 @@ namespace JalvoRia.VBReport
 					{
 						// 縦または横両方に結合している場合もやる
 						for(j=vd.dataCount-1; j>=0; j--){
-							CellData c = (CellData)vd.cellData[j];
+							CellData c = vd.cellData[j];
 							if(c.start.X == r.X && c.start.Y == r.Y){
 								break;
 							}
@@ -2834,7 +2834,7 @@ namespace JalvoRia.VBReport
 						if(j < 0 || j >= vd.cellData.Count){
 							continue;
 						}
-						CellData cd = (CellData)vd.cellData[j];
+						CellData cd = vd.cellData[j];
 						Seek(cd.pos,SeekOrigin.Begin);
 						Read(ref attrIndex);
 						CellAttrInfo ci2 = vd.attrInfo[attrIndex].CopyTo();
@@ -3246,7 +3246,7 @@ namespace JalvoRia.VBReport
 					{
 						// 縦または横両方に結合している場合もやる
 						for(j=vd.dataCount-1; j>=0; j--){
-							CellData c = (CellData)vd.cellData[j];
+							CellData c = vd.cellData[j];
 							if(c.start.X == mergeRect[i].X && c.start.Y == mergeRect[i].Y){
 								break;
 							}
@@ -3337,7 +3337,7 @@ namespace JalvoRia.VBReport
 			do {
 				cn = 0;
 				for(int i=formulaStrings.Count - 1; i>=0 ; i--){
-					CellPosition cp = (CellPosition)formulaStrings[i];
+					CellPosition cp = formulaStrings[i];
 					exForm.SetReferenceCell(cp.sx, cp.sy);
 					exForm.SetRangeNameTable(rangeNameTable);
 					object obj = exForm.Parse(cp.CellString);
@@ -3361,8 +3361,8 @@ namespace JalvoRia.VBReport
 			if(index >= reportInfoArray.Count){
 				return;
 			}
-			ReportInfo ri = (ReportInfo)reportInfoArray[index];
-			ViewData vd = (ViewData)viewDataArray[index];
+			ReportInfo ri = reportInfoArray[index];
+			ViewData vd = viewDataArray[index];
 			if(xlsxCore == null){
 				xlsxCore = new JalvoRia.VBReport.Xlsx.XlsxCore(coreCheckWord);
 				// Cleared before ReadBook so variable names in the saved page stay as they are.
@@ -3592,7 +3592,7 @@ namespace JalvoRia.VBReport
 						}
 
 						for(int k=limit-1; k >=0; k--){
-							CellPosition cp = (CellPosition)formulaStrings[k];
+							CellPosition cp = formulaStrings[k];
 							if(cp.sx == column && cp.sy == row){
 								return false; // 数式だったら失敗扱いとする
 							}
@@ -3686,7 +3686,7 @@ namespace JalvoRia.VBReport
 				ci.fMergeCell = 0;
 
 				for(i = mergeStart; i<mergeCount; i++){
-					Rectangle r = (Rectangle)mergeRect[i];
+					Rectangle r = mergeRect[i];
 					if(r.X <= cellSizeX && r.Width >= cellSizeX
 						&& r.Y <= cellSizeY && r.Height >= cellSizeY)
 					{
@@ -3773,7 +3773,7 @@ namespace JalvoRia.VBReport
 				cellEndY = cellSizeY;
 				int lineArea = 0;
 				for(i = mergeStart; i < mergeCount; i++){
-					Rectangle r = (Rectangle)mergeRect[i];
+					Rectangle r = mergeRect[i];
 					if(lineArea < r.Height){
 						lineArea = r.Height;
 					}
@@ -3790,7 +3790,7 @@ namespace JalvoRia.VBReport
 					{
 						// 縦または横両方に結合している場合もやる
 						for(j=vd.dataCount-1; j>=0; j--){
-							CellData c = (CellData)vd.cellData[j];
+							CellData c = vd.cellData[j];
 							if(c.start.X == r.X && c.start.Y == r.Y){
 								break;
 							}
@@ -3798,7 +3798,7 @@ namespace JalvoRia.VBReport
 						if(j < 0 || j >= vd.cellData.Count){
 							continue;
 						}
-						CellData cd = (CellData)vd.cellData[j];
+						CellData cd = vd.cellData[j];
 						Seek(cd.pos, SeekOrigin.Begin);
 						Read(ref attrIndex);
 						// This writes to the shared attribute object itself, not a copy as in the
@@ -4185,7 +4185,7 @@ namespace JalvoRia.VBReport
 					{
 						// 縦または横両方に結合している場合もやる
 						for(j=vd.dataCount-1; j>=0; j--){
-							CellData c = (CellData)vd.cellData[j];
+							CellData c = vd.cellData[j];
 							if(c.start.X == mergeRect[i].X && c.start.Y == mergeRect[i].Y){
 								break;
 							}
@@ -4763,7 +4763,7 @@ namespace JalvoRia.VBReport
 			writer.WriteStartElement("cellTextInfoList");
 			writer.WriteAttributeString("Count", count.ToString());
 			for(int i=0; i<count; i++){
-				CellData cd = (CellData)vd.cellData[i]; // 属性
+				CellData cd = vd.cellData[i]; // 属性
 				writer.WriteStartElement("cellTextInfo");
 				Seek(cd.pos, SeekOrigin.Begin);
 				Read(ref cellAttrInfoIndex);

@@ -129,7 +129,7 @@ namespace JalvoRia.Xls
 			// if a second range was given.
 			if (sx == ex && sy == ey)
 			{
-				name1.cce = (short)(2 + 1 + 2 + 2);
+				name1.cce = 2 + 1 + 2 + 2;
 				name1.rgch[pos1 + 0] = 58;
 				Array.Copy(BitConverter.GetBytes((ushort)rk), 0, name1.rgch, pos1 + 1, 2);
 				Array.Copy(BitConverter.GetBytes((ushort)sy), 0, name1.rgch, pos1 + 3, 2);
@@ -137,7 +137,7 @@ namespace JalvoRia.Xls
 			}
 			else if (flg2 == false)
 			{
-				name1.cce = (short)(1 + 2 + 2 + 2 + 2 + 2);
+				name1.cce = 1 + 2 + 2 + 2 + 2 + 2;
 				name1.rgch[pos1] = 59;
 				Array.Copy(BitConverter.GetBytes((ushort)rk), 0, name1.rgch, pos1 + 1, 2);
 				Array.Copy(BitConverter.GetBytes((ushort)sy), 0, name1.rgch, pos1 + 3, 2);
@@ -150,9 +150,9 @@ namespace JalvoRia.Xls
 				// This branch is taken when two ranges are given. Its formula is a 3-byte header,
 				// two 11-byte range blocks and a 1-byte trailer, so cce is 3 + 11 + 11 + 1 = 26,
 				// and the trailer byte sits at offset 0x19 = 25.
-				name1.cce = (short)(3
+				name1.cce = 3
 					+ (1 + 2 + 2 + 2 + 2 + 2)
-					+ (1 + 2 + 2 + 2 + 2 + 2) + 1);
+					+ (1 + 2 + 2 + 2 + 2 + 2) + 1;
 
 				name1.rgch[pos1] = 41;
 				name1.rgch[pos1 + 1] = 0x17;
@@ -196,7 +196,7 @@ namespace JalvoRia.Xls
 					// 同一シート
 					if (name2.itab == name1.itab && name2.grbit == name1.grbit && name2.cch == name1.cch)
 					{
-						int size2 = (name2.rgch[0] & 1) != 0 ? (int)name2.cch * 2 : name2.cch;
+						int size2 = (name2.rgch[0] & 1) != 0 ? name2.cch * 2 : name2.cch;
 						if (XlsShared.ArrayEquals(name2.rgch, name1.rgch, size2 + 1))
 						{
 							XlsListNode nowNode = nameList.nowNode;
@@ -733,14 +733,14 @@ namespace JalvoRia.Xls
 											// A width and height of -1 mark a single cell. The
 											// loop below then treats the end as equal to the
 											// start.
-											Rectangle cPos = new Rectangle((int)oneData.sx, (int)oneData.sy,
-												oneData.nameType == 59 ? (int)oneData.ex : -1,
-												oneData.nameType == 59 ? (int)oneData.ey : -1);
+											Rectangle cPos = new Rectangle(oneData.sx, oneData.sy,
+												oneData.nameType == 59 ? oneData.ex : -1,
+												oneData.nameType == 59 ? oneData.ey : -1);
 											_range1.Add(cPos);
-											int sheetNoTmp = xlsBookData.nameInfo.IndexToSheetNo((int)oneData.sheetNo);
+											int sheetNoTmp = xlsBookData.nameInfo.IndexToSheetNo(oneData.sheetNo);
 											// If the index cannot be mapped to a sheet, the raw
 											// index is used as the sheet number.
-											if (sheetNoTmp < 0) sheetNoTmp = (int)oneData.sheetNo;
+											if (sheetNoTmp < 0) sheetNoTmp = oneData.sheetNo;
 											_sheetno.Add(sheetNoTmp);
 										}
 										break;

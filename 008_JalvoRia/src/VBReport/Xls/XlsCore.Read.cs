@@ -337,7 +337,7 @@ namespace JalvoRia.VBReport.Xls
 			{
 				IConditionalFormattingRule rule = f.GetRule(i);
 				ConditionalFormattingRule cr = new ConditionalFormattingRule();
-				cr.type = (int)rule.ConditionType.Id;
+				cr.type = rule.ConditionType.Id;
 				cr._operator = (int)rule.ComparisonOperation;
 				cr.formula = rule.Formula2 != null ? new string[] { rule.Formula1, rule.Formula2 } : new string[] { rule.Formula1 };
 				cr.priority = i + 1;

@@ -94,7 +94,7 @@ namespace JalvoRia.VBReport.Xls
 				pos.sx = pos.sy = pos.ex = pos.ey = -1;
 			}
 			si.name = s.ShapeName ?? "";
-			si.angle = (int)s.RotationDegree;
+			si.angle = s.RotationDegree;
 			si.lineColor = s.IsNoFill && s.LineStyle == LineStyle.None ? 0xFFFFFFFF : (uint)(s.LineStyleColor & 0xFFFFFF);
 			if (s.LineStyle == LineStyle.None)
 			{

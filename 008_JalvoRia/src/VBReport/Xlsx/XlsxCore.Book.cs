@@ -754,7 +754,7 @@ namespace JalvoRia.VBReport.Xlsx
                 cr._operator = 0;
                 if (rule.ConditionType == ConditionType.CellValueIs)
                 {
-                    switch ((ComparisonOperator)rule.ComparisonOperation)
+                    switch (rule.ComparisonOperation)
                     {
                         case ComparisonOperator.Between: cr._operator = 2; break;
                         case ComparisonOperator.Equal: cr._operator = 5; break;

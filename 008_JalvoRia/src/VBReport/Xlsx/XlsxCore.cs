@@ -116,7 +116,7 @@ namespace JalvoRia.VBReport.Xlsx
 
 				shapeData.lineCap = (draw.ln.cap != null ? ST_LineCapValues.GetIndex(draw.ln.cap) : 0);
 				if (draw.ln.isNoFill) {
-					shapeData.lineColor = (int)(-1);
+					shapeData.lineColor = -1;
 				}
 				else if (draw.ln.solidFill.schemeClr_val != 0) {
 					shapeData.lineColor = (int)GetSchemeColor(Tools.GetColorRGB(GetThemeSchemeColorFromIndex(draw.ln.solidFill.schemeClr_val)), draw.ln.solidFill.schemeClr_lumMod_val, draw.ln.solidFill.schemeClr_lumOff_val, draw.ln.solidFill.schemeClr_shade_val);
@@ -137,7 +137,7 @@ namespace JalvoRia.VBReport.Xlsx
 				shapeData.lineWidth = (draw.ln.w == 0 ? 9525 : draw.ln.w);
 				// The rotation is stored in 60000ths of a degree, so 5400000 gives 90. Any
 				// fraction of a degree is truncated.
-				shapeData.angle = draw.xfrm_rot != 0 ? (int)draw.xfrm_rot/60000 : 0;
+				shapeData.angle = draw.xfrm_rot != 0 ? draw.xfrm_rot/60000 : 0;
 				shapeData.flipH = draw.isFlipH;
 				shapeData.flipV = draw.isFlipV;
 				shapeData.drawType = (int)draw.DrawType;
@@ -712,7 +712,7 @@ namespace JalvoRia.VBReport.Xlsx
 
 			errorNo = ErrorNo.NC;
 
-			CT_font cFont = xlsxBookInfo.xlsxBookData.GetFont((UInt32)0);
+			CT_font cFont = xlsxBookInfo.xlsxBookData.GetFont(0);
 			if (cFont != null) {
 				FontKey fontKey = cFont.fontKey;
 				xlsxBookInfo.defaultFontPoint = fontKey.attr.sz;
