@@ -1617,7 +1617,7 @@ namespace JalvoRia.VBReport
 					if(!si.isNoFill){
 						// A half-transparent fill overrides the fill effect with style 5.
 						if(si.isHalfCls){
-							shapeInfo.shapeFill.style = 5;
+							shapeInfo.shapeFill.style = (uint)FillType.None;
 						} else {
 							shapeInfo.shapeFill.style = (uint)si.fillEffect;
 						}
@@ -2157,7 +2157,7 @@ namespace JalvoRia.VBReport
 					
 					if(!si.isNoFill){
 						if(si.isHalfCls){
-							shapeInfo.shapeFill.style = 5;
+							shapeInfo.shapeFill.style = (uint)FillType.None;
 						} else {
 							shapeInfo.shapeFill.style = (uint)si.fillEffect;
 						}

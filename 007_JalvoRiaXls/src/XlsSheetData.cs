@@ -13,7 +13,7 @@ namespace JalvoRia.Xls
 		{
 			//エラー対処 Temporaryブック, Sheet対応
 			if (xlsBookData == null || xlsBookData.baseXlsStorage == null)
-				return -3;
+				return (int)RetNum.ERR_FILENOTOPEN;
 
 			byte[] tmp = null;
 
@@ -56,7 +56,7 @@ namespace JalvoRia.Xls
 				}
 
 				// エラー処理
-				if (sy < 0 || ey > 65536)
+				if (sy < 0 || ey > XlsShared.XLS_MAXROW)
 					return -32;
 				if (sx < 0 || ex > 256)
 					return -32;
@@ -84,7 +84,7 @@ namespace JalvoRia.Xls
 				}
 
 				// エラー処理
-				if (sy2 < 0 || ey2 > 65536)
+				if (sy2 < 0 || ey2 > XlsShared.XLS_MAXROW)
 					return -32;
 				if (sx2 < 0 || ex2 > 256)
 					return -32;
