@@ -183,8 +183,8 @@ namespace JalvoRia.Xlsx
                             String.Compare(entry.fileName, 0, "sheet", 0, 5) == 0 &&
                             entry.fileName.EndsWith(".xml") && comment.StartsWith("xl/worksheets/"))
                         {
-                            int loop = entry.fileName.Length;
-                            if (String.Compare(entry.fileName, loop - 4, ".xml", 0, 4) == 0)
+                            int nameLength = entry.fileName.Length;
+                            if (String.Compare(entry.fileName, nameLength - 4, ".xml", 0, 4) == 0)
                             {
                                 entry.searchStream = new TemporaryFile(temporaryPath);
                                 entry.searchStream.Create(false);
@@ -436,8 +436,7 @@ namespace JalvoRia.Xlsx
         {
             if (serialTable.ContainsKey(filePath))
             {
-                Dictionary<string, int> d = serialTable;
-                return ++d[filePath];
+                return ++serialTable[filePath];
             }
 
             int serialNo = 0;
