@@ -60,7 +60,7 @@ namespace JalvoRia.Xlsx
             {
                 if (!String.IsNullOrEmpty(password))
                 {
-                    byte[] hedder = new byte[2];
+                    byte[] header = new byte[2];
                     try
                     {
                         using (FileStream readStream = new FileStream(fileName, FileMode.Open, FileAccess.Read))
@@ -69,7 +69,7 @@ namespace JalvoRia.Xlsx
                             {
                                 return false;
                             }
-                            readStream.Read(hedder, 0, 2);
+                            readStream.Read(header, 0, 2);
                         }
                     }
                     catch
@@ -77,7 +77,7 @@ namespace JalvoRia.Xlsx
                         return false;
                     }
 
-                    if (String.Compare(Encoding.GetEncoding("shift_jis").GetString(hedder), "ﾐﾏ") == 0)
+                    if (String.Compare(Encoding.GetEncoding("shift_jis").GetString(header), "ﾐﾏ") == 0)
                     {
                         Crypt crypt = new Crypt();
 
@@ -183,8 +183,8 @@ namespace JalvoRia.Xlsx
                             String.Compare(entry.fileName, 0, "sheet", 0, 5) == 0 &&
                             entry.fileName.EndsWith(".xml") && comment.StartsWith("xl/worksheets/"))
                         {
-                            int loop = entry.fileName.Length;
-                            if (String.Compare(entry.fileName, loop - 4, ".xml", 0, 4) == 0)
+                            int nameLength = entry.fileName.Length;
+                            if (String.Compare(entry.fileName, nameLength - 4, ".xml", 0, 4) == 0)
                             {
                                 entry.searchStream = new TemporaryFile(temporaryPath);
                                 entry.searchStream.Create(false);
@@ -436,8 +436,7 @@ namespace JalvoRia.Xlsx
         {
             if (serialTable.ContainsKey(filePath))
             {
-                Dictionary<string, int> d = serialTable;
-                return ++d[filePath];
+                return ++serialTable[filePath];
             }
 
             int serialNo = 0;
