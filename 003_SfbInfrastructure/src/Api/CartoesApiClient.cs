@@ -15,12 +15,12 @@ namespace Sfb.Infrastructure.Api;
 /// depende da abreviatura da empresa e, com <c>Config.ApiSandbox=1</c>, do ambiente de testes.</summary>
 public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
 {
-    private readonly HttpClient mu;
-    private readonly IRepositoryConfigs mv;
-    private readonly IRepositoryGeral mw;
-    private readonly ICartoesSessaoStore mx;
-    private readonly CartoesApiOptions my;
-    private readonly ILogWriter? mz;
+    private readonly HttpClient _http;
+    private readonly IRepositoryConfigs _configs;
+    private readonly IRepositoryGeral _geral;
+    private readonly ICartoesSessaoStore _sessao;
+    private readonly CartoesApiOptions _options;
+    private readonly ILogWriter? _log;
 
     /// <summary>O débito cuja confirmação não chegou a ler. Não se assume se o cartão foi ou
     /// não debitado.</summary>
@@ -30,7 +30,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
 
     public CartoesApiClient(HttpClient http, IRepositoryConfigs configs, IRepositoryGeral geral,
         ICartoesSessaoStore sessao, CartoesApiOptions options, ILogWriter? log = null) =>
-        (mu, mv, mw, mx, my, mz) = (http, configs, geral, sessao, options, log);
+        (_http, _configs, _geral, _sessao, _options, _log) = (http, configs, geral, sessao, options, log);
 
     /// <summary>Do ponto de vista de rede e configuração. Há equipamento ativo só quando houver
     /// um token.</summary>
@@ -102,7 +102,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
     /// A stored device without a token reads as not activated.
     /// </summary>
     public async Task<CartaoDispositivo?> DispositivoAsync(CancellationToken ct = default) =>
-        await TokenAsync(ct) is null ? null : await mx.LerDispositivoAsync(ct);
+        await TokenAsync(ct) is null ? null : await _sessao.LerDispositivoAsync(ct);
 
     /// <summary>Troca o código de ativação por um token e guarda-o com o dispositivo.</summary>
     public async Task<CartaoDispositivo> AtivarAsync(string codigo, CancellationToken ct = default)
@@ -117,7 +117,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
             ["equipment"] = new JsonObject
             {
                 ["model"] = $"Windows {Environment.MachineName}",
-                ["app_version"] = my.VersaoApp,
+                ["app_version"] = _options.VersaoApp,
             },
         };
         // Activation has no token yet, so it calls EnviarAsync directly; SendAsync would throw
@@ -134,7 +134,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
             ? CartaoDispositivo.DeJson(identidade)
             : new CartaoDispositivo(0, "", 0, "");
 
-        await mx.GuardarAsync(token, dispositivo, ct);
+        await _sessao.GuardarAsync(token, dispositivo, ct);
         return dispositivo;
     }
 
@@ -148,11 +148,11 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
         var dispositivo = CartaoDispositivo.DeJson(objeto);
         // Lê-se o token outra vez: uma rotação em curso já o trocou, e gravar o anterior
         // desativaria o equipamento para o próximo acesso.
-        var token = await mx.LerTokenAsync(ct);
+        var token = await _sessao.LerTokenAsync(ct);
         // If the token was cleared meanwhile, for example by a revocation, nothing is written, so
         // verification cannot reactivate the equipment.
         if (token is { Length: > 0 })
-            await mx.GuardarAsync(token, dispositivo, ct);
+            await _sessao.GuardarAsync(token, dispositivo, ct);
         return dispositivo;
     }
 
@@ -172,7 +172,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
         }
         finally
         {
-            await mx.LimparAsync(ct);
+            await _sessao.LimparAsync(ct);
         }
     }
 
@@ -181,32 +181,32 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
     /// chave guardada passava a ganhar sem aviso a um token manual antigo.</summary>
     private async Task<string?> TokenAsync(CancellationToken ct)
     {
-        var guardado = await mx.LerTokenAsync(ct);
+        var guardado = await _sessao.LerTokenAsync(ct);
         if (!string.IsNullOrEmpty(guardado))
             return guardado;
 
-        var config = await mv.LerAsync(ct);
+        var config = await _configs.LerAsync(ct);
         var legado = config?.CardApiToken.Trim() ?? "";
         if (config is null || legado.Length == 0)
             return null;
 
         // The token is stored before the Config field is emptied. If the second write fails, the
         // next call finds the stored token first, so the token is never lost.
-        await mx.GuardarAsync(legado, null, ct);
-        await mv.GuardarAsync(config with { CardApiToken = "" }, ct);
-        if (mz is not null)
-            await mz.LogAsync("Passe Electronico", "Token manual migrado para armazenamento seguro", false, ct);
+        await _sessao.GuardarAsync(legado, null, ct);
+        await _configs.GuardarAsync(config with { CardApiToken = "" }, ct);
+        if (_log is not null)
+            await _log.LogAsync("Passe Electronico", "Token manual migrado para armazenamento seguro", false, ct);
         return legado;
     }
 
     /// <summary>Base do servidor; nula se faltar configurar a empresa ou se não for utilizável.</summary>
     private async Task<Uri?> BaseAsync(CancellationToken ct)
     {
-        var config = await mv.LerAsync(ct);
+        var config = await _configs.LerAsync(ct);
         if (config is null) return null;
         // A fixed base skips the company lookup, but a Config must still exist.
-        if (my.BaseFixa is { } fixa) return fixa;
-        var empresas = await mw.EmpresasAsync(ct);
+        if (_options.BaseFixa is { } fixa) return fixa;
+        var empresas = await _geral.EmpresasAsync(ct);
         var empresa = empresas.FirstOrDefault(e => e.Id == config.EmpresaId);
         return empresa is null || string.IsNullOrWhiteSpace(empresa.Abrev)
             ? null
@@ -249,7 +249,7 @@ public sealed class CartoesApiClient : ICartoesApi, ICartoesAtivacao
         timeout.CancelAfter(ApiV1Client.RequestTimeout);
         try
         {
-            response = await mu.SendAsync(request, timeout.Token);
+            response = await _http.SendAsync(request, timeout.Token);
             raw = await response.Content.ReadAsStringAsync(timeout.Token);
         }
         catch (OperationCanceledException) when (!ct.IsCancellationRequested)

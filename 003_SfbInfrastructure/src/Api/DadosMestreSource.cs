@@ -28,10 +28,10 @@ public sealed class DadosMestreSource
     static readonly byte[] Entropia = "SFB.sfbwin.dados.v1"u8.ToArray();
     public static readonly TimeSpan ReuseFor = TimeSpan.FromMinutes(2);
 
-    readonly ApiV1Client na;
-    readonly IDeviceSessionStore nb;
-    readonly IClock nc;
-    readonly string nd;
+    readonly ApiV1Client _client;
+    readonly IDeviceSessionStore _session;
+    readonly IClock _clock;
+    readonly string _caminhoCache;
     private readonly Lock _lock = new();
     private JsonObject? _dados;
     private DateTimeOffset? _loadedAt;
@@ -39,7 +39,7 @@ public sealed class DadosMestreSource
     private int _geracao;
 
     public DadosMestreSource(ApiV1Client client, IDeviceSessionStore session, IClock clock, string caminhoCache) =>
-        (na, nb, nc, nd) = (client, session, clock, caminhoCache);
+        (_client, _session, _clock, _caminhoCache) = (client, session, clock, caminhoCache);
 
     public DadosMestreSource(ApiV1Client client, IDeviceSessionStore session, IClock clock, AppPaths paths)
         : this(client, session, clock, paths.CacheDados) { }
@@ -70,9 +70,9 @@ public sealed class DadosMestreSource
         Invalidar();
         // The ETag is cleared before the file is deleted, so if the delete throws, the next
         // download still asks for everything.
-        await nb.GuardarDadosEtagAsync(null, ct);
-        if (File.Exists(nd))
-            File.Delete(nd);
+        await _session.GuardarDadosEtagAsync(null, ct);
+        if (File.Exists(_caminhoCache))
+            File.Delete(_caminhoCache);
         ApagarCacheLegado();
     }
 
@@ -81,7 +81,7 @@ public sealed class DadosMestreSource
         lock (_lock)
         {
             // Data loaded at 10:00:00 is reused until just before 10:02:00.
-            if (_dados is not null && _loadedAt is { } loadedAt && nc.Agora - loadedAt < ReuseFor)
+            if (_dados is not null && _loadedAt is { } loadedAt && _clock.Agora - loadedAt < ReuseFor)
                 return Task.FromResult(_dados);
             if (_pending is not null)
                 return _pending;
@@ -100,14 +100,14 @@ public sealed class DadosMestreSource
         var geracao = _geracao;
         try
         {
-            var etag = await nb.LerDadosEtagAsync(ct);
-            var response = await na.GetAsync("dados", etag, true, ct);
+            var etag = await _session.LerDadosEtagAsync(ct);
+            var response = await _client.GetAsync("dados", etag, true, ct);
             // Com 304 usa-se a cópia em disco; se não for legível, pede-se tudo de novo sem ETag.
             if (response.NotModified)
             {
                 if (await LerCacheAsync(ct) is { } emCache)
                     return GuardarSeAtual(emCache, geracao);
-                response = await na.GetAsync("dados", null, true, ct);
+                response = await _client.GetAsync("dados", null, true, ct);
             }
             var dados = response.DataMap;
             if (Atual(geracao))
@@ -115,7 +115,7 @@ public sealed class DadosMestreSource
                 await EscreverCacheAsync(dados, ct);
                 // The ETag is saved even if the cache write was swallowed. A later 304 with no
                 // readable cache falls back to the unconditional request above.
-                await nb.GuardarDadosEtagAsync(response.Etag, ct);
+                await _session.GuardarDadosEtagAsync(response.Etag, ct);
             }
             return GuardarSeAtual(dados, geracao);
         }
@@ -150,7 +150,7 @@ public sealed class DadosMestreSource
         lock (_lock)
         {
             _dados = dados;
-            _loadedAt = nc.Agora;
+            _loadedAt = _clock.Agora;
         }
         return dados;
     }
@@ -159,7 +159,7 @@ public sealed class DadosMestreSource
     {
         try
         {
-            var raw = await Dpapi.LerAsync(nd, Entropia, DataProtectionScope.CurrentUser, ct);
+            var raw = await Dpapi.LerAsync(_caminhoCache, Entropia, DataProtectionScope.CurrentUser, ct);
             return raw is null ? null : JsonNode.Parse(raw) as JsonObject;
         }
         catch (Exception ex) when (ex is IOException or JsonException or UnauthorizedAccessException
@@ -173,7 +173,7 @@ public sealed class DadosMestreSource
     {
         try
         {
-            await Dpapi.EscreverAsync(nd, Encoding.UTF8.GetBytes(dados.ToJsonString()), Entropia,
+            await Dpapi.EscreverAsync(_caminhoCache, Encoding.UTF8.GetBytes(dados.ToJsonString()), Entropia,
                 DataProtectionScope.CurrentUser, ct);
             ApagarCacheLegado();
         }
@@ -185,10 +185,10 @@ public sealed class DadosMestreSource
 
     private void ApagarCacheLegado()
     {
-        var legado = Path.ChangeExtension(nd, ".json");
+        var legado = Path.ChangeExtension(_caminhoCache, ".json");
         // The guard stops the real cache from being deleted when its own path already ends in
         // ".json".
-        if (legado != nd && File.Exists(legado))
+        if (legado != _caminhoCache && File.Exists(legado))
             File.Delete(legado);
     }
 }
