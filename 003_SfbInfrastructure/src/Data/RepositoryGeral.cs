@@ -52,16 +52,14 @@ public sealed class RepositoryGeral : IRepositoryGeral
     {
         await using SqliteConnection connection = await _db.AbrirAsync(ct);
         await using DbTransaction tx = await connection.BeginTransactionAsync(ct);
-        SqliteConnection connection2 = connection;
         CommandDefinition command = new CommandDefinition("DELETE FROM " + tabela.Nome, null, tx, null, null, CommandFlags.Buffered, ct);
-        await connection2.ExecuteAsync(command);
-        SqliteConnection connection3 = connection;
+        await connection.ExecuteAsync(command);
         string insert = tabela.Insert;
         // Passing a list makes Dapper run the insert once per element, and an empty list runs it
         // zero times.
         List<object> list = itens.Select<T, object>(tabela.Parametros).ToList();
         command = new CommandDefinition(insert, list, tx, null, null, CommandFlags.Buffered, ct);
-        await connection3.ExecuteAsync(command);
+        await connection.ExecuteAsync(command);
         await tx.CommitAsync(ct);
     }
 
@@ -72,12 +70,10 @@ public sealed class RepositoryGeral : IRepositoryGeral
     private async Task AtualizarAsync<T>(Tabela<T> tabela, T item, CancellationToken ct)
     {
         await using SqliteConnection connection = await _db.AbrirAsync(ct);
-        SqliteConnection connection2 = connection;
         string insert = tabela.Insert;
         object param = tabela.Parametros(item);
-        CancellationToken ct2 = ct;
-        CommandDefinition command = new CommandDefinition(insert, param, null, null, null, CommandFlags.Buffered, ct2);
-        await connection2.ExecuteAsync(command);
+        CommandDefinition command = new CommandDefinition(insert, param, null, null, null, CommandFlags.Buffered, ct);
+        await connection.ExecuteAsync(command);
     }
 
     public Task<IReadOnlyList<Comboio>> ComboiosAsync(CancellationToken ct = default(CancellationToken))

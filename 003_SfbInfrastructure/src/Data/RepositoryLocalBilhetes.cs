@@ -39,7 +39,7 @@ public sealed class RepositoryLocalBilhetes : IRepositoryLocalBilhetes
                 result = TipoBilhete.Bagagem;
                 break;
             default:
-                throw new ArgumentException("Unknown ticket type " + ((object)bilhete).GetType().Name, "bilhete");
+                throw new ArgumentException("Unknown ticket type " + bilhete.GetType().Name, "bilhete");
         }
         return result;
     }

@@ -31,7 +31,6 @@ public sealed class RepositoryLocalDepositos : IRepositoryLocalDepositos
     public async Task GuardarAsync(NovoDeposito deposito, CancellationToken ct = default)
     {
         await using SqliteConnection connection = await _db.AbrirAsync(ct);
-        SqliteConnection connection2 = connection;
         string sql = "INSERT OR IGNORE INTO depositos_pendentes (uuid, payload, comprovativo_path, anexos, estado, criado_em)\r\nVALUES (@uuid, @payload, @comprovativo, @anexos, 'pendente', @criado)";
         var param = new
         {
@@ -45,9 +44,8 @@ public sealed class RepositoryLocalDepositos : IRepositoryLocalDepositos
             }).ToArray()).ToJsonString(),
             criado = _clock.Agora.ToString("O", CultureInfo.InvariantCulture)
         };
-        CancellationToken ct2 = ct;
-        CommandDefinition command = new CommandDefinition(sql, param, null, null, null, CommandFlags.Buffered, ct2);
-        await connection2.ExecuteAsync(command);
+        CommandDefinition command = new CommandDefinition(sql, param, null, null, null, CommandFlags.Buffered, ct);
+        await connection.ExecuteAsync(command);
     }
 
     /// <summary>
@@ -65,15 +63,13 @@ public sealed class RepositoryLocalDepositos : IRepositoryLocalDepositos
     public async Task RemoverAsync(string uuid, CancellationToken ct = default(CancellationToken))
     {
         await using SqliteConnection connection = await _db.AbrirAsync(ct);
-        SqliteConnection connection2 = connection;
         string sql = "DELETE FROM depositos_pendentes WHERE uuid = @uuid";
         var param = new
         {
             uuid
         };
-        CancellationToken ct2 = ct;
-        CommandDefinition command = new CommandDefinition(sql, param, null, null, null, CommandFlags.Buffered, ct2);
-        await connection2.ExecuteAsync(command);
+        CommandDefinition command = new CommandDefinition(sql, param, null, null, null, CommandFlags.Buffered, ct);
+        await connection.ExecuteAsync(command);
     }
 
     /// <summary>
