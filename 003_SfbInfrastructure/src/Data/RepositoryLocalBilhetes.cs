@@ -88,8 +88,8 @@ public sealed class RepositoryLocalBilhetes : IRepositoryLocalBilhetes
         await using SqliteConnection connection = await _db.AbrirAsync(ct);
         // COUNT always yields one row, so index 0 exists. COALESCE turns the NULL sum of an empty
         // table into 0.
-        IReadOnlyList<ResumoVendas> reservations = await Linhas.ListarAsync(connection, "SELECT COUNT(*) AS quant, COALESCE(SUM(valor), 0) AS valor FROM " + tipo.Tabela(), (IDictionary<string, object> r) => new ResumoVendas(Linhas.Int(r, "quant"), Linhas.Real(r, "valor")), null, null, ct);
-        return reservations[0];
+        IReadOnlyList<ResumoVendas> resumos = await Linhas.ListarAsync(connection, "SELECT COUNT(*) AS quant, COALESCE(SUM(valor), 0) AS valor FROM " + tipo.Tabela(), (IDictionary<string, object> r) => new ResumoVendas(Linhas.Int(r, "quant"), Linhas.Real(r, "valor")), null, null, ct);
+        return resumos[0];
     }
 
     /// <summary>

@@ -98,26 +98,26 @@ public sealed class RepositoryLocalDepositos : IRepositoryLocalDepositos
     /// </summary>
     private static NovoDeposito DeLinha(IDictionary<string, object?> r)
     {
-        var jsonObject = System.Text.Json.Nodes.JsonNode.Parse(Linhas.Texto(r, "payload")) as System.Text.Json.Nodes.JsonObject ?? new System.Text.Json.Nodes.JsonObject();
-        if (System.Text.Json.Nodes.JsonNode.Parse(Linhas.TextoOuNulo(r, "anexos") ?? "[]") is not System.Text.Json.Nodes.JsonArray jsonArray)
+        var payload = System.Text.Json.Nodes.JsonNode.Parse(Linhas.Texto(r, "payload")) as System.Text.Json.Nodes.JsonObject ?? new System.Text.Json.Nodes.JsonObject();
+        if (System.Text.Json.Nodes.JsonNode.Parse(Linhas.TextoOuNulo(r, "anexos") ?? "[]") is not System.Text.Json.Nodes.JsonArray anexos)
         {
-            jsonArray = new System.Text.Json.Nodes.JsonArray();
+            anexos = new System.Text.Json.Nodes.JsonArray();
         }
         // The uuid is taken from its own column, not from the copy inside payload.
-        string text = Linhas.Texto(r, "uuid");
-        int valueOrDefault = global::Sfb.Domain.Common.Json.Inteiro(jsonObject["user_id"]).GetValueOrDefault();
-        int valueOrDefault2 = global::Sfb.Domain.Common.Json.Inteiro(jsonObject["conta_id"]).GetValueOrDefault();
+        string uuid = Linhas.Texto(r, "uuid");
+        int userId = global::Sfb.Domain.Common.Json.Inteiro(payload["user_id"]).GetValueOrDefault();
+        int contaId = global::Sfb.Domain.Common.Json.Inteiro(payload["conta_id"]).GetValueOrDefault();
         return new NovoDeposito(
-            text, 
-            valueOrDefault, 
-            valueOrDefault2, 
-            Enumerable.ToList(Enumerable.Select(jsonObject["envios"] as System.Text.Json.Nodes.JsonArray ?? new System.Text.Json.Nodes.JsonArray(), (System.Text.Json.Nodes.JsonNode? e) => global::Sfb.Domain.Common.Json.Inteiro(e).GetValueOrDefault())), 
-            global::Sfb.Domain.Common.Json.Numero(jsonObject["valor"]).GetValueOrDefault(), 
-            global::Sfb.Domain.Common.Json.TextoOuNulo(jsonObject["datadeposito"]) ?? "", 
-            global::Sfb.Domain.Common.Json.TextoOuNulo(jsonObject["numerotalao"]) ?? "", 
-            global::Sfb.Domain.Common.Json.TextoOuNulo(jsonObject["depositante"]) ?? "", 
-            global::Sfb.Domain.Common.Json.TextoOuNulo(jsonObject["detalhe"]), 
+            uuid, 
+            userId, 
+            contaId, 
+            Enumerable.ToList(Enumerable.Select(payload["envios"] as System.Text.Json.Nodes.JsonArray ?? new System.Text.Json.Nodes.JsonArray(), (System.Text.Json.Nodes.JsonNode? e) => global::Sfb.Domain.Common.Json.Inteiro(e).GetValueOrDefault())), 
+            global::Sfb.Domain.Common.Json.Numero(payload["valor"]).GetValueOrDefault(), 
+            global::Sfb.Domain.Common.Json.TextoOuNulo(payload["datadeposito"]) ?? "", 
+            global::Sfb.Domain.Common.Json.TextoOuNulo(payload["numerotalao"]) ?? "", 
+            global::Sfb.Domain.Common.Json.TextoOuNulo(payload["depositante"]) ?? "", 
+            global::Sfb.Domain.Common.Json.TextoOuNulo(payload["detalhe"]), 
             Linhas.Texto(r, "comprovativo_path"),
-            Enumerable.ToList(Enumerable.Select(Enumerable.OfType<System.Text.Json.Nodes.JsonObject>(jsonArray), a => new AnexoDeposito(global::Sfb.Domain.Common.Json.TextoOuNulo(a["path"]) ?? "", global::Sfb.Domain.Common.Json.TextoOuNulo(a["descricao"]) ?? ""))));
+            Enumerable.ToList(Enumerable.Select(Enumerable.OfType<System.Text.Json.Nodes.JsonObject>(anexos), a => new AnexoDeposito(global::Sfb.Domain.Common.Json.TextoOuNulo(a["path"]) ?? "", global::Sfb.Domain.Common.Json.TextoOuNulo(a["descricao"]) ?? ""))));
     }
 }
