@@ -54,7 +54,7 @@ public sealed class LoginService
     /// <see cref="Senha.AdminPadrao"/>.
     /// </summary>
     public static bool PrecisaMudarSenha(User user, string passwordUsada)
-        => user.Id == 1 && passwordUsada == Senha.AdminPadrao;
+        => user.Id == User.AdminLocalId && passwordUsada == Senha.AdminPadrao;
 
     /// <summary>
     /// Troca a senha local do próprio operador. Valida a atual, exige 6+ caracteres e
@@ -87,7 +87,7 @@ public sealed class LoginService
     /// </summary>
     public async Task<Result<User>> ReporSenhaAsync(int operadorId, int alvoId, CancellationToken ct = default)
     {
-        if (operadorId != 1)
+        if (operadorId != User.AdminLocalId)
             return Result<User>.Falha(ReposicaoNaoAutorizada, "only the local admin resets passwords");
 
         var alvo = await users.PorIdAsync(alvoId, ct);

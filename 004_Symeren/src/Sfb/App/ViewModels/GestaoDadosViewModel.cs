@@ -172,7 +172,7 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
     /// <summary>O texto do botão conforme a linha: marcar LIVRE/VENDIDO ou bloquear/desbloquear.</summary>
     public string TextoAlternar => LinhaSelecionada?.Origem switch
     {
-        Camarote c => c.Estado == 1 ? Strings.GestaoMarcarVendido : Strings.GestaoMarcarLivre,
+        Camarote c => c.Estado == Camarote.Livre ? Strings.GestaoMarcarVendido : Strings.GestaoMarcarLivre,
         User u => u.Bloqueado ? Strings.GestaoDesbloquear : Strings.GestaoBloquear,
         _ => Strings.GestaoMudarEstado
     };
@@ -180,7 +180,7 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
     /// <summary>Explica porque um utilizador não pode ser bloqueado (a própria conta ou o admin).</summary>
     public string AvisoAlternar => LinhaSelecionada?.Origem is User u
         ? PodeBloquear(u) ? ""
-        : u.Id == 1 ? Strings.GestaoNaoBloquearAdmin : Strings.GestaoNaoBloquearProprio
+        : u.Id == User.AdminLocalId ? Strings.GestaoNaoBloquearAdmin : Strings.GestaoNaoBloquearProprio
         : "";
 
     private bool PodeBloquear(User u) => u.PodeSerBloqueadoPor(_sessao.Atual?.Id ?? 0);
@@ -293,7 +293,7 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
         // Only state 2 shows as sold. Any other value is shown as free.
         _camarotes.Linhas = [.. (await _geral.CamarotesAsync()).Select(c => Nova(c.Id, c.Nome,
             numeros.TryGetValue(c.ComboioId, out var numero) ? numero : c.ComboioId,
-            c.Estado == 2 ? Strings.GestaoVendido : Strings.GestaoLivre) with { Origem = c })];
+            c.Estado == Camarote.Vendido ? Strings.GestaoVendido : Strings.GestaoLivre) with { Origem = c })];
         _tiposComboio.Linhas = [.. tipos.Select(t => Nova(t.Id, t.Nome,
             Juntar(t.Lugarclasse1, t.Lugarclasse2, t.Lugarclasse3)))];
         _classesBagagem.Linhas = [.. (await _geral.ClassesBagagemAsync()).Select(c => Nova(
@@ -515,7 +515,7 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
     /// Only the operator with session id 1 sees the button. Each target user must still pass
     /// PodeTerSenhaRepostaPor.
     /// </summary>
-    public bool PodeReporSenhaTabela => Selecionado == _utilizadores && _sessao.Atual?.Id == 1;
+    public bool PodeReporSenhaTabela => Selecionado == _utilizadores && _sessao.Atual?.Id == User.AdminLocalId;
 
     private bool PodeReporSenha()
         => Livre && LinhaSelecionada?.Origem is User u && u.PodeTerSenhaRepostaPor(_sessao.Atual?.Id ?? 0);
@@ -540,7 +540,7 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
             $"Falha ao repor a senha do utilizador {alvo.Email}", Strings.GestaoSenhaRepostaFalhou);
     }
 
-    private static string NomeEstado(Camarote c) => c.Estado == 2 ? Strings.GestaoVendido : Strings.GestaoLivre;
+    private static string NomeEstado(Camarote c) => c.Estado == Camarote.Vendido ? Strings.GestaoVendido : Strings.GestaoLivre;
     private static string NomeEstado(User u) => u.Bloqueado ? Strings.GestaoBloqueado : Strings.GestaoAtivo;
 
     /// <summary>

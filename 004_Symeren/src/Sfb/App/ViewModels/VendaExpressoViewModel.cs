@@ -47,8 +47,8 @@ public sealed partial class VendaExpressoViewModel : VendaPassageiroViewModelBas
     }
 
     protected override IReadOnlyList<DetalheComboio> DetalhesComboio(Comboio comboio, TiposComboio tipo)
-        => Classes.Select(c => c.Id != 1
-            ? Linha("🛏\uFE0F", c.Nome, _camarotes.Count(k => k.Estado == 1))
+        => Classes.Select(c => c.Id != ClasseExpresso.PrimeiraClasse
+            ? Linha("🛏\uFE0F", c.Nome, _camarotes.Count(k => k.Estado == Domain.Models.Camarote.Livre))
             : Linha("💺", c.Nome, Lugares.Livres(comboio, tipo, ClasseExpresso.PrimeiraClasse)))
             .ToList();
 
@@ -57,7 +57,7 @@ public sealed partial class VendaExpressoViewModel : VendaPassageiroViewModelBas
     /// <summary>
     /// Class Id 2 is the cabin class. It decides which map is shown and how the sale is saved.
     /// </summary>
-    private bool Camarote => Classe?.Id == 2;
+    private bool Camarote => Classe?.Id == ClasseExpresso.Camarote;
 
     protected override void CalcularResumo()
     {
@@ -102,7 +102,7 @@ public sealed partial class VendaExpressoViewModel : VendaPassageiroViewModelBas
                 // is not Esgotado.
                 var estado = c.Nome == _assento.Lugar && _assento != AssentoExpresso.Esgotado
                     ? EstadoLugar.Selecionado
-                    : c.Estado == 1 ? EstadoLugar.Livre : EstadoLugar.Ocupado;
+                    : c.Estado == Domain.Models.Camarote.Livre ? EstadoLugar.Livre : EstadoLugar.Ocupado;
                 // O estado do camarote não fica só na cor: a dica escreve-o, para
                 // que a leitura não dependa da visão das cores.
                 return new LugarMapa(c.Nome, estado, Dica(Strings.CamaroteDica, c.Nome, estado), true);

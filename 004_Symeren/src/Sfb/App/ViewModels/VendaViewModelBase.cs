@@ -24,7 +24,7 @@ public abstract partial class VendaViewModelBase : PaginaViewModel, IVendaAtalho
     /// card service is absent or unavailable.
     /// </summary>
     private static readonly IReadOnlyList<Opcao> SemCartao =
-        [.. Catalogos.TiposPagamento.Where(t => t.Id != 3)];
+        [.. Catalogos.TiposPagamento.Where(t => t.Id != PagamentoCartao.TipoPagamentoId)];
 
     protected VendaViewModelBase(ServicosVenda servicos)
     {
@@ -349,7 +349,7 @@ public abstract partial class VendaViewModelBase : PaginaViewModel, IVendaAtalho
                 return;
             }
 
-            if (TipoPagamento?.Id == 3)
+            if (TipoPagamento?.Id == PagamentoCartao.TipoPagamentoId)
             {
                 // Sem débito (desistência ou recusa) não há venda; o erro já ficou no ecrã.
                 MovimentoAtual = await DebitarCartaoAsync(bilhete.Valor);
