@@ -32,7 +32,7 @@ public interface ICartoesSessaoStore
 /// Os movimentos de cartao do dia que estao nesta base, guardados como chegaram do servidor —
 /// conta pendente de entrada e valor debitado, quando o registo pediu debito na conta. A consulta
 /// le daqui quando o servidor de cartoes nao responde, e o fecho envia-os a factura, sem pedir nada
-/// ao servidor outra vez (sec. 10, 15).
+/// ao servidor outra vez.
 /// </summary>
 public interface IRepositoryMovimentosCartao
 {
@@ -40,7 +40,7 @@ public interface IRepositoryMovimentosCartao
     /// e a numeracao do tipo na empresa — a mesma chave da tabela <c>bilhete</c> e da tabela de
     /// hashes — assim o fecho le os movimentos sem saber qual a chave do bilhete nesta base. O
     /// utilizador fica registado para, na transferencia de dias, o tablet enviar cada movimento com
-    /// quem o fez (sec. 15).</summary>
+    /// quem o fez.</summary>
     Task GuardarAsync(TipoBilhete tipo, string numeroBilhete, MovimentoCartao movimento, int userId, CancellationToken ct = default);
 
     /// <summary>Os movimentos guardados, por ordem de chegada, com o tipo e o numero do bilhete a que

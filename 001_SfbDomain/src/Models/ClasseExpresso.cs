@@ -1,8 +1,8 @@
 namespace Sfb.Domain.Models;
 
 /// <summary>
-/// A classe do lugar do Expresso — 1 primeira, 2 camarote (sec. 5, Bilhetes expresso). Vive no
-/// dominio para o mapper do fecho (ja no cartao de requisicao, sec. 6) a ler sem depender da
+/// A classe do lugar do Expresso — 1 primeira, 2 camarote. Vive no
+/// dominio para o mapper do fecho (ja no cartao de requisicao) a ler sem depender da
 /// superficie grafica — aqui formavam uma cadeia que tambem liga a impressao,
 /// sem o dominio poder apontar para la.
 /// </summary>

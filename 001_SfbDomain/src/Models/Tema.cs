@@ -1,7 +1,7 @@
 namespace Sfb.Domain.Models;
 
 /// <summary>
-/// O tema da cara do programa (sec. 9 — tabela local <c>config</c>).
+/// O tema da cara do programa (tabela local <c>config</c>).
 /// <c>Sistema</c> deixa ao sistema operativo a decisao entre claro e escuro.
 /// </summary>
 public enum Tema

@@ -1,7 +1,7 @@
 namespace Sfb.Domain.Models;
 
 /// <summary>
-/// O tipo do passageiro — regular (ADULTO/CRIANCA) e expresso (sec. 4, 5). Vive no dominio
+/// O tipo do passageiro — regular (ADULTO/CRIANCA) e expresso. Vive no dominio
 /// ao lado de ClasseExpresso — e fonte de mais do que a impressao (triagem do fecho).
 /// Os valores correspondem ao nome usado na base de dados (tabela <c>tipopass</c>).
 /// </summary>
