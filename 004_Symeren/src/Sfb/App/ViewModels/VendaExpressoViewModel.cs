@@ -110,7 +110,7 @@ public sealed partial class VendaExpressoViewModel : VendaPassageiroViewModelBas
             .ToList();
 
         // Duas linhas, e colunas calculadas em vez de fixadas no código.
-        ColunasCamarotes = Math.Max((CamarotesMapa.Count + 2 - 1) / LinhasCamarotes, ColunasMinimas);
+        ColunasCamarotes = Math.Max((CamarotesMapa.Count + LinhasCamarotes - 1) / LinhasCamarotes, ColunasMinimas);
         // The selected cabin counts as free in the summary.
         int livres = CamarotesMapa.Count(c => c.Estado != EstadoLugar.Ocupado);
         CamarotesResumo = string.Format(Strings.VendaCamarotesResumo, livres, CamarotesMapa.Count - livres);
