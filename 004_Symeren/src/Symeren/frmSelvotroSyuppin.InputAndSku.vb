@@ -327,9 +327,7 @@ Partial Public Class frmSelvotroSyuppin
         txtInput.Text = ""
         txtSKU.Text = ""
         txtKakaku.Text = ""
-        '20080601 Task_No.070 コメント  START
         setCommentTag()
-        '20080601 Task_No.070 コメント  END
         If SiireDefaultIndex < 0 Then
             cmbSiire.Text = ""
         End If

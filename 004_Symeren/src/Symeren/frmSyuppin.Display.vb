@@ -592,7 +592,7 @@ Partial Public Class frmSyuppin
             cmbShipGroup.Enabled = False
         End If
 
-        'デフォルトで高額商品のみ出品を有効にする #166
+        'デフォルトで高額商品のみ出品を有効にする
         Call HighPriceOnlyCheck()
 
     End Sub
