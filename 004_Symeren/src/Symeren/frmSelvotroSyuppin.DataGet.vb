@@ -187,8 +187,8 @@ Partial Public Class frmSelvotroSyuppin
                         SGI.GD.ExhibitRanking = SGI.GI.GoodsOtherSeller.SalesRank1
                         SGI.GD.CurrentRanking = SGI.GI.GoodsOtherSeller.SalesRank1
                         ' Example: 3 used, 2 new and 1 collector offers show 6.
-                        Dim nsuz As Integer = SGI.GI.GoodsOtherSeller.UsedQuantity + SGI.GI.GoodsOtherSeller.NewQuantity + SGI.GI.GoodsOtherSeller.CollectorQuantity
-                        SGI.総出品数 = CStr(nsuz)
+                        Dim totalListings As Integer = SGI.GI.GoodsOtherSeller.UsedQuantity + SGI.GI.GoodsOtherSeller.NewQuantity + SGI.GI.GoodsOtherSeller.CollectorQuantity
+                        SGI.総出品数 = CStr(totalListings)
 
                         ' Shown as an optional "A" when Amazon holds the cart, then price, "+",
                         ' shipping and the point text, e.g. "A1200+0".
@@ -310,11 +310,11 @@ Partial Public Class frmSelvotroSyuppin
                     ' and also counts as a fetch failure.
                     If SGI.価格 Is Nothing OrElse Not IsNumeric(SGI.価格) _
                         OrElse (SGI.PC IsNot Nothing AndAlso SGI.PC.status <> "Success") Then
-                        Dim sknm As String = ""
+                        Dim priceStatus As String = ""
                         If SGI.PC IsNot Nothing Then
-                            sknm = SGI.PC.status
+                            priceStatus = SGI.PC.status
                         End If
-                        If SGI.isNotCompare OrElse sknm = "NoBuyableOffers" OrElse sknm = "AdoptDefaultPrice" Then
+                        If SGI.isNotCompare OrElse priceStatus = "NoBuyableOffers" OrElse priceStatus = "AdoptDefaultPrice" Then
                             isPriceNg = True
                             row.DefaultCellStyle.BackColor = Color.GreenYellow
                         Else
