@@ -314,7 +314,6 @@ Partial Public Class frmMain
                     UtilSymeren.OldStartPGName = ""
                     UtilSymeren.StartVersionUp()
 
-                    Dim p As New Process
                     Process.Start(strPG)
 
                     End

@@ -22,7 +22,7 @@ Partial Public Class frmMain
         ToolStripMenuItem2.Click, ToolStripMenuItem3.Click, ToolStripMenuItem4.Click, ToolStripMenuItem5.Click
         Try
             Dim item As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
-            FolderName = item.Text.ToString.Split(":")(1).Split(" ")(1).Replace("　の価格に戻す。", "").Replace("/", "")
+            FolderName = item.Text.Split(":")(1).Split(" ")(1).Replace("　の価格に戻す。", "").Replace("/", "")
             If FolderName = "" Then
                 MsgBox("バックアップが無い場所を選びました。バックアップの日付が表示してある場所を選択してください。", MsgBoxStyle.OkOnly, "せど楽")
             Else
