@@ -1,4 +1,4 @@
-// Stand-in for the vendor's servers of the main program (004_Symeren): the backend that forwards Amazon
+// Stand-in for the vendor's servers of the main program (Symeren): the backend that forwards Amazon
 // feeds, reports and look-ups (UtilAzure.AZURE_DOMAIN and the two Azure Functions), its web servers
 // (licence file — always refused —, operation log, version files, RSS feed, notice pages, remote control,
 // kill switch, mail relay) and a mail server pair (SMTP + POP3). Everything listens on 127.0.0.1 only and
@@ -16,7 +16,7 @@
 // Mail: a mail sent over SMTP to x@y is stored in DIR/mail/x@y/*.eml and read back over POP3 by logging in
 // as x@y (or as x). Any password is accepted; no TLS; line endings are kept byte for byte.
 // The program reaches this server through its appSettings key VendorServer (srk.exe.config, from
-// 004_Symeren/src/App.config; empty = the hosts as written): with value http://127.0.0.1:5091/ every
+// Symeren/App.config; empty = the hosts as written): with value http://127.0.0.1:5091/ every
 // vendor URL https://<host>/<path> becomes http://127.0.0.1:5091/<host>/<path>.
 // Marketplace data (filled by a run or a test): DIR/market/catalog.json and DIR/market/<SellerID>/*.json,
 // see Market.cs. Web files: DIR/web/<host>/<path>, else the seed in web/ beside this file.

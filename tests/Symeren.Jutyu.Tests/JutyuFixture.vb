@@ -26,7 +26,7 @@ Public Class JutyuFixture
 
     Public Sub New()
         ShippedSchema.CreateDatabase(WorkDir)
-        File.Copy(Path.Combine(TestFolders.RepoRoot(), "004_Symeren", "src", "Symeren", "SymerenReport.xls"), Path.Combine(WorkDir, "SymerenReport.xls"))
+        File.Copy(Path.Combine(TestFolders.RepoRoot(), "Symeren", "Symeren", "SymerenReport.xls"), Path.Combine(WorkDir, "SymerenReport.xls"))
         Environment.CurrentDirectory = WorkDir
 
         Parameters.Init()

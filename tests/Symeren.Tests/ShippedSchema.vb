@@ -12,7 +12,7 @@ Public Module ShippedSchema
         Directory.CreateDirectory(folder)
         Using con As New SqliteConnection("Data Source=" & Path.Combine(folder, "SymerenDatabase.mdb") & ";Version=3")
             con.Open()
-            Using cmd As New SqliteCommand(File.ReadAllText(Path.Combine(TestFolders.RepoRoot(), "004_Symeren", "src", "Symeren", "DataBase", "SymerenDatabase.sql")), con)
+            Using cmd As New SqliteCommand(File.ReadAllText(Path.Combine(TestFolders.RepoRoot(), "Symeren", "Symeren", "DataBase", "SymerenDatabase.sql")), con)
                 cmd.ExecuteNonQuery()
             End Using
         End Using
