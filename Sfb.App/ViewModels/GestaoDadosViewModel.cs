@@ -245,12 +245,7 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
             // LerAsync assigns the sets one by one. If a read throws part-way through, the sets
             // already assigned keep their new rows and the rest keep what they had before.
             await LerAsync();
-            // If the screen was blocked during the read, the rows are discarded again.
-            if (geracao != _geracao)
-            {
-                if (!Autorizado) Bloquear();
-                return;
-            }
+            if (Descartado(geracao)) return;
             // The state is set only after every set is read, because it depends on the row count
             // of the selected set.
             AtualizarEstado();
@@ -258,14 +253,21 @@ public sealed partial class GestaoDadosViewModel : PaginaViewModel
         }
         catch (Exception ex)
         {
-            if (geracao != _geracao)
-            {
-                if (!Autorizado) Bloquear();
-                return;
-            }
+            if (Descartado(geracao)) return;
             MensagemErro = ex.Message;
             Estado = ControllerState.Error;
         }
+    }
+
+    /// <summary>
+    /// True when the screen was blocked while a load ran. Its rows are then cleared again, unless the
+    /// screen was authorised since, when the newer load sets them.
+    /// </summary>
+    private bool Descartado(int geracao)
+    {
+        if (geracao == _geracao) return false;
+        if (!Autorizado) Bloquear();
+        return true;
     }
 
     private async Task LerAsync()

@@ -106,7 +106,7 @@ public sealed class DadosMestreSource
             if (response.NotModified)
             {
                 if (await LerCacheAsync(ct) is { } emCache)
-                    return GuardarSeAtual(emCache, geracao);
+                    return Guardar(emCache, geracao);
                 response = await _client.GetAsync("dados", null, true, ct);
             }
             var dados = response.DataMap;
@@ -117,7 +117,7 @@ public sealed class DadosMestreSource
                 // readable cache falls back to the unconditional request above.
                 await _session.GuardarDadosEtagAsync(response.Etag, ct);
             }
-            return GuardarSeAtual(dados, geracao);
+            return Guardar(dados, geracao);
         }
         finally
         {
@@ -135,22 +135,16 @@ public sealed class DadosMestreSource
         lock (_lock) return geracao == _geracao;
     }
 
-    private JsonObject GuardarSeAtual(JsonObject dados, int geracao)
+    /// <summary>Keeps the data unless Invalidar ran since its download began.</summary>
+    private JsonObject Guardar(JsonObject dados, int geracao)
     {
         lock (_lock)
         {
             if (geracao == _geracao)
-                Guardar(dados);
-        }
-        return dados;
-    }
-
-    private JsonObject Guardar(JsonObject dados)
-    {
-        lock (_lock)
-        {
-            _dados = dados;
-            _loadedAt = _clock.Agora;
+            {
+                _dados = dados;
+                _loadedAt = _clock.Agora;
+            }
         }
         return dados;
     }

@@ -15,13 +15,16 @@ public sealed class FicheirosDeposito(AppPaths paths) : IFicheirosDeposito
         var pasta = Pasta(deposito.Uuid);
         Directory.CreateDirectory(pasta);
 
+        bool naPasta(string caminho) =>
+            Path.GetFullPath(caminho).StartsWith(pasta + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase);
+
         // `caminho` do que já vem dentro do nosso depositos\ é devolvido como está.
         async Task<string> copiar(string origem, string nome)
         {
             var destino = Path.Combine(pasta, nome);
             // A file already inside this deposit's folder is returned unchanged, so saving again
             // does not copy a file onto itself. The match ignores case.
-            if (Path.GetFullPath(origem).StartsWith(pasta + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase))
+            if (naPasta(origem))
             {
                 return origem;
             }
@@ -42,8 +45,7 @@ public sealed class FicheirosDeposito(AppPaths paths) : IFicheirosDeposito
             // The index prefix keeps attachments with equal names apart, e.g. anexo0_a.pdf and
             // anexo1_a.pdf. A new file skips indices whose name is already taken in the folder.
             var n = i;
-            while (!Path.GetFullPath(a.Caminho).StartsWith(pasta + Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase)
-                   && File.Exists(Path.Combine(pasta, $"anexo{n}_{Path.GetFileName(a.Caminho)}")))
+            while (!naPasta(a.Caminho) && File.Exists(Path.Combine(pasta, $"anexo{n}_{Path.GetFileName(a.Caminho)}")))
             {
                 n++;
             }
