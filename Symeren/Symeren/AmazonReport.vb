@@ -67,21 +67,23 @@ Module AmazonReport
                                                             System.Text.Encoding.GetEncoding("Shift_JIS"))
                     strmOut.WriteLine(strH)
                     strmOut.Close()
-                    strmIn = New StreamReader("AmazonPreOriginal.txt",
-                                            System.Text.Encoding.GetEncoding("Shift_JIS"))
-                    Dim P As String = strmIn.ReadToEnd.Trim
-                    strmIn.Close()
+                    Dim P As String = ""
+                    If File.Exists("AmazonPreOriginal.txt") Then
+                        strmIn = New StreamReader("AmazonPreOriginal.txt",
+                                                System.Text.Encoding.GetEncoding("Shift_JIS"))
+                        P = strmIn.ReadToEnd.Trim
+                        strmIn.Close()
+                    End If
                     ' Both sides are trimmed, so the newline added by WriteLine does not count as
                     ' a change.
                     If P <> strOriginal Then
-                        strmOut = New StreamWriter("AmazonPreOriginal.txt", False,
-                                            System.Text.Encoding.GetEncoding("Shift_JIS"))
-                        strmOut.WriteLine(strOriginal)
-                        strmOut.Close()
-                        strmIn = New StreamReader("AmazonLog.txt",
-                                                System.Text.Encoding.GetEncoding("Shift_JIS"))
-                        Dim Log As String = strmIn.ReadToEnd.Trim
-                        strmIn.Close()
+                        Dim Log As String = ""
+                        If File.Exists("AmazonLog.txt") Then
+                            strmIn = New StreamReader("AmazonLog.txt",
+                                                    System.Text.Encoding.GetEncoding("Shift_JIS"))
+                            Log = strmIn.ReadToEnd.Trim
+                            strmIn.Close()
+                        End If
                         ' The newest entry goes first.
                         Log = DateTime.Now.ToString + vbCrLf + strOriginal + vbCrLf + vbCrLf + Log
                         ' Keeps the newest 100000 characters; the oldest entry may be cut
@@ -92,6 +94,10 @@ Module AmazonReport
                         strmOut = New StreamWriter("AmazonLog.txt", False,
                                    System.Text.Encoding.GetEncoding("Shift_JIS"))
                         strmOut.WriteLine(Log)
+                        strmOut.Close()
+                        strmOut = New StreamWriter("AmazonPreOriginal.txt", False,
+                                            System.Text.Encoding.GetEncoding("Shift_JIS"))
+                        strmOut.WriteLine(strOriginal)
                         strmOut.Close()
                     End If
                 Catch ex As Exception
