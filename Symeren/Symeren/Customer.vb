@@ -19,7 +19,7 @@ Public Class Customer
 
     Public Sub New(ByVal Order As ReportOrder)
         Dim dbCustId As Integer = dbCustomer.getCustomerId(Order.Email)
-        strCustomerName = Replace(Order.CustomerName, "'", "''", 1, -1, CompareMethod.Text)
+        strCustomerName = Order.CustomerName
         strPostNo = Order.Post
         strAddress1 = Replace(Order.Address1, "'", "''", 1, -1, CompareMethod.Text)
         strAddress2 = Replace(Order.Address2, "'", "''", 1, -1, CompareMethod.Text)
@@ -44,11 +44,11 @@ Public Class Customer
             'insertする
             blIsFirst = True
             strSql = "Insert into customer (CustomerName,MailAddress,PostNo,Pref,City,Address1,Address2,Address3,Country)"
-            strSql = strSql & " values ('" & strCustomerName & "','" & EscapeSql(strMailAddress) & "','"
+            strSql = strSql & " values ('" & EscapeSql(strCustomerName) & "','" & EscapeSql(strMailAddress) & "','"
             strSql = strSql & EscapeSql(strPostNo) & "','" & EscapeSql(strPref) & "','" & EscapeSql(strCity) & "','" & strAddress1 & "','"
             strSql = strSql & strAddress2 & "','" & strAddress3 & "','" & EscapeSql(strCountry) & "')"
             UtilSymeren.WriteDB(strSql)
-            Dim dsCustomer As DataSet = UtilSymeren.ReadDB("select CustomerId from customer where customer.CustomerName='" & strCustomerName & "'", "customer")
+            Dim dsCustomer As DataSet = UtilSymeren.ReadDB("select max(CustomerId) from customer where customer.CustomerName='" & EscapeSql(strCustomerName) & "' and customer.MailAddress='" & EscapeSql(strMailAddress) & "'", "customer")
             intCustomerID = dsCustomer.Tables(0).Rows(0).Item(0)
         Else
             blIsFirst = False
