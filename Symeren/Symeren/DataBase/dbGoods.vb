@@ -240,7 +240,9 @@ Public Class dbGoods
             If CurrentGoods.GoodsID = 0 AndAlso ExhibitGoods.GoodsID = 0 Then
                 '新規商品（過去一度でも在庫管理した実績なし）の時～
                 isNewGoods = isNewGoods Or True
-                Goods.ASIN = ExhibitGoods.ProductId
+                If ExhibitGoods.ProductId <> "" Then
+                    Goods.ASIN = ExhibitGoods.ProductId
+                End If
                 RaiseEvent Message("在庫にない商品が売れました（" + Goods.GoodsName + "）")
             ElseIf ExhibitGoods.getYobi("OrderGoodsID") = Goods.OrderGoodsID Then
                 '注文商品IDが一致していたらスキップ
