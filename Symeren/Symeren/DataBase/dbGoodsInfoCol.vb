@@ -131,7 +131,7 @@ Namespace Symeren.DataBase
 
             For Each myGoodsInfo In GoodsInfoList
                 myGoodsRegist = myGoodsInfo.GoodsRegist
-                strTitle = Replace(myGoodsInfo.GoodsOutline.Title, "'", "''")
+                strTitle = myGoodsInfo.GoodsOutline.Title
                 ' CR, LF and tab are removed so the comment stays a single line with no tabs in
                 ' the upload file.
                 strCommnet = Replace(myGoodsRegist.Comment, vbCrLf, "")
