@@ -81,8 +81,8 @@ Partial Public Class frmSelvotroSyuppin
             For Each row As DataGridViewRow In Me.dgvInputData.Rows
                 If row.Cells("入力").Value IsNot Nothing Then
                     Dim SGI As SyuppinGoodsInfo = CType(Me.datasource.List(row.Index), SyuppinGoodsInfo)
-                    If SGI.PC IsNot Nothing Then
-                        ' A PC left by an earlier run overwrites 価格 with its price, so a rerun
+                    If SGI.PC IsNot Nothing AndAlso (SGI.価格 Is Nothing OrElse SGI.価格.Trim() = "") Then
+                        ' A PC left by an earlier run fills a blank 価格 with its price, so a rerun
                         ' skips a row only when isGetPrice is also set.
                         SGI.価格 = CStr(SGI.PC.Price)
                     End If
