@@ -105,14 +105,21 @@ Public Class Product2
                     SalesRank2 = Rank
                 End If
             ElseIf ii = 2 Then
-                ' Only slot 1 is compared here, and a displaced slot 1 moves to slot 3, not slot
-                ' 2, so the three slots are not fully sorted. Ranks 500, 1200, 3000 end as
-                ' SalesRank1 3000, SalesRank2 500, SalesRank3 1200.
+                ' The third rank is placed among the first two, so the three slots stay ordered
+                ' with the larger number first. Ranks 500, 1200, 3000 end as
+                ' SalesRank1 3000, SalesRank2 1200, SalesRank3 500.
                 If Rank > SalesRank1 Then
-                    ProductCategoryId3 = ProductCategoryId1
-                    SalesRank3 = SalesRank1
+                    ProductCategoryId3 = ProductCategoryId2
+                    SalesRank3 = SalesRank2
+                    ProductCategoryId2 = ProductCategoryId1
+                    SalesRank2 = SalesRank1
                     ProductCategoryId1 = CategoryId
                     SalesRank1 = Rank
+                ElseIf Rank > SalesRank2 Then
+                    ProductCategoryId3 = ProductCategoryId2
+                    SalesRank3 = SalesRank2
+                    ProductCategoryId2 = CategoryId
+                    SalesRank2 = Rank
                 Else
                     ProductCategoryId3 = CategoryId
                     SalesRank3 = Rank
