@@ -243,9 +243,9 @@ Public Class Goods
         SQL = SQL & Replace(ExhibitId, "'", "''") & "'," & Me.SalesPrice & ")"
         WriteDB(SQL)
 
-        ' Any row of this SKU with Quantity 0 matches, including earlier sold copies. With no
-        ' ORDER BY, which match comes first is up to the database.
-        SQL = "SELECT goods.GoodsId, goods.SKU FROM goods WHERE (goods.SKU='" & s1 & "' and goods.Quantity = " & 0 & ")"
+        ' Any row of this SKU with Quantity 0 matches, including earlier sold copies. Matches are
+        ' ordered by GoodsId, highest first, so the row just inserted comes first.
+        SQL = "SELECT goods.GoodsId, goods.SKU FROM goods WHERE (goods.SKU='" & s1 & "' and goods.Quantity = " & 0 & ") ORDER BY goods.GoodsId DESC"
         Dim ds As DataSet = ReadDB(SQL, "goods")
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
