@@ -438,10 +438,10 @@ Public Class GoodsRegist
 
             If Line.Split(":")(0).Trim = key.Trim Then
                 bolFind = True
-                ' Only the text between the first and second colon is returned, and it is not
-                ' trimmed. A value stored as "12:30" comes back as "12". A matching line with no
-                ' colon throws here.
-                returnValue = Line.Split(":")(1)
+                ' All text after the first colon is returned, and it is not trimmed. A value
+                ' stored as "12:30" comes back as "12:30". A matching line with no colon throws
+                ' here.
+                returnValue = Line.Split(New Char() {":"c}, 2)(1)
                 Exit For
             End If
 
