@@ -103,7 +103,7 @@ Partial Public Class GoodsInfo
         If ASINOtherSellerDic.Count > 0 Then
             ResultList = getGoodsInfosForSyuppin(ASINOtherSellerDic, Goodses, OutLines, Regists, Nothing, True)
             For Each item As KeyValuePair(Of String, GoodsOtherSeller) In ASINOtherSellerDic
-                If item.Value.OtherSellers.Count = 0 Then
+                If item.Value IsNot Nothing AndAlso item.Value.OtherSellers.Count = 0 Then
                     Dim ASIN As String = item.Key.Split(":")(0)
                     Dim newASIN As String = UtilSymeren.GetNewAsin(item.Key.Split(":")(0))
                     If newASIN IsNot Nothing Then
@@ -524,6 +524,7 @@ Partial Public Class GoodsInfo
                     resStream = CType(ex, WebException).Response.GetResponseStream()
                     resReader = New StreamReader(resStream, enc)
                     responseBody = resReader.ReadToEnd()
+                    CType(ex, WebException).Response.Close()
                     ' A not-found reply returns an empty string without retrying.
                     If responseBody.Contains("Resource that you are looking for is not found") Then
                         responseBody = ""
@@ -559,10 +560,13 @@ Partial Public Class GoodsInfo
                 If resStream IsNot Nothing Then
                     resStream.Close()
                 End If
+                If TypeOf ex Is WebException AndAlso CType(ex, WebException).Response IsNot Nothing Then
+                    CType(ex, WebException).Response.Close()
+                End If
             End Try
 
             If retryCount >= retryLimit Then
-                Throw New ApplicationException(String.Format("GetMWSResponseBodyで{0}回エラー" & " (" & responseBody & ")", retryCount))
+                Throw New ApplicationException(String.Format("GetMWSResponseBodyで{0}回エラー ({1})", retryCount, responseBody))
             End If
 
             ' More than 100 token errors within 3 minutes of the first one stops all later calls.
@@ -1578,7 +1582,7 @@ Partial Public Class GoodsInfo
                 deleteMydata(New List(Of Dictionary(Of String, GetLowestOfferListingsForASINResult)) From {asinAnyFlgResult_w.ResultDic})
             End If
         Else
-            asinAnyFlgResult_w = New GetLowestOfferListingsForASINResponse(GetMWSResponseBody(3, "New", True, AsinString, ""))
+            resMewResultUsed_w2 = New GetLowestOfferListingsForASINResponse(GetMWSResponseBody(3, "New", True, AsinString, ""))
         End If
 
         Task_getCartUsed.Wait()
@@ -1823,7 +1827,7 @@ Partial Public Class GoodsInfo
             ' For a single ASIN, AnyQuantity is later copied from this value, so it reflects the
             ' offer count left after duplicates are dropped rather than the count reported by the
             ' pricing reply.
-            If resMewResult_w IsNot Nothing AndAlso resMewResult_w.ResultDic(ASINList(0)) IsNot Nothing Then
+            If ASINList.Count = 1 AndAlso resMewResult_w IsNot Nothing AndAlso resMewResult_w.ResultDic(ASINList(0)) IsNot Nothing Then
                 resMewResult_w.ResultDic(ASINList(0)).OfferListingCountAny = RETgood.OtherSellers.Count
             End If
         Next
@@ -1907,7 +1911,7 @@ Partial Public Class GoodsInfo
         Try
             objGoodsOutline = GetMWSGoodsData(objGoodsRegist.ProductId, objGoodsRegist.ProuctIdType, objGoods)
             If objGoodsOutline IsNot Nothing Then
-                Dim objGIs As GoodsInfo = MWSgetGoodsInfosForNSyupin(objGoodsRegist.ProductId, objGoods, objGoodsOutline)
+                Dim objGIs As GoodsInfo = MWSgetGoodsInfosForNSyupin(objGoods.ProductId, objGoods, objGoodsOutline)
                 If objGIs IsNot Nothing Then
                     objGoodsOtherSeller = objGIs.objGoodsOtherSeller
                 End If
