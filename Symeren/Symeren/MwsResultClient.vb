@@ -299,7 +299,8 @@ Public Class GetCompetitivePricingForASINResult
                Not IsNothing(result.Product.Identifiers.MarketplaceASIN.MarketplaceId) Then
                 MarketplaceId = result.Product.Identifiers.MarketplaceASIN.MarketplaceId
             End If
-            If Not IsNothing(result.Product.CompetitivePricing.CompetitivePrices) Then
+            If Not IsNothing(result.Product.CompetitivePricing) AndAlso _
+               Not IsNothing(result.Product.CompetitivePricing.CompetitivePrices) Then
                 For Each Competitive As CompetitivePriceType In result.Product.CompetitivePricing.CompetitivePrices
                     Dim CompetitivePrice As New CompetitivePrice(Competitive)
                     CompetitivePrices.Add(CompetitivePrice)
@@ -314,6 +315,8 @@ Public Class GetCompetitivePricingForASINResult
             End If
             ' A count is kept only when it is numeric. Conditions other than the four named are
             ' ignored, and a repeated condition overwrites the earlier count.
+            If Not IsNothing(result.Product.CompetitivePricing) AndAlso _
+               Not IsNothing(result.Product.CompetitivePricing.NumberOfOfferListings) Then
             For Each OfferListingCount As OfferListingCountType In result.Product.CompetitivePricing.NumberOfOfferListings
                 Dim Condition As String = OfferListingCount.Condition
                 If IsNumeric(OfferListingCount.Count) Then
@@ -328,10 +331,12 @@ Public Class GetCompetitivePricingForASINResult
                     End If
                 End If
             Next
+            End If
 
             ' Only the first three rankings are kept, in order. Ranks 1200, 35, 7 and 2 fill slots
             ' 1 to 3, and the 2 is dropped. An entry without a rank stores 0, and one without a
             ' category stores "".
+            If Not IsNothing(result.Product.SalesRankings) Then
             For i = 1 To result.Product.SalesRankings.Count
                 Dim ProductCategoryId1 As String = ""
                 Dim SalesRank1 As String = 0
@@ -353,6 +358,7 @@ Public Class GetCompetitivePricingForASINResult
                     Exit For
                 End If
             Next
+            End If
         End If
     End Sub
     Public Sub New(result As XmlElement)
