@@ -169,7 +169,7 @@ Public Class OrderByReport
                 ' header names the column. Otherwise it keeps the DateTime default.
                 If Cols.Length > 48 Then
                     If HeaderList.IndexOf("scheduled-delivery-start-date") >= 0 Then
-                        If Cols(HeaderList.IndexOf("scheduled-delivery-start-date")) IsNot Nothing Then
+                        If IsDate(Cols(HeaderList.IndexOf("scheduled-delivery-start-date"))) Then
                             Me.ScheduleStartDate = CDate(Cols(HeaderList.IndexOf("scheduled-delivery-start-date")))
                         End If
                     End If
@@ -177,7 +177,7 @@ Public Class OrderByReport
                 ' This is the same rule for the end date, with a threshold of 49 columns.
                 If Cols.Length > 49 Then
                     If HeaderList.IndexOf("scheduled-delivery-end-date") >= 0 Then
-                        If Cols(HeaderList.IndexOf("scheduled-delivery-end-date")) IsNot Nothing Then
+                        If IsDate(Cols(HeaderList.IndexOf("scheduled-delivery-end-date"))) Then
                             Me.ScheduleEndDate = CDate(Cols(HeaderList.IndexOf("scheduled-delivery-end-date")))
                         End If
                     End If
