@@ -58,7 +58,7 @@ Public Class OtherSeller
             ShippingPrice = Symeren.Parameters.SouryouOther
         End If
         ' This total is the sort key used by CompareTo.
-        Totalprice = intPrice + ShippingPrice
+        Totalprice = CInt(Math.Min(CLng(intPrice) + ShippingPrice, CLng(Integer.MaxValue)))
     End Sub
 
     Public Overrides Function ToString() As String
