@@ -1377,7 +1377,7 @@ Public Class PriceChange
                             GI.objGoods.ProcRec3 &= vbCrLf & "本で新品と判断されたので、" & ret.Price & "+" & ret.MyShippingPrice & "円になりました。" & vbCrLf
                         Else
                             If removedOtherSellers.Count = 0 Then
-                                If Not (conditionSymerenSetting Is Nothing) And tempOS.ConditionSymeren = 6 And conditionSymerenSetting.Contains("可") = False And useDefaultPrice = False Then
+                                If Not (conditionSymerenSetting Is Nothing) AndAlso tempOS.ConditionSymeren = 6 AndAlso conditionSymerenSetting.Contains("可") = False AndAlso useDefaultPrice = False Then
                                     ' Example: a 可 reference at 1000 becomes 1100 before setPrice.
                                     tempOS.Price *= 1.1
                                     ret.setPrice(tempOS, GI)
@@ -1400,7 +1400,7 @@ Public Class PriceChange
                     ElseIf Not (tempOS Is Nothing) Then
                         '可を出品したときの2番乗り対策、マージ期間に可を戦わせない。
                         If removedOtherSellers.Count = 0 Then
-                            If Not (conditionSymerenSetting Is Nothing) And tempOS.ConditionSymeren = 6 And conditionSymerenSetting.Contains("可") = False And useDefaultPrice = False Then
+                            If Not (conditionSymerenSetting Is Nothing) AndAlso tempOS.ConditionSymeren = 6 AndAlso conditionSymerenSetting.Contains("可") = False AndAlso useDefaultPrice = False Then
                                 tempOS.Price *= 1.1
                                 ret.setPrice(tempOS, GI)
                             ElseIf useDefaultPrice Then
@@ -1440,7 +1440,7 @@ Public Class PriceChange
 
                     Else
                         If oOtherSellerDownHigh Is Nothing AndAlso oOtherSellerDownHigh Is Nothing AndAlso Not oOtherSellerUp Is Nothing AndAlso frmPriceChgMWS.isUpConditionOnly Then    'add 20210624
-                            ret.setPrice(oOtherSellerDownHigh, GI)
+                            ret.setPrice(oOtherSellerUp, GI)
                             ' Percent off the better-condition total: 3000 with 10 gives 2700,
                             ' less shipping 350 = 2350.
                             ret.Price = CInt(oOtherSellerUp.Totalprice * ((100 - frmPriceChgMWS.UpConditionOnlyPercent) / 100)) - ret.MyShippingPrice
