@@ -57,7 +57,6 @@ Public Class PriceComment
 
             End If
 
-            isPairFBA = True
             PairShippingPrice = 0
             Return
 
