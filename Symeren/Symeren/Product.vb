@@ -107,7 +107,7 @@ Public Class Product
             If Not IsNothing(item.Dimensions(0).Item) AndAlso Not IsNothing(item.Dimensions(0).Item.Weight) AndAlso IsNumeric(item.Dimensions(0).Item.Weight.Value) Then Me.ItemDimensionsWeight = CDbl(item.Dimensions(0).Item.Weight.Value)
         End If
 
-        If Not IsNothing(item.Summaries(0)) Then
+        If Not IsNothing(item.Summaries) AndAlso Not IsNothing(item.Summaries(0)) Then
             If Not IsNothing(item.Summaries(0).WebsiteDisplayGroupName) Then
                 Me.ProductGroup = item.Summaries(0).WebsiteDisplayGroupName
             End If
@@ -198,14 +198,13 @@ Public Class Product
         Dim i As Integer = 0
 
         Dim salesrank() As Integer = {}
-        ' One slot per classification rank, followed by one per display-group rank. When both
-        ' lists are empty, the arrays have length zero and no SalesRank field is set.
-        ReDim salesrank(item.SalesRanks(0).ClassificationRanks.Count + item.SalesRanks(0).DisplayGroupRanks.Count - 1)
-
         Dim category() As String = {}
-        ReDim category(item.SalesRanks(0).ClassificationRanks.Count + item.SalesRanks(0).DisplayGroupRanks.Count - 1)
 
-        If Not IsNothing(item.SalesRanks(0)) Then
+        If Not IsNothing(item.SalesRanks) AndAlso item.SalesRanks.Count > 0 AndAlso Not IsNothing(item.SalesRanks(0)) Then
+            ' One slot per classification rank, followed by one per display-group rank. When both
+            ' lists are empty, the arrays have length zero and no SalesRank field is set.
+            ReDim salesrank(item.SalesRanks(0).ClassificationRanks.Count + item.SalesRanks(0).DisplayGroupRanks.Count - 1)
+            ReDim category(item.SalesRanks(0).ClassificationRanks.Count + item.SalesRanks(0).DisplayGroupRanks.Count - 1)
             For i = 0 To item.SalesRanks(0).ClassificationRanks.Count - 1
                 Dim scId As String = ""
                 Dim shamount As String = 0
@@ -226,10 +225,10 @@ Public Class Product
                 Dim shamount As String = 0
 
                 If item.SalesRanks(0).DisplayGroupRanks.Count > 0 Then
-                    scId = item.SalesRanks(0).DisplayGroupRanks(0).WebsiteDisplayGroup
+                    scId = item.SalesRanks(0).DisplayGroupRanks(i - item.SalesRanks(0).ClassificationRanks.Count).WebsiteDisplayGroup
                     category(i) = scId
 
-                    shamount = item.SalesRanks(0).DisplayGroupRanks(0).Rank.Value
+                    shamount = item.SalesRanks(0).DisplayGroupRanks(i - item.SalesRanks(0).ClassificationRanks.Count).Rank.Value
                     salesrank(i) = shamount
                 End If
             Next
