@@ -368,12 +368,12 @@ Namespace Symeren
         End Sub
 
         Public Function Save() As Boolean
-            ' Single quotes are doubled in the fields themselves, not in copies, because these
-            ' five values go into the SQL without SqlText.
-            Me.CustomerName = Replace(CustomerName, "'", "''", 1, -1, CompareMethod.Text)
-            Me.Address1 = Replace(Address1, "'", "''", 1, -1, CompareMethod.Text)
-            Me.Address2 = Replace(Address2, "'", "''", 1, -1, CompareMethod.Text)
-            Me.Address3 = Replace(Address3, "'", "''", 1, -1, CompareMethod.Text)
+            ' Single quotes are doubled in local copies, not in the fields themselves, and these
+            ' five copies go into the SQL without SqlText.
+            Dim customerNameSql As String = Replace(CustomerName, "'", "''", 1, -1, CompareMethod.Text)
+            Dim address1Sql As String = Replace(Address1, "'", "''", 1, -1, CompareMethod.Text)
+            Dim address2Sql As String = Replace(Address2, "'", "''", 1, -1, CompareMethod.Text)
+            Dim address3Sql As String = Replace(Address3, "'", "''", 1, -1, CompareMethod.Text)
             ' The flags are packed into Comment as tab-separated text in this fixed order: buyer
             ' phone, ship phone, isSold, isCOD, isProm, isSchedule, isExpedited, isPrime,
             ' ShipServiceLevel. The row constructor reads them back by position, so the order must
@@ -381,11 +381,11 @@ Namespace Symeren
             ' keeps a ninth field present even when ShipServiceLevel is empty.
             Me.Comment = buyer_phone_number & vbTab & ship_phone_number & vbTab & isSold & vbTab & isCOD & vbTab & isProm & vbTab & isSchedule & vbTab & isExpedited & vbTab & isPrime & vbTab & ShipServiceLevel & vbTab
 
-            Me.ReceiverName = Replace(Me.ReceiverName, "'", "''", 1, -1, CompareMethod.Text)
+            Dim receiverNameSql As String = Replace(Me.ReceiverName, "'", "''", 1, -1, CompareMethod.Text)
             ' CStr writes the date in the current culture's format.
             Dim command As String = "Insert into OrderByReport (OrderID,Status,OrderReceptDate,EMail,CustomerName,ReceiverName,Address1,Address2,Address3,City,Pref,Post,Country,Comment,UPC,CustomerID,OrderGoodsList,needsTrackingNo,isSuspended) " +
-                        "values ('" + SqlText(Me.OrderID) + "','" + SqlText(Me.Status) + "','" + CStr(Me.OrderReceptDate) + "','" + SqlText(Me.Email) + "','" + Me.CustomerName +
-                        "','" + Me.ReceiverName + "','" + Me.Address1 + "','" + Me.Address2 + "','" + Me.Address3 + "','" + SqlText(Me.City) + "','" + SqlText(Me.Pref) + "','" +
+                        "values ('" + SqlText(Me.OrderID) + "','" + SqlText(Me.Status) + "','" + CStr(Me.OrderReceptDate) + "','" + SqlText(Me.Email) + "','" + customerNameSql +
+                        "','" + receiverNameSql + "','" + address1Sql + "','" + address2Sql + "','" + address3Sql + "','" + SqlText(Me.City) + "','" + SqlText(Me.Pref) + "','" +
                         SqlText(Me.Post) + "','" + SqlText(Me.Country) + "','" + SqlText(Me.Comment) + "','" + SqlText(Me.UPC) + "'," + CStr(Me.CustomerID) + ",'" + Me.ToCSVOrderGoodsList + "'," + CStr(needsTrackingNo) + "," + CStr(isSuspended) + ")"
             Try
                 UtilSymeren.WriteDB(command)
@@ -397,10 +397,12 @@ Namespace Symeren
                 ' OrderGoodsList nor CustomerID, nor the print and mail flags. Save returns False
                 ' in this case too, so True means only that the row was newly inserted.
                 If ex.ToString Like "*重複登録*" Then
-                    Dim command2 As String = "UPDATE OrderByReport SET Status='" + SqlText(Me.Status) + "', OrderReceptDate='" + CStr(Me.OrderReceptDate) + "', EMail='" + SqlText(Me.Email) + "', CustomerName='" + Me.CustomerName +
-                        "', ReceiverName='" + Me.ReceiverName + "', Address1='" + Me.Address1 + "', Address2='" + Me.Address2 + "', Address3='" + Me.Address3 + "', City='" + SqlText(Me.City) + "', Pref='" + SqlText(Me.Pref) + "', Post='" +
+                    Dim command2 As String = "UPDATE OrderByReport SET Status='" + SqlText(Me.Status) + "', OrderReceptDate='" + CStr(Me.OrderReceptDate) + "', EMail='" + SqlText(Me.Email) + "', CustomerName='" + customerNameSql +
+                        "', ReceiverName='" + receiverNameSql + "', Address1='" + address1Sql + "', Address2='" + address2Sql + "', Address3='" + address3Sql + "', City='" + SqlText(Me.City) + "', Pref='" + SqlText(Me.Pref) + "', Post='" +
                         SqlText(Me.Post) + "', Country='" + SqlText(Me.Country) + "', Comment='" + SqlText(Me.Comment) + "', UPC='" + SqlText(Me.UPC) + "', needsTrackingNo=" + CStr(needsTrackingNo) + ", isSuspended=" + CStr(isSuspended) + " WHERE(OrderID='" + SqlText(Me.OrderID) + "')"
                     UtilSymeren.WriteDB(command2)
+                Else
+                    Throw
                 End If
                 Return False
             End Try
@@ -589,7 +591,7 @@ Namespace Symeren
                         ElseIf Me.ShipServiceLevel = "Standard" Then
                             ShipServiceLevel += "・通常配送" + vbCrLf
                         Else
-                            ShipServiceLevel = ShipServiceLevel
+                            ShipServiceLevel += vbCrLf
                         End If
                     Else
                         ' For non-Prime orders, NextDay and SecondDay give the same heading, and
