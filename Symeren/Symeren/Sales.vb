@@ -454,7 +454,7 @@ Public Class Sales
         Dim X As Integer
         Dim Top As Integer
         Dim strBody As String = ""
-        Dim intBarcodeCount As Integer = 0
+        Static intBarcodeCount As Integer = 0
 
         ' X is the widest a body row may be before it wraps.
         X = e.MarginBounds.Right - intLeftMargin
@@ -463,6 +463,7 @@ Public Class Sales
         ' Labels are drawn only while printingPosition is 0, which is the first page of an order.
         ' At most two labels are drawn (j runs 0 to 1), while Print draws one per label count.
         If printingPosition = 0 Then
+            intBarcodeCount = 0
             printingText = printingText.Replace(vbCrLf, Chr(10))
             printingText = printingText.Replace(vbCr, Chr(10))
 
@@ -473,6 +474,7 @@ Public Class Sales
             ''ラベル印刷
             If printingLabelCount > 0 Then
                 For j As Integer = 0 To If(printingLabelCount > 1, 1, 0)
+                    printFont.Dispose()
                     printFont = New Font("ＭＳ Ｐゴシック", 14, FontStyle.Bold)
                     For Each ln As String In s
                         e.Graphics.DrawString(ln, printFont, Brushes.Black, intLeftMargin, intTopMargin)
@@ -480,10 +482,12 @@ Public Class Sales
                     Next
                     intTopMargin += printFont.GetHeight(e.Graphics) * 1.1
 
+                    printFont.Dispose()
                     printFont = New Font("ＭＳ Ｐゴシック", 20, FontStyle.Bold)
                     e.Graphics.DrawString(printingHassoName, printFont, Brushes.Black, intLeftMargin, intTopMargin)
                     intTopMargin += printFont.GetHeight(e.Graphics) * 1.1
 
+                    printFont.Dispose()
                     printFont = New Font("ＭＳ Ｐゴシック", 10)
                     intTopMargin += printFont.GetHeight(e.Graphics) * 1.1
 
@@ -594,6 +598,7 @@ Public Class Sales
             ' One blank unit between encoded characters.
             BarcodeX = BarcodeX + LineWidth
         Next
+        p.Dispose()
         y = y + BarcodeYAxis
         ' y is ByRef. It ends 30 below its start minus one line height, and the caller then adds a
         ' line height, so the next text line starts 30 below the barcode's top.
@@ -636,6 +641,7 @@ Public Class Sales
         printingHassoName = h_strHassoName
 
         printingPosition = 0
+        If printFont IsNot Nothing Then printFont.Dispose()
         printFont = New Font("ＭＳ Ｐゴシック", 10)
 
         Dim PD As New PrintDocument
