@@ -36,7 +36,7 @@ Namespace Symeren
             ' extra lookups below.
             Dim isEbookOnly As Boolean = True
             For i = 0 To ListMatchRes.Products.Count - 1
-                If Not ListMatchRes.Products(i).ProductGroup.ToLower.Contains("ebooks") Then
+                If Not If(ListMatchRes.Products(i).ProductGroup, "").ToLower.Contains("ebooks") Then
                     isEbookOnly = False
                     Exit For
                 End If
@@ -48,7 +48,7 @@ Namespace Symeren
                 If Not prs Is Nothing AndAlso prs.Count > 0 Then
                     ListMatchRes = New ListMatchingProductsResponse(GoodsInfo.GetMWSResponseBody(6, "0", False, prs(0).ASIN, ""), prs(0).ASIN)
                     For i = 0 To ListMatchRes.Products.Count - 1
-                        If Not ListMatchRes.Products(i).ProductGroup.ToLower.Contains("ebooks") Then
+                        If Not If(ListMatchRes.Products(i).ProductGroup, "").ToLower.Contains("ebooks") Then
                             isEbookOnly = False
                             isDataGet = True
                             Exit For
@@ -66,8 +66,8 @@ Namespace Symeren
             If isEbookOnly Then
                 Dim prds As List(Of Product) = GoodsInfo.getProductsForId(If(isJAN12, 0 & 入力, 入力))
                 UtilSymeren.WaitProductMWS(4)
-                For i = 0 To prds.Count - 1
-                    If Not prds(i).ProductGroup.ToLower.Contains("ebooks") Then
+                For i = 0 To If(prds Is Nothing, 0, prds.Count) - 1
+                    If Not If(prds(i).ProductGroup, "").ToLower.Contains("ebooks") Then
                         isEbookOnly = False
                         isDataGet = True
                         ListMatchRes.Products = prds
@@ -127,8 +127,8 @@ Namespace Symeren
             ' Here the wait is skipped when SP-API OAuth is on. The fallback in setMWSGoodsData
             ' always waits.
             If Not UtilSymeren.SpApiOAuthFlag Then UtilSymeren.WaitProductMWS(4)
-            For i = 0 To prds.Count - 1
-                If Not prds(i).ProductGroup.ToLower.Contains("ebooks") Then
+            For i = 0 To If(prds Is Nothing, 0, prds.Count) - 1
+                If Not If(prds(i).ProductGroup, "").ToLower.Contains("ebooks") Then
                     isDataGet = True
                     ListMatchRes.Products = prds
                     Exit For
@@ -240,7 +240,7 @@ Namespace Symeren
             ' kept whole.
             GD.Condition = Ａｍａｚｏｎｺﾝﾃﾞｨｼｮﾝ.Split("(")(0)
             If IsNumeric(価格) Then GD.CurrentPrice = 価格 : GD.ExhibitPrice = 価格
-            IIf(最適化 = "する", Not GD.NotPriceChange, GD.NotPriceChange)
+            GD.NotPriceChange = IIf(最適化 = "しない", True, False)
             If IsNumeric(仕入) Then GD.PurchasePrice = 仕入
             ' An empty or non-numeric quantity becomes 1, never 0.
             If IsNumeric(数量) Then GD.Quantity = 数量 Else GD.Quantity = 1
