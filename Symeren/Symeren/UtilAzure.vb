@@ -366,7 +366,7 @@ Public Class UtilAzure
             Using responseStream As Stream = ExcuteSpApiGetReport(reportId)
                 Using responseReader As StreamReader = New StreamReader(responseStream, Encoding.GetEncoding("utf-8"))
                     Dim reportStr As String = responseReader.ReadToEnd()
-                    ErrorLog("[SP-API] ExcuteGetReportStatusIdMwsApi reportStr.split(\n).Length:" & IIf(reportStr IsNot Nothing And reportStr.Contains("\n"), reportStr.Split("\").Length.ToString(), "null"), True)
+                    ErrorLog("[SP-API] ExcuteGetReportStatusIdMwsApi reportStr.split(\n).Length:" & IIf(reportStr IsNot Nothing AndAlso reportStr.Contains(vbLf), reportStr.Split(ControlChars.Lf).Length.ToString(), "null"), True)
                     Return reportStr
                 End Using
             End Using
@@ -498,6 +498,8 @@ Public Class UtilAzure
                         ErrorLog("[SP-API] AzureのAPIでエラーが発生しました。(5) statusCd:" & CStr(statusCode) & ", ErrorMessage=" & readResult & ", errorCount:" & ErrorCount.ToString(), True)
                     End If
                 End Using
+            Catch ex As ApplicationException When ex.Message.StartsWith("レポート要求アクセス拒否エラー")
+                Throw
             Catch ex As Exception
                 ' リトライ
                 Threading.Thread.Sleep(3000)
@@ -649,9 +651,9 @@ Public Class UtilAzure
                 End If
 
                 For Each key As String In Params.Keys
-                    ' Values are joined as they are, and Hashtable order is unspecified, so the
-                    ' pairs can go out in any order.
-                    str &= String.Format("{0}={1}&", key, Params(key))
+                    ' Keys and values are percent-encoded before joining, and Hashtable order is
+                    ' unspecified, so the pairs can go out in any order.
+                    str &= String.Format("{0}={1}&", Uri.EscapeDataString(key), Uri.EscapeDataString(Convert.ToString(Params(key))))
                 Next
 
                 '末尾の"&"を削除する  
@@ -669,16 +671,14 @@ Public Class UtilAzure
                 req.Proxy = Nothing
                 req.Accept = "gzip, deflate, br"
                 ' ''requestStreamを取得
-                Dim reqStream As System.IO.Stream = req.GetRequestStream()
+                Using reqStream As System.IO.Stream = req.GetRequestStream()
                 ' ''POST送信
                 reqStream.Write(postBytes, 0, postBytes.Length)
-                reqStream.Close()
-
-                Dim response As HttpWebResponse
+                End Using
 
                 ' GetResponse raises WebException for error statuses, so those reach the Catch and
                 ' count one each.
-                response = DirectCast(req.GetResponse(), HttpWebResponse)
+                Using response As HttpWebResponse = DirectCast(req.GetResponse(), HttpWebResponse)
 
                 ' レポートの取得
                 If response.StatusCode.Equals(HttpStatusCode.OK) Then
@@ -698,6 +698,7 @@ Public Class UtilAzure
                         ErrorLog("[SP-API] AzureのAPIでエラーが発生しました。", True)
                     End If
                 End If
+                End Using
             Catch ex As Exception
                 ErrorCount += 1
                 Threading.Thread.Sleep(100)
