@@ -67,6 +67,8 @@ Partial Public Class UtilSymeren
             Thread.Sleep(MaxFree100)
             Application.DoEvents()
             Return ""
+        Finally
+            If WC IsNot Nothing Then WC.Dispose()
         End Try
 
         tempVer = My.Computer.FileSystem.ReadAllText(My.Application.Info.DirectoryPath & "\TempStartVersion", System.Text.Encoding.Default)
@@ -331,8 +333,7 @@ Partial Public Class UtilSymeren
             If Condition = "Used" Then
                 If subCondition IsNot Nothing Then
                     Select Case subCondition.ToLower
-                        Case "mint"
-                        Case "likenew"
+                        Case "mint", "likenew"
                             ConditionAmazon = 1
                             ConditionSymeren = 3
                             UorC = "U"c
@@ -353,8 +354,7 @@ Partial Public Class UtilSymeren
             ElseIf Condition = "Collectible" Then
                 If subCondition IsNot Nothing Then
                     Select Case subCondition.ToLower
-                        Case "mint"
-                        Case "likenew"
+                        Case "mint", "likenew"
                             ConditionAmazon = 5
                             ConditionSymeren = 3
                             UorC = "C"c
