@@ -323,7 +323,7 @@ Partial Public Class UtilSymeren
                     addOrderReports.AddRange(UtilAzure.CreateOrderReport(UtilAzure.ExcuteSpApiGetReportIdList(intLimitCount, Days + i, 1)))
                     ' Reports are added only when the request succeeded. A failed i leaves a gap
                     ' but the loop goes on.
-                    OrderReports.AddRange(addOrderReports)
+                    OrderReports.InsertRange(0, addOrderReports)
                 Catch ex As Exception
                     ErrorLog("レポートIDリスト追加取得で例外発生。処理継続するがID欠損の可能性あり。 Day:" & Days & ", i:" & i & ", " & ex.Message, True)
                 End Try
