@@ -351,7 +351,7 @@ LoadCompleted:
                 Dim Cus As New Customer(o)
                 o.CustomerID = Cus.CustomerID
             Catch ex As Exception
-
+                ErrorLog("顧客登録エラー " & ex.ToString(), False)
             End Try
 
             Application.DoEvents()
@@ -387,11 +387,13 @@ LoadCompleted:
             End If
             Application.DoEvents()
         Next
-        If IsDate(LastOrderDate) Then
+        If LastOrderDate > Date.MinValue Then
             Parameters.LastOrderTime = LastOrderDate
         End If
 
-        Parameters.LastOrderID = LastOrderID
+        If LastOrderID IsNot Nothing Then
+            Parameters.LastOrderID = LastOrderID
+        End If
         Return added
     End Function
 
