@@ -507,6 +507,7 @@ exitSub:
                     Return
 
                 Catch ex As Exception
+                    myConnection.Close()
                     If ex.Message Like "*パス名に間違いがないこと*" Or ex.Message Like "*が見つかりませんでした*" Then
                         MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "確認メッセージ")
                         Return
