@@ -65,6 +65,7 @@ BusyError:
                 myConnection.Close()
         End SyncLock
         Catch ex As System.Exception
+            myConnection.Close()
             '何からのエラーのためアクセスできなかった場合（排他制御中、排他制御エラー）
             If ex.Message Like "*パス名に間違いがないこと*" _
             Or ex.Message Like "*が見つかりませんでした*" Then
@@ -237,6 +238,7 @@ BusyError2:
                 myConnection.Close()
 
             Catch ex As System.Exception
+                myConnection.Close()
                 If ex.Message Like "*パス名に間違いがないこと*" _
                     Or ex.Message Like "*が見つかりませんでした*" Then
                     MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "確認メッセージ")
@@ -326,7 +328,10 @@ BusyError:
                 End If
             End Try
 
-            ' The DataSet is never Nothing here. If no order matched, Rows(0) throws.
+            ' The DataSet is never Nothing here. If no order matched, nothing is moved.
+            If mydataset.Tables.Count = 0 OrElse mydataset.Tables(0).Rows.Count = 0 Then
+                Exit Sub
+            End If
             If mydataset IsNot Nothing Then
                 '         Orderbyreport
                 'F1        0                       OrderID
@@ -430,6 +435,7 @@ BusyError2:
                 myConnection.Close()
 
             Catch ex As System.Exception
+                myConnection.Close()
                 If ex.Message Like "*パス名に間違いがないこと*" _
                     Or ex.Message Like "*が見つかりませんでした*" Then
                     MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "確認メッセージ")
@@ -479,6 +485,7 @@ BusyError3:
                 myConnection.Close()
 
             Catch ex As System.Exception
+                myConnection.Close()
                 If ex.Message Like "*パス名に間違いがないこと*" _
                     Or ex.Message Like "*が見つかりませんでした*" Then
                     MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "確認メッセージ")
