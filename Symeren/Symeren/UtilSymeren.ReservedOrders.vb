@@ -69,6 +69,10 @@ Partial Public Class UtilSymeren
                 End Try
             End While
 
+            If dsGet.Tables(0).Rows.Count = 0 Then
+                Exit Sub
+            End If
+
             If dsGet Is Nothing = False Then
 
                 sqlGetVal = "INSERT INTO OrderByReport (OrderID, Status, OrderReceptDate, CustomerName, ReceiverName, EMail"
@@ -138,6 +142,7 @@ Partial Public Class UtilSymeren
                     Exit While
 
                 Catch ex As Exception
+                    myConnection.Close()
                     If ex.Message Like "*パス名に間違いがないこと*" _
                         Or ex.Message Like "*が見つかりませんでした*" Then
                         MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message _
@@ -182,6 +187,7 @@ Partial Public Class UtilSymeren
                     Exit Sub
 
                 Catch ex As Exception
+                    myConnection.Close()
                     If ex.Message Like "*パス名に間違いがないこと*" _
                         Or ex.Message Like "*が見つかりませんでした*" Then
                         MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message _
@@ -283,6 +289,7 @@ Partial Public Class UtilSymeren
                                 Exit While
 
                             Catch ex As Exception
+                                myConnection.Close()
                                 If ex.Message Like "*パス名に間違いがないこと*" _
                                     Or ex.Message Like "*が見つかりませんでした*" Then
                                     MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message _
@@ -387,6 +394,7 @@ Partial Public Class UtilSymeren
                     Exit Sub
 
                 Catch ex As Exception
+                    myConnection.Close()
                     If ex.Message Like "*パス名に間違いがないこと*" _
                         Or ex.Message Like "*が見つかりませんでした*" Then
                         MsgBox("SymerenDatabase.mdbのあるＰＣとのネットワーク接続を確認してください。" & vbCrLf & ex.Message _
@@ -452,7 +460,7 @@ Partial Public Class UtilSymeren
             Return False
         Else
             For Each d As DataRow In dsData.Tables("goods").Rows
-                If d("Item-note").Trim = comment.Trim AndAlso IIf(d("Media").Trim = "FBA", True, False) = isFba Then
+                If d("Item-note").ToString.Trim = comment.Trim AndAlso IIf(d("Media").ToString.Trim = "FBA", True, False) = isFba Then
                     Return True
                 End If
             Next
