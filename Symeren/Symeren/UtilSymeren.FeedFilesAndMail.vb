@@ -23,7 +23,7 @@ Partial Public Class UtilSymeren
         Dim isSupplierDeclaredDGHZRegulation As String = Symeren.Parameters.SupplierDeclaredDGHZRegulation
 
         ' Code page 932 is Shift_JIS, so characters outside it cannot be written as themselves.
-        sw = New System.IO.StreamWriter(strFileName, False, System.Text.Encoding.GetEncoding(932))
+        sw = New System.IO.StreamWriter(System.IO.Path.Combine(SymerenFolder, strFileName), False, System.Text.Encoding.GetEncoding(932))
         sw.Write("sku" & vbTab)
         sw.Write("product-id" & vbTab)
         sw.Write("product-id-type" & vbTab)
@@ -215,11 +215,11 @@ Partial Public Class UtilSymeren
 
         'roomNo3027
         If SpApiOAuthFlag Then
-            ' The upload reads the file from SymerenFolder. The two APIs name the same feed type,
+            ' The upload reads the file from where it was written. The two APIs name the same feed type,
             ' and the older one wraps the name in underscores.
-            UtilAzure.ExcuteFileUploadSpApi(SymerenFolder & "\" & strFileName, "POST_FLAT_FILE_INVLOADER_DATA")
+            UtilAzure.ExcuteFileUploadSpApi(System.IO.Path.Combine(SymerenFolder, strFileName), "POST_FLAT_FILE_INVLOADER_DATA")
         Else
-            UtilAzure.ExcuteFileUploadWmsApi(SymerenFolder & "\" & strFileName, "_POST_FLAT_FILE_INVLOADER_DATA_")
+            UtilAzure.ExcuteFileUploadWmsApi(System.IO.Path.Combine(SymerenFolder, strFileName), "_POST_FLAT_FILE_INVLOADER_DATA_")
         End If
         'end
 
@@ -235,7 +235,7 @@ Partial Public Class UtilSymeren
     ''' </summary>
     Public Shared Sub ExhibitPriceChange(Frm As Form, colobjGoods As List(Of Goods), strFileName As String)
 
-        Dim wText As System.IO.StreamWriter = New System.IO.StreamWriter(strFileName, False, System.Text.Encoding.GetEncoding(932))
+        Dim wText As System.IO.StreamWriter = New System.IO.StreamWriter(System.IO.Path.Combine(SymerenFolder, strFileName), False, System.Text.Encoding.GetEncoding(932))
 
         ' ファイル先頭行を設定
         wText.WriteLine("TemplateType=PriceInventory" & vbTab & "Version=2018.0924" & vbTab & "この行はAmazonが使用しますので変更や削除しないでください。" & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab)
@@ -257,15 +257,15 @@ Partial Public Class UtilSymeren
 
         'roomNo3027
         If SpApiOAuthFlag Then
-            UtilAzure.ExcuteFileUploadSpApi(SymerenFolder & "\" & strFileName, "POST_FLAT_FILE_PRICEANDQUANTITYONLY_UPDATE_DATA")
+            UtilAzure.ExcuteFileUploadSpApi(System.IO.Path.Combine(SymerenFolder, strFileName), "POST_FLAT_FILE_PRICEANDQUANTITYONLY_UPDATE_DATA")
         Else
-            UtilAzure.ExcuteFileUploadWmsApi(SymerenFolder & "\" & strFileName, "_POST_FLAT_FILE_PRICEANDQUANTITYONLY_UPDATE_DATA_")
+            UtilAzure.ExcuteFileUploadWmsApi(System.IO.Path.Combine(SymerenFolder, strFileName), "_POST_FLAT_FILE_PRICEANDQUANTITYONLY_UPDATE_DATA_")
         End If
         'end
     End Sub
     ''' <summary>
-    ''' Like Upload, but the file is written inside SymerenFolder, merchant rows always carry the
-    ''' quantity, and FBA battery values can come from each item.
+    ''' Like Upload, but merchant rows always carry the quantity, and FBA battery values can come
+    ''' from each item.
     ''' </summary>
     Public Shared Sub ExhibitUpload(GoodsList As List(Of Goods), strFileName As String, isFBA As Boolean)
 
