@@ -207,6 +207,7 @@ Partial Public Class UtilSymeren
   End Function
 
   Public Shared Function AlterNumberStoreJudge() As Boolean
+    Dim allSucceeded As Boolean = True
     SyncLock objLock
       Dim DBQurry As String
       Dim table As String
@@ -228,11 +229,12 @@ Partial Public Class UtilSymeren
 
         Catch ex As Exception
           ErrorHandler.ProcessError(ex, String.Empty, "AlterTableエラー")
+          allSucceeded = False
 
         End Try
       Next
     End SyncLock
-    Return False
+    Return allSucceeded
   End Function
 
   Public Shared Function getMWSToken() As String
@@ -275,7 +277,7 @@ Partial Public Class UtilSymeren
       reqStream.Close()
 
       'サーバーからの応答を受信するためのWebResponseを取得
-      Dim myRes As System.Net.WebResponse = myReq.GetResponse()
+      Using myRes As System.Net.WebResponse = myReq.GetResponse()
 
       'データを取得するためのStreamを取得
       Dim resStream As System.IO.Stream = myRes.GetResponseStream()
@@ -288,6 +290,7 @@ Partial Public Class UtilSymeren
 
       webstr = reader.ReadToEnd()
       reader.Close()
+      End Using
 
       ' XML文字列を解析し、XMLDocumentオブジェクトを作成
       Dim xmlDoc As New XmlDataDocument()
@@ -499,18 +502,18 @@ Partial Public Class UtilSymeren
 
     numHash(" ") = "0:212222"
     numHash("!") = "1:222122"
-    numHash(",") = "2:222221"
+    numHash("""") = "2:222221"
     numHash("#") = "3:121223"
     numHash("$") = "4:121322"
     numHash("%") = "5:131222"
     numHash("&") = "6:122213"
-    numHash("‘") = "7:122312"
+    numHash("'") = "7:122312"
     numHash("(") = "8:132212"
     numHash(")") = "9:221213"
 
     numHash("*") = "10:221312"
     numHash("+") = "11:231212"
-    numHash("'") = "12:112232"
+    numHash(",") = "12:112232"
     numHash("-") = "13:122132"
     numHash(".") = "14:122231"
     numHash("/") = "15:113222"
