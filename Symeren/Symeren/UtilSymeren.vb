@@ -451,6 +451,7 @@ Namespace Symeren
         ''' written.
         ''' </summary>
         Public Shared Function MDB_Break_AllDataOutput() As Boolean
+            Dim sw As System.IO.StreamWriter = Nothing
 
 
             Try
@@ -461,7 +462,6 @@ Namespace Symeren
                 ' and a False result.
                 Dim ReadData As System.Data.DataSet = MDB_Break_ReadDB("Select goods.* FROM goods", "goods")
 
-                Dim sw As System.IO.StreamWriter
                 sw = New System.IO.StreamWriter(sfilename, False, System.Text.Encoding.GetEncoding(932))
 
                 If ReadData IsNot Nothing Then
@@ -568,6 +568,10 @@ Namespace Symeren
 
             Catch ex As Exception
                 ErrorLog(ex.ToString(), False)
+            Finally
+                If sw IsNot Nothing Then
+                    sw.Close()
+                End If
             End Try
             Return False
         End Function
