@@ -412,15 +412,21 @@ Public Class GetLowestOfferListingsForASINResult
 
     Private src As GetOffersResult
 
+    Private srcXml As System.Xml.XmlElement
+
 
     Public Function DeepCopy() As GetLowestOfferListingsForASINResult
+        If Me.src Is Nothing AndAlso Me.srcXml IsNot Nothing Then
+            Return New GetLowestOfferListingsForASINResult(DirectCast(Me.srcXml.CloneNode(True), System.Xml.XmlElement))
+        End If
         Return New GetLowestOfferListingsForASINResult(Me.src)
     End Function
 
 
     Public Sub New(result As GetOffersResult)
 
-        ' src is set only by this constructor, and DeepCopy rebuilds from it.
+        ' src is set only by this constructor, and DeepCopy rebuilds from it (or from srcXml for
+        ' results built from XML).
         src = result.DeepCopy
 
         ASIN = result.ASIN
@@ -487,6 +493,8 @@ Public Class GetLowestOfferListingsForASINResult
     End Sub
 
     Public Sub New(result As System.Xml.XmlElement)
+
+        srcXml = result
 
         ASIN = result.GetAttribute("ASIN")
         status = result.GetAttribute("status")
