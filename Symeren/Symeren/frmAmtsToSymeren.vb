@@ -81,6 +81,8 @@ Public Class frmAmtsToSymeren
             MsgBox("データベース変換が完了しました。")
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
+            ErrorLog(ex.ToString, False)
         Finally
             ' Runs on success and on failure alike, so the connection to the desktop copy is
             ' closed either way.
@@ -259,12 +261,13 @@ Public Class frmAmtsToSymeren
                 Else
                     Dim ampsp As AmtsPremium = ap.Value
                     ' Single quotes are doubled for the SQL string literals, so O'Neil becomes
-                    ' O''Neil. The title is then cut to its first 100 characters, counted after
+                    ' O''Neil. The title is first cut to its first 100 characters, counted before
                     ' the doubling.
-                    Dim title As String = Replace(ampsp.Title, "'", "''")
+                    Dim title As String = ampsp.Title
                     If title.Length > 100 Then
                         title = title.Substring(0, 100)
                     End If
+                    title = Replace(title, "'", "''")
                     Dim comment As String = Replace(ampsp.Comment, "'", "''")
                     Dim sku As String = Replace(ampsp.SKU, "'", "''")
                     Dim yobi As String
@@ -349,7 +352,7 @@ Public Class frmAmtsToSymeren
                 If GAGAitem.SKU = "" Then
                     errorList.Add(GAGAitem)
                 End If
-                If GAGAList.ContainsKey(GAGAitem.SKU) = False Then
+                If GAGAList.ContainsKey(GAGAitem.SKU.Trim) = False Then
                     GAGAList.Add(GAGAitem.SKU.Trim, GAGAitem)
                 Else
                     duplicate.Add(GAGAitem.SKU)
