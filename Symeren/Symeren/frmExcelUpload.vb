@@ -139,7 +139,7 @@ Public Class frmExcelUpload
 
             ' The header of the symeren-only file is rejected up front with its own message,
             ' before the general check.
-            If strValue = "追加／修正／削除／変換" & vbTab & "SKU" & vbTab & "仕入価格" & vbTab & "価格最適化" & vbTab & "下限価格" & vbTab & "上限価格" & vbTab & "FBA／自己発送" Then
+            If strValue = "追加／修正／削除／変換" & vbTab & "SKU" & vbTab & "仕入価格" & vbTab & "価格最適化" & vbTab & "下限価格" & vbTab & "上限価格" & vbTab & "送料" & vbTab & "FBA／自己発送" Then
                 sr.Close()
                 MsgBox("ファイルの形式が違います。" & vbCrLf &
                        "これは「せど楽に反映」専用のファイルです。", MsgBoxStyle.Critical, "ファイル取込")
@@ -257,6 +257,12 @@ Public Class frmExcelUpload
                         "画面にエラーとなった商品をリストに記述してます。" & vbCrLf &
                         "リストを参考にしてファイルを修正して、再度読み込みを行ってください。", MsgBoxStyle.Critical, "ファイル取込")
                 btnErrmsgOutput.Enabled = True
+                btnCancel.Enabled = False
+                btnExec.Enabled = True
+                btnExecSymeren.Enabled = True
+                btnSelFile.Enabled = True
+                btnTemplateOut.Enabled = True
+                chkNoQuantityChangeOK.Enabled = True
                 btnQuit.Enabled = True
                 Exit Sub
             End If
@@ -331,6 +337,13 @@ Public Class frmExcelUpload
 
             btnQuit.Enabled = True
         Catch ex As Exception
+            btnCancel.Enabled = False
+            btnExec.Enabled = True
+            btnExecSymeren.Enabled = True
+            btnSelFile.Enabled = True
+            btnTemplateOut.Enabled = True
+            btnQuit.Enabled = True
+            chkNoQuantityChangeOK.Enabled = True
             ' The locked file is detected by the wording of the exception message, not its type,
             ' so this depends on the system's message language.
             If ex.ToString.Contains("別のプロセスで使用されているため") Then
@@ -964,8 +977,7 @@ Public Class frmExcelUpload
                         End If
                     End If
                 Next
-                ' When no row has stock and none matches, this still returns True without setting
-                ' isDBFind.
+                ' When no row has stock and none matches, the row fails.
                 If blOK = True Then
                     If zeko = True Then
                         For Each GoodsInfo As Goods In GoodsInfoList
@@ -976,6 +988,10 @@ Public Class frmExcelUpload
                                 Exit For
                             End If
                         Next
+                        If EFN.isDBFind = False Then
+                            lstErrorList.Items.Add((number + 1).ToString & "行目(" & EFN.SKU & ")の商品は、削除指定ですが対象商品が存在しません。ご確認ください。")
+                            blOK = False
+                        End If
                     End If
                 End If
             ElseIf GoodsInfoList.Count = 1 Then
@@ -1409,13 +1425,13 @@ Public Class frmExcelUpload
             'アポストロフィ二つに置き換える
             strNotes = Replace(.ItemNote, "'", "''")
             strSKU = Replace(.SKU, "'", "''")
-            strTitle = Replace(.Title, "'", "''")
+            strTitle = .Title
             'タイトル長さオーバーチェック 11.30
             If strTitle.Length > 100 Then
-                ' The title is cut at 100 characters after apostrophes were doubled, so each
-                ' apostrophe counts twice.
+                ' The title is cut at 100 characters before apostrophes are doubled.
                 strTitle = strTitle.Substring(0, 100)
             End If
+            strTitle = Replace(strTitle, "'", "''")
 
             ' A new row's Yobi holds only Category and ship group. Shipping price is never stored
             ' on insert.
@@ -1741,6 +1757,12 @@ Public Class frmExcelUpload
                         "画面にエラーとなった商品をリストに記述してます。" & vbCrLf &
                         "リストを参考にしてファイルを修正して、再度読み込みを行ってください。", MsgBoxStyle.Critical, "ファイル取込")
                 btnErrmsgOutput.Enabled = True
+                btnCancel.Enabled = False
+                btnExec.Enabled = True
+                btnExecSymeren.Enabled = True
+                btnSelFile.Enabled = True
+                btnTemplateOut.Enabled = True
+                chkNoQuantityChangeOK.Enabled = True
                 btnQuit.Enabled = True
                 Exit Sub
             End If
@@ -1781,6 +1803,13 @@ Public Class frmExcelUpload
 
             btnQuit.Enabled = True
         Catch ex As Exception
+            btnCancel.Enabled = False
+            btnExec.Enabled = True
+            btnExecSymeren.Enabled = True
+            btnSelFile.Enabled = True
+            btnTemplateOut.Enabled = True
+            btnQuit.Enabled = True
+            chkNoQuantityChangeOK.Enabled = True
             If ex.ToString.Contains("別のプロセスで使用されているため") Then
                 MsgBox("ファイルが別のソフトで使われているため読み込めません。" & vbCr & "エクセルなどで開いている場合は閉じてください。")
             Else
@@ -2020,7 +2049,7 @@ Public Class frmExcelUpload
             If .isFBA = True Then
                 sqlUpdate = sqlUpdate & " And [Media] = 'FBA'"
             Else
-                sqlUpdate = sqlUpdate & " And [Media] = ''"
+                sqlUpdate = sqlUpdate & " And ([Media] = '' Or [Media] is null)"
             End If
 
             ' With the checkbox off, only rows with stock change, which matches the rows DB_Read
