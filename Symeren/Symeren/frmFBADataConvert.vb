@@ -181,7 +181,7 @@ Public Class frmFBADataConvert
     Private Sub UpdateFBAData()
 
         Dim startCalcTime = Now
-        lblInfo.Text = ""
+        Me.Invoke(New MethodInvoker(Sub() lblInfo.Text = ""))
         setCtrl("ＦＢＡ出品データ　ダウンロードを開始しました。" & vbCrLf & txtResult.Text, txtResult)
         ErrorLog("ＦＢＡ出品データ　ダウンロードを開始しました。", True)
         Application.DoEvents()
@@ -270,6 +270,8 @@ Public Class frmFBADataConvert
         Dim i As Integer
         Dim j As Integer
         Dim errStr As String
+        Dim streamShuppin As StreamReader = Nothing
+        Dim reader As StreamReader = Nothing
         Try
 
 
@@ -341,7 +343,7 @@ Public Class frmFBADataConvert
 
             End If
 
-            Dim streamShuppin As New StreamReader(shuppinname, System.Text.Encoding.GetEncoding("shift-jis"))
+            streamShuppin = New StreamReader(shuppinname, System.Text.Encoding.GetEncoding("shift-jis"))
             Dim shuppinDic As New Dictionary(Of String, String)
             ' Skips the header line.
             Dim shuppinStr As String = streamShuppin.ReadLine
@@ -351,7 +353,7 @@ Public Class frmFBADataConvert
                 Dim shuppinAry() As String = shuppinStr.Split(ControlChars.Tab)
                 ' The first row for a SKU wins, and later ones are only logged. A line without a
                 ' tab throws at column 1.
-                If Not shuppinDic.ContainsKey(shuppinAry(0).ToString.Trim) Then
+                If Not shuppinDic.ContainsKey(shuppinAry(0)) Then
                     shuppinDic.Add(shuppinAry(0), shuppinAry(1))
                 Else
                     ErrorLog("出品レポートにSKUの重複がありました。：" & shuppinAry(0).ToString.Trim & "[" & shuppinAry(1).ToString.Trim & "]", False)
@@ -366,7 +368,7 @@ Public Class frmFBADataConvert
             & txtResult.Text, txtResult)
 
 
-            Dim reader As New StreamReader(My.Application.Info.DirectoryPath & "\Report\syosai.txt", System.Text.Encoding.GetEncoding("shift-jis"))
+            reader = New StreamReader(My.Application.Info.DirectoryPath & "\Report\syosai.txt", System.Text.Encoding.GetEncoding("shift-jis"))
 
             Dim strLine As String
             strLine = reader.ReadLine
@@ -718,6 +720,8 @@ Public Class frmFBADataConvert
                 ErrorHandler.ProcessError(ex, UserMessage, UserMessage)
             End If
         Finally
+            If streamShuppin IsNot Nothing Then streamShuppin.Close()
+            If reader IsNot Nothing Then reader.Close()
             ' シート取り込み処理が終了したらTrueにする
             Done = True
 
@@ -727,8 +731,8 @@ Public Class frmFBADataConvert
 #End Region
 #Region "Delegate function"
     ''' <summary>
-    ''' BeginInvoke returns at once. SetText runs later on the UI thread, in the order queued, even
-    ''' when this is called from the UI thread.
+    ''' Invoke waits until SetText has run on the UI thread, so each call sees the text written by
+    ''' the call before it.
     ''' </summary>
     Private Sub setCtrl(obj As Object, Ctrl As Object)
         'バックグラウンドのスレッドからコントロールを操作する。
@@ -738,7 +742,7 @@ Public Class frmFBADataConvert
 
             Application.DoEvents()
             Dim scb As New setTextCallback(AddressOf SetText)
-            MyBase.BeginInvoke(scb, New Object() {obj, Ctrl})   ' Invokeでスレッドセーフに呼び出す
+            MyBase.Invoke(scb, New Object() {obj, Ctrl})   ' Invokeでスレッドセーフに呼び出す
             Application.DoEvents()
         Catch ex As Exception
             ErrorHandler.ProcessError(ex, "", "")   'エラー処理
@@ -826,12 +830,12 @@ Public Class frmFBADataConvert
                     t.Abort()
                     Application.DoEvents()
                     RaiseEvent Message("データ取り込みがキャンセルされました。")
-                    Exit While
+                    Exit Try
                 End If
             End While
 
             If Done Then
-                Dim ar() As String = Parameters.ShipGroup.Split(ControlChars.Tab)
+                Dim ar() As String = Parameters.ShipGroup.Split(New Char() {ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
                 Dim s As String = ""
                 If ar.Length > 0 Then
                     s = "(配送グループ" & ar.Length.ToString & "件)"
@@ -1076,6 +1080,7 @@ Public Class frmFBADataConvert
                     My.Computer.FileSystem.CreateDirectory(My.Application.Info.DirectoryPath & "\Report")
                 End If
             Catch ex As Exception
+                System.IO.File.Delete(FilePath)
                 If ex.Message.Contains("Access to Reports.RequestReport is denied") Then
                     ErrorMsg = "アマゾンのMWSまたはSP-APIから接続を拒否されました。MWS、SP-API設定をご確認ください。"
                     setCtrl(ErrorMsg & vbCrLf _
