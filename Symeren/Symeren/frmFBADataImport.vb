@@ -80,6 +80,7 @@ Public Class frmFBADataImport
     ''' </summary>
     Private Sub DataGet()
         Dim iCount As Integer
+        Dim sr As StreamReader = Nothing
 
         REM 2010/02/04
         If Now.ToShortTimeString.Contains("午") _
@@ -115,13 +116,13 @@ Public Class frmFBADataImport
             End Try
 
             Dim msg As String = ""
-            ' GetReport reports failures only through msg and does not throw for them. Whether the
-            ' file now exists is the real success test.
+            ' GetReport reports failures only through msg and does not throw for them. Success
+            ' needs both an empty msg and an existing file.
             GetReport(FilePath, "出品詳細レポート", "_GET_MERCHANT_LISTINGS_ALL_DATA_", msg)        '出品詳細
             Application.DoEvents()
 
             REM 出品詳細レポートが無い場合は終了
-            If Not My.Computer.FileSystem.FileExists(FilePath) Then
+            If msg <> "" OrElse Not My.Computer.FileSystem.FileExists(FilePath) Then
                 REM MWSからの受領メールがあるのにでデータが取得出来ない場合
                 If msg <> "" Then
                     MsgBox(msg, MsgBoxStyle.Critical, "データ取り込み")
@@ -150,13 +151,13 @@ Public Class frmFBADataImport
             Dim baseDateStr = Parameters.ImportBaseDate
             Dim baseDate = Now
             If String.IsNullOrEmpty(baseDateStr) OrElse Not DateTime.TryParse(baseDateStr, baseDate) Then
-                baseDate = baseDate.AddMonths(-1)
+                baseDate = Now.AddMonths(-1)
             End If
 
             setCtrl("出品詳細レポート　取り込みを開始します。" + vbCrLf + vbCrLf + txtResult.Text, txtResult)
 
             REM 出品詳細レポートから出品中の商品を取得
-            Dim sr As New StreamReader(FilePath, STR_FILE_ENCODING)
+            sr = New StreamReader(FilePath, STR_FILE_ENCODING)
             Dim strTemp As String
 
             ' The header row must go through set_htSSR before any data row is read. A report with
@@ -380,6 +381,7 @@ Public Class frmFBADataImport
 
             setCtrl("全てのデータを取り込みました。エラーメッセージが表示されている場合は、説明に合わせた対応をお願いいたします。" + vbCrLf + vbCrLf + vbCrLf + txtResult.Text, txtResult)
             MsgBox("データ取り込みが完了しました。", MsgBoxStyle.OkOnly, "brasanex")
+            isCompleted = True
 
         Catch ex As Exception
             ' Cancellation aborts this thread. The abort is re-raised automatically after this
@@ -393,6 +395,7 @@ Public Class frmFBADataImport
         Finally
             ' Setting Done here is what ends the polling loop in btnExec_Click on success, error
             ' or early Return.
+            If sr IsNot Nothing Then sr.Close()
             Done = True
         End Try
 
@@ -434,7 +437,7 @@ Public Class frmFBADataImport
 
             Dim setDeleg As New setTextCallback(AddressOf SetText)
 
-            BeginInvoke(setDeleg, New Object() {obj, Ctrl})
+            Invoke(setDeleg, New Object() {obj, Ctrl})
 
             Application.DoEvents()
         Catch ex As Exception
@@ -478,6 +481,7 @@ Public Class frmFBADataImport
             btnExec.Enabled = False
             btnQuit.Enabled = False
             Done = False
+            isCompleted = False
             isStart = True
 
             txtResult.Text = Date.Now.ToLongTimeString & " データ取り込みを開始しました。"
@@ -501,9 +505,9 @@ Public Class frmFBADataImport
                 End If
             Loop
 
-            ' Done is still False after a cancel, so only a finished run reports completion.
-            If Done Then
-                Dim arShipGroupList = Parameters.ShipGroup.Split(ControlChars.Tab)
+            ' Only a run that reached the end of DataGet reports completion.
+            If Done AndAlso isCompleted Then
+                Dim arShipGroupList = Parameters.ShipGroup.Split(New Char() {ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
                 Dim messageShipGroup As String = ""
                 If arShipGroupList.Length > 0 Then
                     messageShipGroup = "(配送グループ" & arShipGroupList.Length.ToString & "件)"
@@ -525,6 +529,7 @@ Public Class frmFBADataImport
     End Sub
 
     Dim Done As Boolean         '無名処理終了時にTrue
+    Dim isCompleted As Boolean
 
     Private t As System.Threading.Thread
 
