@@ -74,18 +74,16 @@ Public Class frmFBAZenJutu
                 ' returns.
                 BackgroundWorker1.CancelAsync()
                 SetResult("FBA全注文取得をキャンセルしました。")
-
-                If SpApiOAuthFlag = True Then
-                    Jutyu.MainFrm.SetProcessingFinised("GET_AMAZON_FULFILLED_SHIPMENTS_DATA_GENERAL")
-                End If
             End If
 
             '全ユーザのダウンロードキャンセルフラグをONに（getFBAOrderメソッド内ですぐ検知するため）
             isGetOrderFBACancel = True
 
-            cmbDays.Enabled = True
-            btnJutyu.Enabled = True
-            btnCancel.Enabled = True
+            If Not BackgroundWorker1.IsBusy Then
+                cmbDays.Enabled = True
+                btnJutyu.Enabled = True
+                btnCancel.Enabled = True
+            End If
             btnJutyuCancel.Enabled = False
 
             If blinkTimer IsNot Nothing Then
@@ -106,9 +104,9 @@ Public Class frmFBAZenJutu
     ''' 過去何日分の受注を行うか
     ''' </summary>
     Private Function GetDays() As Integer
-        ' The items are the strings listed in the designer, such as "7", and the selected one is
-        ' converted to Integer on return.
-        Return cmbDays.SelectedItem
+        ' The items are the strings listed in the designer, such as "7", and the text shown in the
+        ' box is converted to Integer on return.
+        Return cmbDays.Text
     End Function
 
     Private Sub SetResult(txt As String)
@@ -143,6 +141,11 @@ Public Class frmFBAZenJutu
         ' Blinking stops before the final message is written, so a pending tick cannot blank it.
         blinkTimer.Enabled = False
 
+        If BackgroundWorker1.CancellationPending Then
+            e.Cancel = True
+            Return
+        End If
+
         If 0 < index Then
             Me.Invoke(New SetResultDeligate(AddressOf SetResult), "FBA全注文取得完了　" & index & "件受注しました。")
         Else
@@ -161,6 +164,16 @@ Public Class frmFBAZenJutu
     ''' バックグラウンド完了時に親フォームを更新する
     ''' </summary>
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        ' After a cancel or a close getFBAOrder throws "キャンセルされました", which is no error to show.
+        If e.Error IsNot Nothing AndAlso Not isGetOrderFBACancel Then
+            If blinkTimer IsNot Nothing Then
+                blinkTimer.Stop()
+            End If
+            SetResult("")
+            MsgBox("FBA全受注エラー" & vbNewLine & e.Error.Message, vbExclamation, "FBA全受注エラー")
+            ErrorLog(e.Error.ToString, False)
+        End If
+
         If SpApiOAuthFlag = True Then
             Jutyu.MainFrm.SetProcessingFinised("GET_AMAZON_FULFILLED_SHIPMENTS_DATA_GENERAL")
         End If
@@ -199,6 +212,11 @@ Public Class frmFBAZenJutu
     Private Sub frmFBAZenJutu_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         If BackgroundWorker1.IsBusy Then
             BackgroundWorker1.CancelAsync()
+            isGetOrderFBACancel = True
+
+            If blinkTimer IsNot Nothing Then
+                blinkTimer.Stop()
+            End If
 
             If SpApiOAuthFlag = True Then
                 Jutyu.MainFrm.SetProcessingFinised("GET_AMAZON_FULFILLED_SHIPMENTS_DATA_GENERAL")
