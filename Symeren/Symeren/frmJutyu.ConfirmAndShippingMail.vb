@@ -224,7 +224,7 @@ Partial Public Class frmJutyu
             End If
             ' The current item is deselected first, so that in a multi-select list only the next
             ' one ends up selected.
-            If (lstConfirm.SelectedIndex = nextIndex - 1) Then
+            If (lstConfirm.SelectedIndex >= 0 AndAlso lstConfirm.SelectedIndex = nextIndex - 1) Then
                 lstConfirm.SetSelected(nextIndex - 1, False)
             End If
             ' The selection only moves when the call comes from a button; any other sender just
@@ -562,10 +562,10 @@ Partial Public Class frmJutyu
             ' One leading and one trailing "A" are stripped only when both are present; for
             ' example, "A123456A" becomes "123456". The lowercase check runs afterwards on the
             ' result.
-            If ShipmentNo.StartsWith("A") And ShipmentNo.EndsWith("A") Then
+            If ShipmentNo.Length >= 2 AndAlso ShipmentNo.StartsWith("A") And ShipmentNo.EndsWith("A") Then
                 ShipmentNo = ShipmentNo.Substring(1, ShipmentNo.Length - 2)
             End If
-            If ShipmentNo.StartsWith("a") And ShipmentNo.EndsWith("a") Then
+            If ShipmentNo.Length >= 2 AndAlso ShipmentNo.StartsWith("a") And ShipmentNo.EndsWith("a") Then
                 ShipmentNo = ShipmentNo.Substring(1, ShipmentNo.Length - 2)
             End If
             If Not Order Is Nothing Then
@@ -602,14 +602,14 @@ Partial Public Class frmJutyu
             If lstShippingMail.Items.Count < 1 Then
                 Exit Sub
             End If
+            Dim Order As ReportOrder = lstShippingMail.SelectedItem
+            If Not IsNothing(Order) Then
+                Call Reserve(Order, txtShipmentNo.Text.Trim, cmbShippmentCompany.SelectedItem)
+            End If
             ' The completion message appears only after a key has been pressed in the tracking
             ' number box at least once.
             If (KeyDownFlag = True) Then
                 MessageBox.Show("保存が終了しました。", "完了通知", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            End If
-            Dim Order As ReportOrder = lstShippingMail.SelectedItem
-            If Not IsNothing(Order) Then
-                Call Reserve(Order, txtShipmentNo.Text.Trim, cmbShippmentCompany.SelectedItem)
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -621,23 +621,17 @@ Partial Public Class frmJutyu
         Order.ShippmentNo = strShippmentNo
         Order.ShippmentCompany = ShippmentComapany
 
-        ' Single quotes are doubled in the text passed to ReportOrder. The Order properties set
-        ' above keep the raw values.
-        Dim OrderID As String = Replace(Order.OrderID, "'", "''", , , CompareMethod.Text)
-        strShippmentNo = Replace(strShippmentNo, "'", "''", , , CompareMethod.Text)
+        ' ReportOrder's setters double single quotes themselves, so the raw values are passed.
+        Dim OrderID As String = Order.OrderID
 
         ReportOrder.setShippmentNoAndShippmentComany(OrderID, strShippmentNo, ShippmentComapany)
 
 
         Dim strShippingMail As String = createMailBody(Order, strShippmentNo)
 
-        'ここでシングルクォテーションを置換 
-        strShippingMail = Replace(strShippingMail, "'", "''", , , CompareMethod.Text)
-
-
         Order.ShippingMail = strShippingMail
 
-        Dim ShippingMailTitle As String = Replace(txtShippingMailTitle.Text, "'", "''", , , CompareMethod.Text)
+        Dim ShippingMailTitle As String = txtShippingMailTitle.Text
 
 
         ReportOrder.setShippingMail(OrderID, strShippingMail, ShippingMailTitle)
@@ -649,7 +643,7 @@ Partial Public Class frmJutyu
     Private Sub btnBodyUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBodyUpdate.Click
         Dim Order As ReportOrder = lstShippingMail.SelectedItem
         If Not Order Is Nothing Then
-            Dim ShippingMailTitle As String = Replace(txtShippingMailTitle.Text, "'", "''", , , CompareMethod.Text)
+            Dim ShippingMailTitle As String = txtShippingMailTitle.Text
 
 
             ' This stores the hand-edited body in place of the template-built one.
