@@ -91,7 +91,7 @@ Partial Public Class frmJutyu
 
             ' The list allows multiple selection, so the previous row is deselected to leave only
             ' the new one selected.
-            If lstShippingMail.SelectedIndex = NowIndex - 1 Then
+            If NowIndex > 0 AndAlso lstShippingMail.SelectedIndex = NowIndex - 1 Then
                 lstShippingMail.SetSelected(NowIndex - 1, False)
             End If
             ' When the list itself is the sender and nothing is selected, the selection is left
