@@ -263,9 +263,9 @@ Public Class frmJutyuFBA
         Try
             ' Setting isCanceled makes RunWorkerCompleted skip its own release and refresh. init
             ' clears both flags again.
-            isGetOrderFBACancel = True
-            isCanceled = True
             If BackgroundWorker1.IsBusy Then
+                isGetOrderFBACancel = True
+                isCanceled = True
                 BackgroundWorker1.CancelAsync()
                 blinkTimer?.Stop()
                 SetResult("キャンセルしました。")
@@ -293,10 +293,10 @@ Public Class frmJutyuFBA
             Me.Width = 620
             btnMsgAutoSend.Left = 375
         Else
-            Do Until Me.Width < 1000
+            For w As Integer = Me.Width To 999 Step 38
                 Me.Width += 38
                 btnMsgAutoSend.Left += 14
-            Loop
+            Next
             Me.Width = 1000
             btnMsgAutoSend.Left = 472
         End If
