@@ -9,6 +9,10 @@ Partial Public Class frmKakusyuSetteiFBA
     Inherits System.Windows.Forms.Form
 #Region "保存ボタン"
 
+    ' True while a refresh token is in use that the Password row has not stored yet, so the next
+    ' save writes it again.
+    Private Shared isRefTokenUnsaved As Boolean
+
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Try
             Me.Cursor = Cursors.WaitCursor
@@ -34,12 +38,15 @@ Partial Public Class frmKakusyuSetteiFBA
             End If
             Try
                 'SP-APIトークンの再取得時更新
-                If Parameters.SpApiRefreshToken <> "" And Parameters.SpApiRefreshToken <> UtilSymeren.SpApiRefreshToken Then
+                If Parameters.SpApiRefreshToken <> "" And (Parameters.SpApiRefreshToken <> UtilSymeren.SpApiRefreshToken Or isRefTokenUnsaved) Then
+                    isRefTokenUnsaved = False
 
                     ' Single quotes are doubled so the token stays inside the SQL string literal.
-                    ' A negative WriteDBRam result is only logged, and the save carries on.
+                    ' A negative WriteDBRam result is logged, the save carries on, and the next save
+                    ' writes the token again.
                     If UtilSymeren.WriteDBRam("UPDATE Password SET RefToken = '" & Parameters.SpApiRefreshToken.Replace("'", "''") & "', RefTokenUpDateTime = '" & DateTime.Now.ToString("yyyy/MM/dd HH:mm:ss") & "',[Message] = REPLACE([Message],'リフレッシュトークンが期限切れとなります。せど楽通信「せど楽MK-Ⅱ、Proリフレッシュトークン再取得について」を参考にご対応ください。','') WHERE PasswordID='" & Parameters.PasswordID & "'") < 0 Then
                         UtilSymeren.ErrorLog("リフレッシュトーン再取得時の更新に失敗しました。", False)
+                        isRefTokenUnsaved = True
                     End If
                     ' This removes a second fixed warning text, including its leading ';'
                     ' separator, from the same account row's Message.
@@ -49,7 +56,8 @@ Partial Public Class frmKakusyuSetteiFBA
                 End If
             Catch ex As Exception
                 ' A failure in the token update is reported here, and the remaining settings are
-                ' still saved.
+                ' still saved; the next save writes the token again.
+                isRefTokenUnsaved = True
                 ErrorHandler.ProcessError(ex, String.Empty, System.Reflection.MethodInfo.GetCurrentMethod.Name + "リフレッシュトーン再取得時の更新に失敗")
             End Try
             UtilSymeren.SpApiOAuthFlag = Parameters.SpApiOAuthFlag
@@ -569,6 +577,10 @@ Partial Public Class frmKakusyuSetteiFBA
                 End If
                 ' Any of the four mail-check flags gives a new one-minute (60000 ms) repeating
                 ' timer on MainFrm.
+                If Not MainFrm.Timer Is Nothing Then
+                    MainFrm.Timer.Enabled = False
+                    MainFrm.Timer.Dispose()
+                End If
                 MainFrm.Timer = New System.Timers.Timer(60000)
 
                 MainFrm.Timer.AutoReset = True
