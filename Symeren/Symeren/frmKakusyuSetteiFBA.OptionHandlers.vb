@@ -123,9 +123,9 @@ Namespace Symeren
 				' This stores the 1-based tab number that the tab click compares against.
 				intDeliverNo = tbpDelivCompGreet.SelectedIndex + 1
 			Else
-				' Unchecking stores IndexOf(tbpOther1) with no + 1. IndexOf gives -1 when that tab
+				' Unchecking stores the 1-based tab number of tbpOther1. IndexOf gives -1 when that tab
 				' is not in the control.
-				intDeliverNo = tbpDelivCompGreet.TabPages.IndexOf(tbpOther1)
+				intDeliverNo = tbpDelivCompGreet.TabPages.IndexOf(tbpOther1) + 1
 			End If
 		End Sub
 
@@ -214,8 +214,9 @@ Namespace Symeren
 
 		Private Sub BtnSMTPAuth_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSMTPAuth.Click
 			Try
-				Dim frmSMTP As New symeren.frmSMTPAuth
-				frmSMTP.ShowDialog()
+				Using frmSMTP As New symeren.frmSMTPAuth
+					frmSMTP.ShowDialog()
+				End Using
 			Catch IGNORE As Exception
 				MsgBox(IGNORE.ToString)
 				ErrorLog(IGNORE.ToString, False)
