@@ -121,10 +121,14 @@ Partial Public Class frmKakusyuSetteiFBA
                     End If
 
                     If Drow("Key") = "SouryouOther" Then
-                        If Drow("A") = "" Then
+                        If IsDBNull(Drow("A")) Then
                             txtSouryouOther.Text = 340
                         Else
-                            txtSouryouOther.Text = CInt(Drow("A"))
+                            If Drow("A") = "" Then
+                                txtSouryouOther.Text = 340
+                            Else
+                                txtSouryouOther.Text = CInt(Drow("A"))
+                            End If
                         End If
                     End If
 
