@@ -569,6 +569,7 @@ Public Class frmKensaku
                 Catch ex As ApplicationException
                     Call MessageBox.Show("アマゾンでエラーが発生しました。しばらく時間を置いてから再度「Amazon・せど楽に反映」ボタンを押してください。" & vbCrLf & _
                                          "せど楽への登録もキャンセルされました。", "確認メッセージ", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
                 Catch ex As Exception
                     Throw ex
                 End Try
@@ -649,9 +650,10 @@ Public Class frmKensaku
         Else
             Title = ""
         End If
-        ' The escaped title is cut to 100 characters.
+        ' The escaped title is cut to 100 characters, or 99 where the cut would split a doubled quote.
         If Title.Length > 100 Then
             Title = Title.Substring(0, 100)
+            If (Title.Length - Title.TrimEnd("'"c).Length) Mod 2 = 1 Then Title = Title.Substring(0, 99)
         End If
         SKU = Replace(SelectedGoods.SKU, "'", "''", Compare:=CompareMethod.Text)
         If SelectedGoods.Comment IsNot Nothing AndAlso Not SelectedGoods.Comment = "" Then
