@@ -61,6 +61,7 @@ Public Class frmListView
         Dim aryRecord As String
         Dim aryField() As String
 
+        Try
         ' The first line is a header and is skipped.
         aryRecord = sStreamReader.ReadLine()
         Do
@@ -85,10 +86,12 @@ Public Class frmListView
         ' once they exist.
         DGViewList.DataSource = dt
 
+        Finally
         ' The reader must be closed before the file can be deleted below.
         sStreamReader.Close()
 
         My.Computer.FileSystem.DeleteFile(My.Application.Info.DirectoryPath & "\bl.csv", Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+        End Try
 
         '------------------------ データグリッドビュー　レイアウト -------------------------------
 
@@ -143,8 +146,8 @@ Public Class frmListView
         Dim dv As New DataView(dt)
 
         If txtTitle.Text <> "" Then
-            ' Single quotes are doubled to stay inside the RowFilter string literal.
-            dv.RowFilter = "タイトル LIKE '%" & txtTitle.Text.Replace("'", "''") & "%'"
+            ' Single quotes are doubled and LIKE wildcards bracketed, so the title matches literally.
+            dv.RowFilter = "タイトル LIKE '%" & EscapeLikeValue(txtTitle.Text) & "%'"
         Else
             ' Matches every non-null title and keeps RowFilter non-empty, so each range below can
             ' start with " and ".
@@ -152,7 +155,8 @@ Public Class frmListView
         End If
 
         ' The price boxes are inserted as typed, so they must hold plain numbers; other text makes
-        ' the RowFilter assignment throw.
+        ' the RowFilter assignment throw, and the filter is then left as it was.
+        Try
         If txtTeiMax.Text <> "" Then
             dv.RowFilter = dv.RowFilter & " and 定価 <= " & txtTeiMax.Text
         End If
@@ -176,10 +180,28 @@ Public Class frmListView
         If txtColMin.Text <> "" Then
             dv.RowFilter = dv.RowFilter & " and コレクター価格 >= " & txtColMin.Text
         End If
+        Catch ex As DataException
+            MessageBox.Show("価格には数値を入力してください。")
+            Exit Sub
+        End Try
 
         DGViewList.DataSource = dv
 
     End Sub
+
+    Private Function EscapeLikeValue(ByVal value As String) As String
+        Dim sb As New StringBuilder()
+        For Each c As Char In value
+            If c = "*"c OrElse c = "%"c OrElse c = "["c OrElse c = "]"c Then
+                sb.Append("[").Append(c).Append("]")
+            ElseIf c = "'"c Then
+                sb.Append("''")
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString()
+    End Function
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
