@@ -57,8 +57,12 @@ Public Class frmMWSUploadStatus
         End If
 
         If isUploadStatusCode Then
+            isUploadStatusCode = MainFrm.processingDic.TryAdd(MainFrm.THREAD_CMD_UPLOADSTATUS, 1) _
+                OrElse MainFrm.processingDic.TryUpdate(MainFrm.THREAD_CMD_UPLOADSTATUS, 1, uploadStatusCode)
+        End If
+
+        If isUploadStatusCode Then
             ' 処理実行中ではない、始めたのは自分です
-            MainFrm.processingDic.TryUpdate(MainFrm.THREAD_CMD_UPLOADSTATUS, 1, 0)
 
             BackgroundWorker1.RunWorkerAsync()  'メインスレッドは解放される
         Else
@@ -154,11 +158,10 @@ Public Class frmMWSUploadStatus
     Private Sub QuitBGworker()
         '処理実行中ならバックグランドワーカー終了
         If BackgroundWorker1.IsBusy Then
-            ' CancelAsync only requests cancellation. The flag is released at once here instead of
-            ' waiting for RunWorkerCompleted.
+            ' CancelAsync only requests cancellation. The flag is released by RunWorkerCompleted
+            ' when the worker ends.
             BackgroundWorker1.CancelAsync()
             Label1.Text = "アップロードステータス情報取得を停止しました。"
-            MainFrm.SetProcessingFinised(MainFrm.THREAD_CMD_UPLOADSTATUS)
         Else
             Label1.Text = ""
         End If
@@ -185,6 +188,7 @@ Public Class frmMWSUploadStatus
             For Each statusString As String In uploadStatuses
                 ' Each line is tab-separated as date, batch ID and status, matching the three list
                 ' columns.
+                If statusString = "" Then Continue For
                 Dim status As String() = statusString.Split(vbTab)
                 If status(1) = Parameters.FristID Then
                     Exit For
@@ -194,7 +198,7 @@ Public Class frmMWSUploadStatus
             Next
         End If
 
-        lstStatus.Items.Clear()
+        Me.Invoke(New MethodInvoker(AddressOf lstStatus.Items.Clear))
 
         For Each statusString As String In uploadStatuses
             If Not statusString = "" Then
