@@ -252,10 +252,11 @@ Partial Public Class frmMain
         Do
             Try
 
-                Dim client As System.Net.WebClient = New System.Net.WebClient()
-                Dim fileName As String = My.Application.Info.DirectoryPath & "\TempPass"
-                If IO.File.Exists(fileName) Then IO.File.Delete(fileName)
-                client.DownloadFile(PassURL, fileName)
+                Using client As System.Net.WebClient = New System.Net.WebClient()
+                    Dim fileName As String = My.Application.Info.DirectoryPath & "\TempPass"
+                    If IO.File.Exists(fileName) Then IO.File.Delete(fileName)
+                    client.DownloadFile(PassURL, fileName)
+                End Using
             Catch ex As Exception
                 count += 1
                 Sleep(100)
