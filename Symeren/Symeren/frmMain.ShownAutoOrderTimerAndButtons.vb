@@ -166,8 +166,8 @@ Partial Public Class frmMain
         ' this path.
         If DataBase.dbEnvironment.Environment.MailCheckFlg01 = False _
         AndAlso DataBase.dbEnvironment.Environment.MailCheckFlg02 = False _
-        AndAlso DataBase.dbEnvironment.Environment.MailCheckFlg03 = True _
-        AndAlso DataBase.dbEnvironment.Environment.MailCheckFlg04 = True Then
+        AndAlso DataBase.dbEnvironment.Environment.MailCheckFlg03 = False _
+        AndAlso DataBase.dbEnvironment.Environment.MailCheckFlg04 = False Then
             Exit Sub
         End If
         Dim flgAutoOrderProc As Boolean
