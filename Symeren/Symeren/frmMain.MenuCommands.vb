@@ -184,6 +184,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub 全商品データ出力ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 商品データ全出力ToolStripMenuItem.Click
+        Dim sw As IO.StreamWriter = Nothing
         Try
             Dim fn As String = SaveFileName()
             If fn = "" Then
@@ -195,7 +196,7 @@ Partial Public Class frmMain
             Dim ds As DataSet = ReadDB("Select goods.* FROM goods", "goods")
             ' Code page 932 is the Windows Japanese encoding, so the file is written in Shift_JIS
             ' rather than UTF-8. Append is False, so an existing file is overwritten.
-            Dim sw As IO.StreamWriter = New IO.StreamWriter(fn, False, System.Text.Encoding.GetEncoding(932))
+            sw = New IO.StreamWriter(fn, False, System.Text.Encoding.GetEncoding(932))
             Dim flg As Boolean
 
             ' The output file is already created at this point, so when ReadDB returns Nothing the
@@ -300,6 +301,8 @@ Partial Public Class frmMain
             End If
         Catch ex As Exception
             ProcessError(ex, _errorShowString, MethodBase.GetCurrentMethod.Name & " エラー発生")
+        Finally
+            If sw IsNot Nothing Then sw.Close()
         End Try
     End Sub
     ''' <summary>
