@@ -49,6 +49,7 @@ Partial Public Class frmMain
             End If
 
             objFs = New IO.StreamReader(strFileName, System.Text.Encoding.GetEncoding("shift-jis"))
+            Try
             List = New List(Of String)
             l_Find = New List(Of QuatetiaFileNaiyo)
 
@@ -74,7 +75,9 @@ Partial Public Class frmMain
                     End If
                 End If
             End While
-            objFs.Close()
+            Finally
+                objFs.Close()
+            End Try
             'SKUがないとエラー
             If l_Find.Count > 0 Then
                 For Each FindTarget In l_Find
@@ -207,6 +210,7 @@ Partial Public Class frmMain
             End If
             If RemoteProgram <> "" Then
                 If RemoteProgram <> "SESSION NG" Then
+                    TenMinuteTimer.Dispose()
                     TenMinuteTimer = New Timers.Timer(1000 * 60 * 10)
                     If RemoteProgram.Contains("PRICECHANGE") Then
                         RemotePriceChg(sender, e)
@@ -216,6 +220,7 @@ Partial Public Class frmMain
                             RemoteExhibit(sender, e)
                         End If
                     End If
+                    TenMinuteTimer.Dispose()
                     TenMinuteTimer = New Timers.Timer(1000 * 60)
                     TenMinuteTimer.Enabled = True
                     If TurboEndTime < Now Then
@@ -224,6 +229,7 @@ Partial Public Class frmMain
                 End If
             End If
             If TurboEndTime < Now Then
+                TenMinuteTimer.Dispose()
                 TenMinuteTimer = New Timers.Timer(1000 * 60 * 10)
                 TenMinuteTimer.Enabled = True
                 TurboEndTime = Now.AddDays(30)
@@ -555,6 +561,8 @@ Partial Public Class frmMain
                 ds = Nothing
             End If
         Catch ex As Exception
+            If swSku IsNot Nothing Then swSku.Close()
+            If swGoodsId IsNot Nothing Then swGoodsId.Close()
             ErrorHandler.ProcessError(ex, String.Empty, MethodBase.GetCurrentMethod().Name & " エラー発生")
         End Try
     End Sub
