@@ -28,14 +28,20 @@ Partial Public Class frmMain
         If Me.processingDic.TryGetValue(keyword, flg) Then
             If flg = 0 Then
                 ' Sets 1 only if the flag is still 0.
-                Me.processingDic.TryUpdate(keyword, 1, 0)
+                If Not Me.processingDic.TryUpdate(keyword, 1, 0) Then
+                    Call UtilSymeren.ErrorLog("[" & keyword & "] 他で稼働中", True)
+                    Return False
+                End If
                 Call UtilSymeren.ErrorLog("[" & keyword & "] 稼働中に変更", True)
             Else
                 Call UtilSymeren.ErrorLog("[" & keyword & "] 他で稼働中", True)
                 Return False
             End If
         Else
-            Me.processingDic.TryAdd(keyword, 1)
+            If Not Me.processingDic.TryAdd(keyword, 1) Then
+                Call UtilSymeren.ErrorLog("[" & keyword & "] 他で稼働中", True)
+                Return False
+            End If
             Call UtilSymeren.ErrorLog("[" & keyword & "] 稼働中で追加", True)
         End If
 
