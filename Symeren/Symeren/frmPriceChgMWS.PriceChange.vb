@@ -44,6 +44,7 @@ Partial Public Class frmPriceChgMWS
 
             '初期化
             If ds Is Nothing Then
+                Dim selectSql As String = sql
                 sql = "SELECT GoodsId, yobi" & " FROM goods WHERE goods.Quantity>0"
                 ds = UtilSymeren.ReadDB(sql, "goods")
                 If ds IsNot Nothing Then
@@ -64,6 +65,7 @@ Partial Public Class frmPriceChgMWS
                         End If
                     Next
                 End If
+                ds = UtilSymeren.ReadDB(selectSql, "goods")
                 UtilSymeren.ErrorLog("priceChgange() 分割処理時の最適化終了時の初期化処理 end.", True)
             End If
 
