@@ -237,9 +237,9 @@ Partial Public Class frmPriceChgMWS
 
                 ' The next run is due the interval after now, but a run never restarts within 20
                 ' minutes of PriceChgStartTime. With an interval of 0 it waits until the start
-                ' time plus 20 minutes. Otherwise it waits 20 minus the span; for an interval of 5
-                ' and a run that started 3 minutes ago, the span is 8 and the next start is in 12
-                ' minutes.
+                ' time plus 20 minutes. Otherwise it delays the next start by 20 minus the span; for
+                ' an interval of 5 and a run that started 3 minutes ago, the span is 8 and the next
+                ' start is in 17 minutes.
                 If chkRenzokuSaitekika.Checked Then
                     NextStartTime = VB.Now.AddMinutes(numSaitekikaKankaku.Value)
 
@@ -247,7 +247,7 @@ Partial Public Class frmPriceChgMWS
                     If numSaitekikaKankaku.Value = 0 Then
                         If SpanMinutes.TotalMinutes <= 20 Then NextStartTime = PriceChgStartTime.AddMinutes(20)
                     Else
-                        If SpanMinutes.TotalMinutes <= 20 Then NextStartTime = VB.Now.AddMinutes(20 - SpanMinutes.TotalMinutes)
+                        If SpanMinutes.TotalMinutes <= 20 Then NextStartTime = NextStartTime.AddMinutes(20 - SpanMinutes.TotalMinutes)
                     End If
 
                     ProcessSpecificTimerError()
@@ -256,7 +256,7 @@ Partial Public Class frmPriceChgMWS
                     setCtrl(ProgressBar1.Minimum, ProgressBar1)
                     ' Adding one minute makes the minute count round up. For example, 12.5 minutes
                     ' left shows as 13.
-                    Dim str As String = IIf(NextStartTime.Subtract(VB.Now).Hours > 0, NextStartTime.Subtract(VB.Now).Hours & "時間", "") & NextStartTime.AddMinutes(1).Subtract(VB.Now).Minutes & "分後に価格最適化再開"
+                    Dim str As String = IIf(NextStartTime.AddMinutes(1).Subtract(VB.Now).Hours > 0, NextStartTime.AddMinutes(1).Subtract(VB.Now).Hours & "時間", "") & NextStartTime.AddMinutes(1).Subtract(VB.Now).Minutes & "分後に価格最適化再開"
                     setCtrl(str, lblProcess)
                     setCtrl(str, Me)
                     setCtrl(False, Me.btnExcell)
