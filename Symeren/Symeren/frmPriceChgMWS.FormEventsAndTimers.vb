@@ -20,9 +20,9 @@ Partial Public Class frmPriceChgMWS
             Exit Sub
         End If
         ' Code page 932 is Shift_JIS, so the Japanese headers and titles survive in the file. The
-        ' writer is opened before the Try, so an error here is not caught below.
-        sw = New System.IO.StreamWriter(filename, False, System.Text.Encoding.GetEncoding(932))
+        ' writer is opened inside the Try, so an error here is caught below.
         Try
+            sw = New System.IO.StreamWriter(filename, False, System.Text.Encoding.GetEncoding(932))
             'ヘッダー部分
             sw.Write("Title" & vbTab)
             sw.Write("Product-id" & vbTab)
@@ -80,7 +80,7 @@ Partial Public Class frmPriceChgMWS
                     sw.Write(IIf(row("NotPriceChange") = True, "しない", "する") & vbTab)
                 Else
                     'DBがnullなら「もともと変更する」
-                    sw.Write("○" & vbTab)
+                    sw.Write("する" & vbTab)
                 End If
                 sw.Write(row("beforePrice") & vbTab)
                 sw.Write(row("afterPrice") & vbTab)
@@ -301,8 +301,11 @@ Partial Public Class frmPriceChgMWS
                     chkRenzokuSaitekika.Checked = True
                 End If
                 If time <> "" Then
-                    ' A non-numeric TIME value, or one outside the control's range, throws here.
-                    numSaitekikaKankaku.Value = CDec(time)
+                    ' A non-numeric TIME value, or one outside the control's range, is ignored.
+                    Dim timeValue As Decimal
+                    If Decimal.TryParse(time, timeValue) AndAlso timeValue >= numSaitekikaKankaku.Minimum AndAlso timeValue <= numSaitekikaKankaku.Maximum Then
+                        numSaitekikaKankaku.Value = timeValue
+                    End If
                 End If
                 RemoteTimer.Enabled = True
                 ' Only START is consumed. Other PRICECHANGE commands stay in RemoteProgram and are
