@@ -90,8 +90,8 @@ Partial Public Class frmPriceChgMWS
             setCtrl(dtSet, DataGrid1)
 
         End If
-        ' "#,#" groups thousands, so 1234 shows as "1,234"; a count of 0 shows no digits at all.
-        setCtrl("総アイテム数：" & itmCnt.ToString("#,#") & "点", lblInfo)
+        ' "#,0" groups thousands, so 1234 shows as "1,234"; a count of 0 shows as "0".
+        setCtrl("総アイテム数：" & itmCnt.ToString("#,0") & "点", lblInfo)
     End Sub
 
     Private Sub LimitBtnOff()
@@ -250,7 +250,7 @@ Partial Public Class frmPriceChgMWS
             Dim FileName As String = SymerenFolder & "\BackUp\" & NowDate_bak.ToShortDateString.Replace("/", "") & "\" & "LimitOverLog.txt"
 
             ' Appends in code page 932 rather than overwriting.
-            Dim sr As New StreamWriter(FileName, True, System.Text.Encoding.GetEncoding(932))
+            Using sr As New StreamWriter(FileName, True, System.Text.Encoding.GetEncoding(932))
             Dim strLine As String = DtRow("title") & vbCrLf & DtRow("condition") & " " & DtRow("Product-id") & vbCrLf & DtRow("SKU") _
             & vbCrLf & "せど楽DB内価格：" & DtRow("goods").CurrentPrice & "　アマゾン取得価格：" & DtRow("goods").myAmazonPrice & vbCrLf _
             & "------------------------------------------------------------------------" & vbCrLf _
@@ -263,6 +263,7 @@ Partial Public Class frmPriceChgMWS
             strLine = strLine.Replace(";", ":::::")
             sr.WriteLine(strLine.Replace(vbCrLf, ";"))
             sr.Close()
+            End Using
 
         Catch ex As Exception
             ErrorLog(ex.ToString, False)
@@ -276,7 +277,7 @@ Partial Public Class frmPriceChgMWS
         Try
             Dim FileName As String = SymerenFolder & "\BackUp\" & NowDate_bak.ToShortDateString.Replace("/", "") & "\" & "LimitOverLog.txt"
 
-            Dim sr As New StreamWriter(FileName, True, System.Text.Encoding.GetEncoding(932))
+            Using sr As New StreamWriter(FileName, True, System.Text.Encoding.GetEncoding(932))
             Dim strLine As String = DtRow("title") & vbCrLf & DtRow("condition") & " " & DtRow("Product-id") & vbCrLf & DtRow("SKU") _
             & vbCrLf & "せど楽DB内価格：" & DtRow("goods").CurrentPrice & "　アマゾン取得価格：" & DtRow("goods").myAmazonPrice & vbCrLf _
             & "------------------------------------------------------------------------" & vbCrLf _
@@ -286,6 +287,7 @@ Partial Public Class frmPriceChgMWS
             strLine = strLine.Replace(";", ":::::")
             sr.WriteLine(strLine.Replace(vbCrLf, ";"))
             sr.Close()
+            End Using
 
         Catch ex As Exception
             ErrorLog(ex.ToString, False)
