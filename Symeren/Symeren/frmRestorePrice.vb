@@ -96,6 +96,7 @@ Public Class frmRestorePrice
         ' DoEvents lets the window take a close request mid-run, and FormClosing refuses it while
         ' this flag is set.
         ActiveFlg = True
+        Try
 
         btnClose.Visible = False
 
@@ -116,7 +117,7 @@ Public Class frmRestorePrice
 
             btnAma.Text = "完了"
 
-            Dim sr2 As New IO.StreamReader(SymerenFolder & "\BackUp\" & frmMain.FolderName & "\BackupPrice_mk2.txt", System.Text.Encoding.GetEncoding("shift-jis"))
+            Using sr2 As New IO.StreamReader(SymerenFolder & "\BackUp\" & frmMain.FolderName & "\BackupPrice_mk2.txt", System.Text.Encoding.GetEncoding("shift-jis"))
 
             Dim line As String
             Dim cnt As Integer = 0
@@ -183,6 +184,7 @@ Public Class frmRestorePrice
                 lblTime.Text = "完了"
 
             End If
+            End Using
 
             btnMk2.Text = "完了"
 
@@ -196,6 +198,9 @@ Public Class frmRestorePrice
             ActiveFlg = False
 
         End If
+        Finally
+            ActiveFlg = False
+        End Try
 
     End Sub
 
