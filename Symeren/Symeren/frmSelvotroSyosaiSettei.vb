@@ -929,9 +929,7 @@ Public Class frmSelvotroSyosaiSettei
                 chkMWS.Checked = True
                 Parameters.isMWS = True
             Else
-                MsgBox("MWS接続テストに成功しました。", MsgBoxStyle.Information, "確認メッセージ")
-                chkMWS.Checked = True
-                Parameters.isMWS = True
+                MsgBox("MWS接続テストに失敗しました。", MsgBoxStyle.Information, "確認メッセージ")
             End If
 
         Catch oExcept As Exception
