@@ -271,7 +271,7 @@ Partial Public Class frmSelvotroSyuppin
                 ' Only strings of 13 or more characters that contain ten digits in a row are
                 ' trimmed.
                 If regex2.Matches(value).Count > 0 AndAlso value.Length > 12 Then
-                    If value.Contains("491") Then
+                    If value.Contains("491") AndAlso value.Length - value.IndexOf("491") > 12 Then
                         ' Text before the first "491" is dropped.
                         value = value.Substring(value.IndexOf("491"), value.Length - value.IndexOf("491"))
                         If value.Length > 12 Then
@@ -431,7 +431,11 @@ Partial Public Class frmSelvotroSyuppin
         'XMLコメント用
         RemoteCategoryList = ""
 
+        Dim oldPages As TabPage() = tabComment.TabPages.Cast(Of TabPage)().ToArray()
         tabComment.TabPages.Clear()
+        For Each oldPage As TabPage In oldPages
+            oldPage.Dispose()
+        Next
 
         For Each i As KeyValuePair(Of String, String) In CommentDic
             Dim myPage As New TabPage
@@ -520,7 +524,7 @@ Partial Public Class frmSelvotroSyuppin
 
                 Do While isDoubleSKU(strTmpSKUNo)
                     No += 1
-                    strTmpSKUNo = SKUpre & Format(No, strFormat)
+                    strTmpSKUNo = SKUPreList(tabComment.SelectedTab.Text) & SKUpre & Format(No, strFormat)
                 Loop
 
             Else
@@ -875,8 +879,9 @@ Partial Public Class frmSelvotroSyuppin
     Private Sub btnSyousaiSettei_Click(sender As Object, e As EventArgs) Handles btnSyousaiSettei.Click
         Try
 
-            Dim frm As New frmSelvotroSyosaiSettei(Me)
-            frm.ShowDialog()
+            Using frm As New frmSelvotroSyosaiSettei(Me)
+                frm.ShowDialog()
+            End Using
         Catch ex As Exception
             If Not ex.ToString Is Nothing Then
                 UtilSymeren.ErrorLog(ex.ToString, False)
