@@ -183,6 +183,7 @@ Partial Public Class frmSelvotroSyuppin
                 cmbShipGroup.SelectedIndex = -1
                 cmbShipGroup.SelectedItem = sgi.ShipGroup.ToString
             Else
+                cmbShipGroup.SelectedIndex = -1
                 cmbShipGroup.SelectedItem = ""
             End If
 
