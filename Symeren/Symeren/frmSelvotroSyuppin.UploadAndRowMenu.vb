@@ -125,11 +125,10 @@ Partial Public Class frmSelvotroSyuppin
                         ' CurrentPrice are left out silently. In remote mode this sets status 1013
                         ' but does not set isMsgBox, so the rest of the batch still uploads.
                         If goodsInfo.GD IsNot Nothing AndAlso goodsInfo.GD.ProductId IsNot Nothing AndAlso goodsInfo.GD.CurrentPrice > 0 Then
-                            ' The comment is stored back into GD.Comment with single quotes
-                            ' doubled and CR, LF and tab removed, so the list handed to
-                            ' ExhibitUpload carries it on one line. For example, a'b + CRLF + c
-                            ' becomes a''bc.
-                            orgComment = Replace(goodsInfo.GD.Comment, "'", "''", 1, -1, CompareMethod.Text)
+                            ' The comment is stored back into GD.Comment with CR, LF and tab
+                            ' removed, so the list handed to ExhibitUpload carries it on one
+                            ' line. For example, a'b + CRLF + c becomes a'bc.
+                            orgComment = goodsInfo.GD.Comment
                             comment = Replace(orgComment, vbCrLf, "", 1, -1, CompareMethod.Text)
                             comment = Replace(comment, vbLf, "", 1, -1, CompareMethod.Text)
                             comment = Replace(comment, vbCr, "", 1, -1, CompareMethod.Text)
