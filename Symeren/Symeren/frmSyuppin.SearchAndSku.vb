@@ -80,6 +80,8 @@ Partial Public Class frmSyuppin
                                           "存在するはずの商品にこのメッセージが表示される場合は、" & vbCrLf & _
                                           "アマゾンの一時的な障害が考えられます。" & vbCrLf & _
                                           "時間をあけて再度お試しください。", MsgBoxStyle.OkOnly, "確認メッセージ")
+                    objGoodsOutLine = objCsvPreGoodsOutLine
+                    isFinishSerch = True
                     Exit Sub
                 End If
 
@@ -423,6 +425,10 @@ Partial Public Class frmSyuppin
                             intKariban = intKariban + 1
                             TmpKariban = Format(CDec(TmpKariban) + 1, StrKariban)
                             Kariban = GetSKUPre & Format(intKariban, StrKariban)
+                            While isDoubleSKU(Kariban)
+                                intKariban = intKariban + 1
+                                Kariban = GetSKUPre & Format(intKariban, StrKariban)
+                            End While
                         End If
 
                     Else
@@ -635,14 +641,14 @@ Partial Public Class frmSyuppin
             Dim strscc2 As Integer
 
             If Not result Is Nothing Then
-                strscc1 = CStr(result.Tables(0).Rows(0).Item(0)).Split("-")(1)
+                strscc1 = GetSKUSuffixNo(CStr(result.Tables(0).Rows(0).Item(0)))
             Else
                 strscc1 = 0
             End If
 
             result = UtilSymeren.ReadDB("SELECT TOP 1 TempSKU.SKU FROM TempSKU WHERE (((TempSKU.SKU) Like '" & "%" & Replace(key, "'", "''") & "%" & "'))" & " ORDER BY TempSKU.SKU DESC", "TempSKU")
             If Not result Is Nothing Then
-                strscc2 = CStr(result.Tables(0).Rows(0).Item(0)).Split("-")(1)
+                strscc2 = GetSKUSuffixNo(CStr(result.Tables(0).Rows(0).Item(0)))
             Else
                 strscc2 = 0
             End If
@@ -661,6 +667,15 @@ Partial Public Class frmSyuppin
 
         End If
     End Sub
+
+    Private Function GetSKUSuffixNo(ByVal sku As String) As Integer
+        Dim parts As String() = sku.Split("-"c)
+        Dim no As Integer
+        If parts.Length > 1 AndAlso Integer.TryParse(parts(1), no) Then
+            Return no
+        End If
+        Return 0
+    End Function
 
     Private Function GetMaxSKU(ByVal pre As String) As String
         '前方一致検索
@@ -695,7 +710,7 @@ Partial Public Class frmSyuppin
     Private Function GetMaxPostSKU(ByVal pre As String, ByVal maxSku As String) As Decimal
         Dim result As Decimal
         '数値か？
-        If Decimal.TryParse(maxSku.Replace(pre, ""), result) Then
+        If Decimal.TryParse(Replace(maxSku, pre, "", 1, -1, CompareMethod.Binary), result) Then
             Return result
         Else
             Return New Decimal
@@ -746,7 +761,7 @@ Partial Public Class frmSyuppin
         InitScreen(True)
 
         '配送状況表示
-        objGoodsInfo.GoodsOutline.ShippingState = CreateHasouMoji(objGoodsInfo, objGoodsOutLine.PublicationDate)
+        objGoodsInfo.GoodsOutline.ShippingState = CreateHasouMoji(objGoodsInfo, objGoodsInfo.GoodsOutline.PublicationDate)
 
         DispGoodsOutLine(objGoodsInfo.GoodsOutline)
         DispGoodsExhibit(objGoodsInfo.GoodsOtherSeller)
