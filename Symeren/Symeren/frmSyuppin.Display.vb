@@ -217,18 +217,24 @@ Partial Public Class frmSyuppin
                 ' A failed download or decode leaves picBook unchanged and is not reported.
                 Try
                     'ファイルのデータをストリームにダウンロード
-                    Dim stream As Stream = objWebClient.OpenRead(strImageUrl)
+                    Using stream As Stream = objWebClient.OpenRead(strImageUrl)
 
-                    Dim img As New System.Drawing.Bitmap(stream)
+                        Using srcImg As New System.Drawing.Bitmap(stream)
 
-                    setCtrl(img, picBook)
+                            Dim img As New System.Drawing.Bitmap(srcImg)
 
-                    stream.Close()
+                            setCtrl(img, picBook)
+
+                        End Using
+
+                    End Using
 
                 Catch objException As Exception
 
                 End Try
             End If
+
+            objWebClient.Dispose()
 
             setCtrl(.ASIN, txtASIN)
 
