@@ -288,11 +288,14 @@ Partial Public Class frmSyuppin
 
                     isFinishSerch = False
                     Dim TimeOutTime As DateTime = Now
-                    TimeOutTime.AddSeconds(TimeOut)
+                    TimeOutTime = TimeOutTime.AddSeconds(TimeOut)
 
                     ' The loop pumps messages every 100 ms so the form stays responsive. It ends
-                    ' only when the search reports completion or the thread has ended.
+                    ' when the search reports completion, the thread has ended or the time is up.
                     While True
+                        If Now > TimeOutTime Then
+                            Exit While
+                        End If
                         If isFinishSerch Or Not sercher.IsAlive Then
                             If Not sercher.IsAlive Then
                                 isOverApiTimeOut = True
@@ -439,6 +442,8 @@ Partial Public Class frmSyuppin
                 ' This Finally also runs after the Exit Sub for empty input, so the ISBN box and
                 ' the save button are re-enabled on every path.
                 isSearching = False
+
+                Me.Cursor = System.Windows.Forms.Cursors.Default
 
                 Me.txtISBN.Enabled = True
 
