@@ -120,11 +120,11 @@ End Sub
             Me.Cursor = Cursors.WaitCursor
             btnGetASIN.Enabled = False
 
-            ' グローバルで保存していたデータをリセット
-            UtilSymeren.SyuppinLimitList.Clear()
-
             ' ASINリストを読み込む
             objReader = New StreamReader(fileName, System.Text.Encoding.GetEncoding("shift-jis"))
+
+            ' グローバルで保存していたデータをリセット
+            UtilSymeren.SyuppinLimitList.Clear()
 
             ' CSVの内容を１行ずつ取得する
             ' メモリに読み込む(文字列へ変換する)のは１行分だけ
