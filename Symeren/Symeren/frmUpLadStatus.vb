@@ -58,12 +58,15 @@ Partial Public Class frmUpLadStatus
             req.Timeout = 600000
 
             '--- レスポンスの取得
-            Dim objres As System.Net.HttpWebResponse = CType(req.GetResponse(), System.Net.HttpWebResponse)
+            Dim strResult As String
+            Using objres As System.Net.HttpWebResponse = CType(req.GetResponse(), System.Net.HttpWebResponse)
             Dim stream As System.IO.Stream = objres.GetResponseStream()
-            Dim sr As StreamReader = New System.IO.StreamReader(stream, System.Text.Encoding.Default)
-            Dim strResult As String = sr.ReadToEnd()
+            Using sr As StreamReader = New System.IO.StreamReader(stream, System.Text.Encoding.Default)
+            strResult = sr.ReadToEnd()
             sr.Close()
             stream.Close()
+            End Using
+            End Using
 
             '---Empty Tagの削除
             strResult = Replace(strResult, "<Batches>", "", 1, -1, vbTextCompare)
@@ -72,12 +75,12 @@ Partial Public Class frmUpLadStatus
             ' Both Batches tags are already removed, so this split gives one element and index 0
             ' is the whole response.
             Dim strSplitData1() As String = Split(strResult, "</Batches>", , vbTextCompare)
-            ' Each "</Batch>" ends one record; only exactly empty pieces are skipped below, so a
-            ' whitespace-only tail still reaches MakeList.
+            ' Each "</Batch>" ends one record; empty or whitespace-only pieces are skipped below,
+            ' so they never reach MakeList.
             Dim strSplitData2() As String = Split(strSplitData1(0), "</Batch>", , vbTextCompare)
             Dim i As Integer
             For i = 0 To strSplitData2.Length - 1
-                If strSplitData2(i) <> "" Then
+                If strSplitData2(i).Trim() <> "" Then
                     ' Nothing means the processed count was not numeric, and that record is left
                     ' out; an exception here is caught below and closes the window.
                     If Not MakeList(strSplitData2, i) Is Nothing Then
@@ -185,19 +188,22 @@ Partial Public Class frmUpLadStatus
             Dim pwd As String = Convert.ToBase64String(System.Text.Encoding.Default.GetBytes(dbEnvironment.Environment.OAMPUserID & ":" & dbEnvironment.Environment.OAMPPassWd))
             req.Headers.Add("Authorization", ("Basic " & pwd))
 
-            Dim objres As System.Net.HttpWebResponse =
+            Using objres As System.Net.HttpWebResponse =
                CType(req.GetResponse(), System.Net.HttpWebResponse)
             Dim stream As System.IO.Stream = objres.GetResponseStream()
-            Dim sr As StreamReader = New System.IO.StreamReader(stream, System.Text.Encoding.Default)
+            Using sr As StreamReader = New System.IO.StreamReader(stream, System.Text.Encoding.Default)
             strResult = sr.ReadToEnd()
             sr.Close()
             stream.Close()
+            End Using
+            End Using
 
             '--- ファイルの保存
-            Dim outStream As StreamWriter = New StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding(932))
+            Using outStream As StreamWriter = New StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding(932))
             ' The writer was opened with append False, so an existing file is overwritten.
             outStream.Write(strResult)
             outStream.Close()
+            End Using
 
             '--- マウスカーソルを元に戻す
             Me.Cursor = Cursors.Default
@@ -213,6 +219,8 @@ Partial Public Class frmUpLadStatus
             MessageBox.Show("ファイル取得処理に不具合が発生しました。再度ファイル取得ボタンをクリックして取得して下さい。" & ControlChars.CrLf & _
                              "システムメッセージ【" & exp.ToString() & "】", _
                             "確認メッセージ", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            Me.Cursor = Cursors.Default
         End Try
 
     End Sub
