@@ -21,8 +21,8 @@ Public Class frmZenJutu
     Public Jutyu As frmJutyu
     Private Sub btnJutyu_Click(sender As Object, e As EventArgs) Handles btnJutyu.Click
         Try
-            ' CInt of a Nothing SelectedItem gives 0, the same value Cancel sends.
-            Jutyu.ZenjutyDays = CInt(cmbDays.SelectedItem)
+            ' Typed text is read when no list item is selected; empty text gives 0, the same value Cancel sends.
+            Jutyu.ZenjutyDays = CInt(If(cmbDays.SelectedItem, Val(cmbDays.Text)))
             Me.Close()
         Catch ex As Exception
             MsgBox(ex.ToString)
