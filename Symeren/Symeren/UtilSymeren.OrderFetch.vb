@@ -157,6 +157,7 @@ Partial Public Class UtilSymeren
                     oOrder.CustomerID = oCustomer.CustomerID
                 Catch ex As Exception
                     '顧客登録エラーは注文には影響無いため処理する
+                    ErrorLog("顧客登録エラー " & ex.ToString(), False)
                 End Try
             Next
 
