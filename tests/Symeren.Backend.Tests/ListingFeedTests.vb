@@ -95,6 +95,22 @@ Public Class ListingFeedTests
     End Sub
 
     <Fact>
+    Public Sub PriceFeedWrittenWhileAnotherFolderIsCurrentIsTheOneUploaded()
+        SignIn("A6PRICESELLER", True)
+        UtilSymeren.ExhibitUpload(New List(Of Goods) From {Item("SKU-KOKORO-3", "9784101010014", 980, 1, 11)}, "EntryGoods.txt", False)
+        Dim other As String = Path.Combine(fx.WorkDir, "other")
+        Directory.CreateDirectory(other)
+        Environment.CurrentDirectory = other
+        Try
+            UtilSymeren.ExhibitPriceChange(Nothing, New List(Of Goods) From {Item("SKU-KOKORO-3", "9784101010014", 860, 1, 11)}, "PriceChange.txt")
+        Finally
+            Environment.CurrentDirectory = fx.WorkDir
+        End Try
+
+        Assert.Equal(860D, CDec(Field(MerchantListings()("SKU-KOKORO-3"), "Kakaku")))
+    End Sub
+
+    <Fact>
     Public Sub RejectedRowShowsAsUploadErrorAndStaysOutOfTheReport()
         SignIn("A3ERRORSELLER", False)
 
