@@ -40,4 +40,18 @@ Public Class ProductLookupTests
         Assert.Equal(350, result.ShippingPrice)
         Assert.Contains(result.OtherSellerList, Function(s) s.sellID = "A2OTHER" AndAlso s.Price = 300)
     End Sub
+
+    <Fact>
+    Public Sub OwnUsedMintOfferReadsAsLikeNew()
+        UtilSymeren.SellerID = "A5MINTSELLER"
+        UtilSymeren.ExhibitUpload(New List(Of Goods) From {
+            New Goods With {.SKU = "SKU-MINT-1", .ProductId = "9784101010014", .ProductIdType = 4, .CurrentPrice = 900, .Quantity = 1,
+                            .Condition = 1, .OverSeaShip = 11, .Comment = "", .Yobi = ""}}, "EntryGoods.txt", False)
+
+        Dim offers As New GetLowestOfferListingsForASINResponse(UtilAzure.GetItemOffersBatch("4101010013", "", "Used"))
+
+        Dim mine As OtherSeller = offers.ResultDic("4101010013").MyOfferList.Single().OSeller
+        Assert.Equal(1, mine.ConditionAmazon)
+        Assert.Equal(3, mine.ConditionSymeren)
+    End Sub
 End Class
