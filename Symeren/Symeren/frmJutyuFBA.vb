@@ -511,6 +511,13 @@ Public Class frmJutyuFBA
             Exit Sub
         End If
 
+        If e.Error IsNot Nothing Then
+            blinkTimer?.Stop()
+            SetResult("")
+            MsgBox("FBA手動受注エラー" & vbCrLf & e.Error.Message, MsgBoxStyle.Exclamation, "FBA受注エラー")
+            ErrorLog("Ex at BackgroundWorker1_DoWork: " & e.Error.ToString, True)
+        End If
+
         If UtilSymeren.SpApiOAuthFlag Then
             MainFrm.SetProcessingFinised("GET_AMAZON_FULFILLED_SHIPMENTS_DATA_GENERAL")
         End If
