@@ -111,11 +111,12 @@ Partial Public Class frmJutyu
         printWidth = e.MarginBounds.Right - marginLeft
         printBottom = e.MarginBounds.Bottom
 
-        Dim asinlabelCounr As Integer = 0
+        Static asinlabelCounr As Integer = 0
 
         '現在の印字位置が印字開始位置の時は、
         '印字開始位置の設定
         If printingPosition = 0 Then
+            asinlabelCounr = 0
             '文字列内にある改行を統一しておく
             printingText = printingText.Replace(vbCrLf, vbLf)
             printingText = printingText.Replace(vbCr, vbLf)
@@ -140,6 +141,7 @@ Partial Public Class frmJutyu
 
                 For i1 As Integer = 0 To forCount
                     '住所入力
+                    printFont.Dispose()
                     printFont = New Font("ＭＳ Ｐゴシック", 14)
                     For Each txt As String In lineAddress
                         e.Graphics.DrawString(txt, printFont,
@@ -154,6 +156,7 @@ Partial Public Class frmJutyu
 
                     '名前入力
                     Dim txtprintingHassoName As String = printingHassoName
+                    printFont.Dispose()
                     printFont = New Font("ＭＳ Ｐゴシック", 20)
                     e.Graphics.DrawString(txtprintingHassoName, printFont,
                                   Brushes.Black,
@@ -162,6 +165,7 @@ Partial Public Class frmJutyu
                     marginTop = marginTop + printFont.GetHeight(e.Graphics) * 1.1
 
                     'SKU入力
+                    printFont.Dispose()
                     printFont = New Font("ＭＳ Ｐゴシック", 10)
 
                     '印字が終わった時の印字位置の計算
@@ -289,6 +293,7 @@ Partial Public Class frmJutyu
             BarcodeX = BarcodeX + BarcodeShortWidth
             'R3.6.1 Asinコードの隙間を開ける
         Next
+        BarcodePen.Dispose()
         ' y is passed by reference. After the caller adds its usual 1.1 × font-height line step,
         ' the next text line starts exactly BarcodeHeigt below the barcode's top.
         y = y + BarcodeHeigt
