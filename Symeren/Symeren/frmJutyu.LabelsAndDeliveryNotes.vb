@@ -194,6 +194,7 @@ Partial Public Class frmJutyu
         printingHassoName = strHassoName
         printingPosition = 0
         printingLabelCount = Sales.getLabelCount(Order)
+        If printFont IsNot Nothing Then printFont.Dispose()
         printFont = New Font("ＭＳ Ｐゴシック", 10)
         ' Each ASIN between the Code 39 start/stop characters; the markers in the text take them in order.
         AsinBarcodeList = Order.OrderGoodsList.Select(Function(g) "*" & g.ASIN & "*").ToArray()
