@@ -53,4 +53,18 @@ Public Class CustomerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ABuyerWithAnApostropheShippingToThemselvesGetsTheAddressUpdated()
+        Using db As New ShippedDatabase()
+            SeedOrder(db, "250-0000002-0000001", "O'Brien Tom", "O'Brien Tom", "千代田区")
+            Dim first As New Customer(ReadOrder("250-0000002-0000001"))
+            Assert.Equal("O'Brien Tom", dbCustomer.getCustomer(first.CustomerID).CustomerName)
+
+            SeedOrder(db, "250-0000002-0000002", "O'Brien Tom", "O'Brien Tom", "中央区")
+            Dim second As New Customer(ReadOrder("250-0000002-0000002"))
+            Assert.Equal(first.CustomerID, second.CustomerID)
+            Assert.Equal("中央区", dbCustomer.getCustomer(first.CustomerID).City)
+        End Using
+    End Sub
+
 End Class
