@@ -175,6 +175,24 @@ Public Class JutyuFormTests
     End Sub
 
     <Fact>
+    Public Sub EnterOnATrackingNumberStoresTheShippingMailAsWritten()
+        DataBase.dbEnvironment.Environment.DeliveryMailDefault = UtilSymeren.DELIVERY_YAMATO
+        DataBase.dbEnvironment.Environment.DeliveryGreeting = "[[購入者氏名]] 様"
+        AddOrder("249-0200001-0000001", "O'Brien Tom", "SKU-Q1:本")
+        ReportOrder.update("249-0200001-0000001", True, False, True, False, "", "")
+        Open()
+        ShowTab(4)
+
+        Ctl(Of TextBox)("txtShipmentNo").Text = "1234-5678"
+        Raise(Ctl(Of TextBox)("txtShipmentNo"), "OnKeyDown", New KeyEventArgs(Keys.Enter))
+
+        Dim stored As String = ReportOrder.getShippingMail("249-0200001-0000001")
+        Assert.StartsWith("O'Brien Tom 様", stored)
+        Assert.Equal(stored.Replace(vbCrLf, vbLf), Ctl(Of RichTextBox)("txtShipmentBody").Text.Replace(vbCrLf, vbLf))
+        Assert.DoesNotContain("O''Brien", ReportOrder.getShippingMailTitle("249-0200001-0000001"))
+    End Sub
+
+    <Fact>
     Public Sub SelectingAnOrderShowsIt()
         ' The delivery sheet starts with the buyer's name.
         DataBase.dbEnvironment.Environment.OSGreeting = "[[購入者氏名]] 様"
