@@ -2155,7 +2155,7 @@ Partial Public Class GoodsInfo
         ' contains "ebooks".
         Dim BookCheckFlg As Boolean = True
         For Each pro As Product In matchingResponse.Products
-            If Not pro.ProductGroup.ToLower.Contains("ebooks") Then
+            If Not If(pro.ProductGroup, "").ToLower.Contains("ebooks") Then
                 BookCheckFlg = False
                 Exit For
             End If
