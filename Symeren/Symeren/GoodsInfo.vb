@@ -443,7 +443,7 @@ Partial Public Class GoodsInfo
             End If
 
             For Each p As String In paramList.Keys
-                postContent &= $"{p}={paramList(p)}&"
+                postContent &= $"{Uri.EscapeDataString(p)}={Uri.EscapeDataString(Convert.ToString(paramList(p)))}&"
             Next
             postContent = postContent.TrimEnd("&"c)
 
