@@ -34,7 +34,7 @@ Public Class GetCompetitivePricingForSKUResult
                 MarketplaceId = result.Product.Identifiers.SKUIdentifier.MarketplaceId
             End If
 
-            If Not IsNothing(result.Product.CompetitivePricing.CompetitivePrices) Then
+            If Not IsNothing(result.Product.CompetitivePricing) AndAlso Not IsNothing(result.Product.CompetitivePricing.CompetitivePrices) Then
                 For Each Competitive As CompetitivePriceType In result.Product.CompetitivePricing.CompetitivePrices
                     Dim CP As New CompetitivePrice(Competitive)
                     Me.CompetitivePrices.Add(CP)
@@ -54,6 +54,7 @@ Public Class GetCompetitivePricingForSKUResult
 
             ' A count that is not numeric leaves its field at 0. A repeated condition overwrites
             ' the earlier value, and other condition names are ignored.
+            If Not IsNothing(result.Product.CompetitivePricing) AndAlso Not IsNothing(result.Product.CompetitivePricing.NumberOfOfferListings) Then
             For Each offercount As OfferListingCountType In result.Product.CompetitivePricing.NumberOfOfferListings
                 Select Case offercount.Condition
                     Case "Any"
@@ -74,8 +75,10 @@ Public Class GetCompetitivePricingForSKUResult
                         End If
                 End Select
             Next
+            End If
 
             ' Rankings are taken in reply order into slots 1 to 3.
+            If Not IsNothing(result.Product.SalesRankings) Then
             For i = 1 To result.Product.SalesRankings.Count
                 Dim ProductCategoryId As String = ""
                 Dim Rank As String = 0
@@ -102,6 +105,7 @@ Public Class GetCompetitivePricingForSKUResult
                     Exit For
                 End If
             Next
+            End If
 
         End If
     End Sub
