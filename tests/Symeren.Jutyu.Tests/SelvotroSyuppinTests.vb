@@ -151,6 +151,30 @@ Public Class SelvotroSyuppinTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub PriceOptimisationKeptWhenTheRowsAreOpenedAgain()
+        Open()
+        Add("4003101014")
+        Add("9784101010014")
+        ' 価格最適化 set with 修正・保存: しない on the first row, する on the second.
+        SelectRow(0)
+        JutyuFixture.Ctl(Of ComboBox)(form, "cmbSaitekika").SelectedIndex = 1
+        Assert.Contains("修正しますか", Click("btnHozon").Single())
+        SelectRow(1)
+        JutyuFixture.Ctl(Of ComboBox)(form, "cmbSaitekika").SelectedIndex = 0
+        Assert.Contains("修正しますか", Click("btnHozon").Single())
+        Assert.Equal({"しない", "する"}, Column("最適化"))
+        Assert.Contains("データ取得完了", Click("btnDataGet").Last())
+        Dim skus As String() = Column("SKU")
+
+        ' Closed with the rows kept, opened again, uploaded.
+        JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(form, "btnClose"))
+        Open()
+        Assert.Contains("2件アップロードします", Click("btnUpload").First())
+        Assert.True(DataBase.dbGoods.getGoodsListBySKU(skus(0)).Single().NotPriceChange)
+        Assert.False(DataBase.dbGoods.getGoodsListBySKU(skus(1)).Single().NotPriceChange)
+    End Sub
+
     ''' <summary>A mail of the 疾風 checker: per item a 購入 line with its condition, a rank line with its category and the code.</summary>
     Private Sub SendCheckerMail(ParamArray items As String())
         Dim message As New MimeMessage()
