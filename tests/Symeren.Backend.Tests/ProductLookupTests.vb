@@ -27,6 +27,15 @@ Public Class ProductLookupTests
     End Sub
 
     <Fact>
+    Public Sub GoodsRegisteredByJanGetTheOffersOfTheirAsin()
+        ' As 通常出品 (frmSyuppin) looks up a registered item: the catalog item by its JAN, then the offers for its ASIN.
+        Dim info As New GoodsInfo(New GoodsRegist With {.ProductId = "9784101010014", .ProuctIdType = 4, .Condition = 3})
+
+        Assert.Equal("4101010013", info.GoodsOutline.ASIN)
+        Assert.Contains(info.GoodsOtherSeller.OtherSellers, Function(s) s.sellID = "A2OTHER" AndAlso s.Price = 300)
+    End Sub
+
+    <Fact>
     Public Sub OffersSeparateTheSellersOwnListingFromOtherSellers()
         UtilSymeren.ExhibitUpload(New List(Of Goods) From {
             New Goods With {.SKU = "SKU-OWN-1", .ProductId = "9784101010014", .ProductIdType = 4, .CurrentPrice = 700, .Quantity = 1,
