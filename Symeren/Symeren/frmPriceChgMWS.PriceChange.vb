@@ -505,10 +505,9 @@ Partial Public Class frmPriceChgMWS
             AveChg = 0
         End If
 
-        ' The "#,#" format prints zero as an empty string, so zero totals or averages appear blank
-        ' here.
-        Message_1 = "総アイテム数：" & iCount.ToString("#,#") & "点　総在庫数：" & totalQuantity.ToString("#,#") & "点　最適化前総価格：￥" & totalSalesOld.ToString("#,#") & "　最適化前平均単価：￥" & iAveSalesOld.ToString("#,#") & "　最適化後総価格：￥" & totalSalesNew.ToString("#,#") & "　最適化後平均単価：￥" & iAveSalesNew.ToString("#,#") & vbCrLf &
-            "総最適化数：" & chgCount.ToString("#,#") & "点　最適化総金額：￥" & IIf(totalSalesNew - totalSalesOld > 0, "+" & (totalSalesNew - totalSalesOld).ToString("#,#"), (totalSalesNew - totalSalesOld).ToString("#,#")) & "　最適化平均金額：￥" & IIf(AveChg > 0, "+" & AveChg.ToString("#,#"), AveChg.ToString("#,#"))
+        ' "#,0" groups thousands and prints zero as "0", so zero totals or averages show as 0.
+        Message_1 = "総アイテム数：" & iCount.ToString("#,0") & "点　総在庫数：" & totalQuantity.ToString("#,0") & "点　最適化前総価格：￥" & totalSalesOld.ToString("#,0") & "　最適化前平均単価：￥" & iAveSalesOld.ToString("#,0") & "　最適化後総価格：￥" & totalSalesNew.ToString("#,0") & "　最適化後平均単価：￥" & iAveSalesNew.ToString("#,0") & vbCrLf &
+            "総最適化数：" & chgCount.ToString("#,0") & "点　最適化総金額：￥" & IIf(totalSalesNew - totalSalesOld > 0, "+" & (totalSalesNew - totalSalesOld).ToString("#,0"), (totalSalesNew - totalSalesOld).ToString("#,0")) & "　最適化平均金額：￥" & IIf(AveChg > 0, "+" & AveChg.ToString("#,0"), AveChg.ToString("#,0"))
 
         setCtrl(Message_1, lblInfo)
 
