@@ -73,8 +73,8 @@ Public Class frmRestorePrice
                                               IIf(lblAmaUpdata.Text = "○", "「Amazonへアップロードします。」", "") & _
                                               IIf(lblMK2Updata.Text = "○", "　「せど楽MK-IIへ書き込みます。」", "") & vbCrLf & vbCrLf
 
-            ' "#,#" shows 12345 as "12,345", but a count of 0 shows as an empty string.
-            message = message & "全部で " & recCnt.ToString("#,#") & "件の商品データを読み込みます。" & vbCrLf & _
+            ' "#,0" shows 12345 as "12,345" and a count of 0 as "0".
+            message = message & "全部で " & recCnt.ToString("#,0") & "件の商品データを読み込みます。" & vbCrLf & _
             "1000件で約１分が作業の目安となりますが、パソコンの環境に左右されます。"
 
             message &= vbCrLf & vbCrLf & "作業を始めると中止する事が出来ません。作業を開始しますか？"
