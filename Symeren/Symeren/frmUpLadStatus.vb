@@ -131,9 +131,9 @@ Partial Public Class frmUpLadStatus
                 strDate = Mid(strData(2), 13)
                 strTime = strData(3)
                 If IsNumeric(Mid(strData(5), 16)) Then
-                    ' With "#,###", 12345 shows as "12,345" and 0 as an empty string; a value
+                    ' With "#,##0", 12345 shows as "12,345" and 0 as "0"; a value
                     ' beyond the Integer range makes CInt throw.
-                    strupCount = Format(CInt(Mid(strData(5), 16)), "#,###")
+                    strupCount = Format(CInt(Mid(strData(5), 16)), "#,##0")
                 Else
                     Return Nothing
                 End If
