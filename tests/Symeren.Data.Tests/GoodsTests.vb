@@ -65,4 +65,26 @@ Public Class GoodsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' 価格最適化 of a used book at its first listing (price 0), called as frmPriceChgMWS calls it (no condition
+    ''' setting), whose only other offer is 可: that offer leaves the pool, and the price follows it.
+    ''' </summary>
+    <Fact>
+    Public Sub PriceChangeOfAFirstListedBookWithOnlyAnAcceptableOfferFollowsThatOffer()
+        Using db As New ShippedDatabase()
+            dbEnvironment.Update()
+            frmPriceChgMWS.MarketPlacePrimeShipGroup = ""
+            Dim g As Goods = NewGoods("BK-0003", 1, 0)
+            g.Condition = 2
+            Dim offer As New OtherSeller(6000, 6, 4, "A2OTHER", "other", 500, "U"c, False, "", False) With {.sellID = "A2OTHER"}
+            offer.SetShippingPrice("Book")
+            Dim sellers As New GoodsOtherSeller(1, 0, 0, New List(Of OtherSeller) From {offer}, New GoodsOutline())
+            Dim gi As New GoodsInfo(New GoodsOutline(), sellers, New GoodsRegist(g), g) With {.status = "Success", .isMWS = True}
+
+            Dim result As PriceChange.PriceComment = New PriceChange.PriceChange().PriceChange(gi, "", Nothing)
+
+            Assert.Equal(6000, result.Price)
+        End Using
+    End Sub
+
 End Class
