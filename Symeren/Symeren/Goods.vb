@@ -632,9 +632,9 @@ Public Class Goods
             For Each y As String In _Yobi.Trim.Split(vbNewLine)
                 If y.Split(":")(0).Trim = key.Trim Then
                     isGet = True
-                    ' The value is the text between the first and second colon, so "K:a:b" gives
-                    ' "a". A matching line with no colon makes the (1) index throw.
-                    result = y.Split(":")(1).Trim
+                    ' The value is all the text after the first colon, so "K:a:b" gives "a:b". A
+                    ' matching line with no colon makes the (1) index throw.
+                    result = y.Split(New Char() {":"c}, 2)(1).Trim
                     Exit For
 
                 ElseIf key.Trim = "ALL" Then
