@@ -32,6 +32,7 @@ Public Class frmFBADataConvert
     ''' Set in DataGet's Finally and polled by btnExec's loop.
     ''' </summary>
     Private Done As Boolean                         ' シート取り込み処理が終了したらTrue
+    Private isCompleted As Boolean
     Private t As Threading.Thread                   ' 処理を行うスレッド
     Private isStart As Boolean                      '＊データ取込処理中にTrueになる。
     ''' <summary>
@@ -372,8 +373,8 @@ Public Class frmFBADataConvert
 
             Dim strLine As String
             strLine = reader.ReadLine
-            ' Exit Sub still runs the Finally below. Done becomes True and the caller treats the
-            ' run as finished.
+            ' Exit Sub still runs the Finally below. Done becomes True, but the caller reports
+            ' completion only when isCompleted is set.
             If strLine Is Nothing Then
                 MsgBox("レポートがありませんでした。セラーセントラルで出品している事をご確認ください。", MsgBoxStyle.Critical, "データ取り込み")
                 ErrorLog("syosai.txtがないため、ExitSub", True)
@@ -708,6 +709,7 @@ Public Class frmFBADataConvert
             & vbCrLf _
             & txtResult.Text, txtResult)
             MsgBox("データ取り込みが完了しました。", , "せど楽")
+            isCompleted = True
         Catch ex As Exception
             If TypeOf ex Is Threading.ThreadAbortException Then  ' キャンセルボタンによる処理の中止の場合
             setCtrl("処理がキャンセルされました。" _
@@ -801,6 +803,7 @@ Public Class frmFBADataConvert
             btnExec.Enabled = False
             btnQuit.Enabled = False
             Done = False
+            isCompleted = False
             isStart = True
 
             txtResult.Text = Now.ToLongTimeString & " データ取り込みを開始しました。"
@@ -834,7 +837,7 @@ Public Class frmFBADataConvert
                 End If
             End While
 
-            If Done Then
+            If Done AndAlso isCompleted Then
                 Dim ar() As String = Parameters.ShipGroup.Split(New Char() {ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
                 Dim s As String = ""
                 If ar.Length > 0 Then
