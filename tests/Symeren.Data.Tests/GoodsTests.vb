@@ -87,4 +87,19 @@ Public Class GoodsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SellingFromStockReturnsTheSoldCopyJustAddedNotAnEarlierOne()
+        Using db As New ShippedDatabase()
+            NewGoods("BK-0003", 0, 600).addDB()
+            NewGoods("BK-0003", 3, 600).addDB()
+            Dim line As New OrderReportGoods("")
+            line.Count = 1
+
+            Dim soldId As Integer = dbGoods.getGoodsBySKU("BK-0003", True).addDBbySell(line)
+
+            Assert.Equal(dbGoods.getGoodsBySKU("BK-0003", False).GoodsID, soldId)
+            Assert.Equal(2, dbGoods.getGoodsBySKU("BK-0003", True).Quantity)
+        End Using
+    End Sub
+
 End Class
