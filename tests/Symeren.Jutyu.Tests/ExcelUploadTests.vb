@@ -63,4 +63,37 @@ Public Class ExcelUploadTests
         Dim prices = JArray.Parse(File.ReadAllText(fx.MarketFile("listings.json"))).ToDictionary(Function(l) CStr(l("Sku")), Function(l) CInt(l("Price")))
         Assert.Equal({"EU-NEW1:1200", "EU-NEW2:1500", "EU-UPD:980"}, prices.OrderBy(Function(p) p.Key).Select(Function(p) p.Key & ":" & p.Value).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub ADeleteMatchingNoneOfTheSkusSoldOutRowsIsRefusedAndNotSentToAmazon()
+        File.WriteAllText(Path.Combine(fx.DataDir, "market", "catalog.json"),
+            "[{""Asin"":""4101010013"",""Title"":""こころ (新潮文庫)"",""Ean"":""9784101010014"",""ProductGroup"":""Book""}]", New UTF8Encoding(False))
+        ' The SKU is on Amazon; goods holds only two sold-out copies of it, and the file names another product.
+        Dim listed As New Goods With {.SKU = "EU-DEL2", .Title = "こころ", .ProductId = "4101010013", .ProductIdType = 1, .CurrentPrice = 800,
+                                      .Quantity = 1, .Condition = 3, .OverSeaShip = 11, .ExhibitDate = Today, .Yobi = "", .Media = ""}
+        UtilSymeren.ExhibitUpload(New List(Of Goods) From {listed}, "EntryGoods.txt", False)
+        For i As Integer = 1 To 2
+            Dim sold As Goods = listed.clone(False)
+            sold.Quantity = 0
+            sold.addDB()
+        Next
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ExcelUpload_Template.xls"), Path.Combine(fx.WorkDir, "ExcelUpload_Template.xls"), True)
+        Dim desktop As String = Path.Combine(fx.WorkDir, "Desktop")
+        Directory.CreateDirectory(desktop)
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", desktop)
+
+        Dim form As New frmExcelUpload()
+        form.Show()
+        Application.DoEvents()
+        Dim find = Function(name As String) form.Controls.Find(name, True).Single()
+        JutyuFixture.Click(find("btnTemplateOut"))
+        Dim template As String = Path.Combine(desktop, "ExcelUpload_Template.xls")
+        File.AppendAllText(template, "-1||EU-DEL2|||||B00TESTJAN||||||||||自己発送".Replace("|", vbTab) & vbCrLf, Encoding.GetEncoding("shift-jis"))
+        find("txtAmazonFile").Text = template
+        Dim shown As List(Of String) = JutyuFixture.Click(find("btnExec"))
+        form.Dispose()
+
+        Assert.Contains("整合性が取れませんでした", shown.Last())
+        Assert.Contains(JArray.Parse(File.ReadAllText(fx.MarketFile("listings.json"))), Function(l) CStr(l("Sku")) = "EU-DEL2")
+    End Sub
 End Class
