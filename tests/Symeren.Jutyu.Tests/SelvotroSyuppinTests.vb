@@ -175,6 +175,21 @@ Public Class SelvotroSyuppinTests
         Assert.False(DataBase.dbGoods.getGoodsListBySKU(skus(1)).Single().NotPriceChange)
     End Sub
 
+    <Fact>
+    Public Sub CommentWithAnApostropheUploadedAsTyped()
+        Parameters.isQuatetiaCsv = False
+        Open()
+        JutyuFixture.Ctl(Of TabControl)(form, "tabComment").SelectedTab.Controls(0).Text = "It's clean"
+        Add("4003101014")
+        Assert.Contains("データ取得完了", Click("btnDataGet").Last())
+        Dim sku As String = Column("SKU").Single()
+        Assert.Contains("アップロードが完了しました", Click("btnUpload").Last())
+
+        ' The listing and the stored goods row both keep the comment as typed.
+        Assert.Contains("""It's clean""", File.ReadAllText(fx.MarketFile("listings.json")))
+        Assert.Equal("It's clean", DataBase.dbGoods.getGoodsListBySKU(sku).Single().Comment)
+    End Sub
+
     ''' <summary>A mail of the 疾風 checker: per item a 購入 line with its condition, a rank line with its category and the code.</summary>
     Private Sub SendCheckerMail(ParamArray items As String())
         Dim message As New MimeMessage()
