@@ -74,4 +74,37 @@ Public Class AutoOrderTimerTests
         Assert.True(fx.MainForm.Timer.Enabled)
         fx.MainForm.Timer.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub TimedMailAndOrderChecksAloneStillFetchTheOrders()
+        ' Only 確認メール送信 and 受注処理 at set times (MailCheckFlg03, 04), both due now.
+        With DataBase.dbEnvironment.Environment
+            .MailCheckFlg01 = False
+            .MailCheckFlg02 = False
+            .MailCheckFlg03 = True
+            .MailCheckTime03 = CDate(TimeString)
+            .MailCheckFlg04 = True
+            .MailCheckTime04 = CDate(TimeString)
+            .OOrderProcAutoFlg = False
+        End With
+        Parameters.FBAOrderTimeout = 10
+        fx.MarketOrder("503-5000004-0000004", "SKU-T4", "松本 四郎")
+        fx.TakenEarlier()
+        fx.MarketOrder("503-5000005-0000005", "SKU-T5", "松本 五郎")
+        fx.MainForm.Timer = New Timers.Timer(60 * 1000)
+        Dim browser As PropertyInfo = GetType(frmMain).GetProperty("LogBrowser", BindingFlags.Instance Or BindingFlags.NonPublic)
+        browser.SetValue(fx.MainForm, Activator.CreateInstance(browser.PropertyType))
+        Assert.NotEqual(IntPtr.Zero, fx.MainForm.Handle)
+
+        Dim handler As MethodInfo = GetType(frmMain).GetMethod("Timer_Elapsed", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim tick = Threading.Tasks.Task.Run(Sub() handler.Invoke(fx.MainForm, {fx.MainForm.Timer, Nothing}))
+        Dim deadline As Date = Now.AddMinutes(3)
+        Do Until tick.Wait(20) OrElse Now > deadline
+            Application.DoEvents()
+        Loop
+        Assert.True(tick.IsCompleted)
+
+        Assert.NotNull(Stored("503-5000005-0000005"))
+        fx.MainForm.Timer.Dispose()
+    End Sub
 End Class
