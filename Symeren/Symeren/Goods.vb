@@ -243,9 +243,9 @@ Public Class Goods
         SQL = SQL & Replace(ExhibitId, "'", "''") & "'," & Me.SalesPrice & ")"
         WriteDB(SQL)
 
-        ' Any row of this SKU with Quantity 0 matches, including earlier sold copies. With no
-        ' ORDER BY, which match comes first is up to the database.
-        SQL = "SELECT goods.GoodsId, goods.SKU FROM goods WHERE (goods.SKU='" & s1 & "' and goods.Quantity = " & 0 & ")"
+        ' Any row of this SKU with Quantity 0 matches, including earlier sold copies. Matches are
+        ' ordered by GoodsId, highest first, so the row just inserted comes first.
+        SQL = "SELECT goods.GoodsId, goods.SKU FROM goods WHERE (goods.SKU='" & s1 & "' and goods.Quantity = " & 0 & ") ORDER BY goods.GoodsId DESC"
         Dim ds As DataSet = ReadDB(SQL, "goods")
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
@@ -632,9 +632,9 @@ Public Class Goods
             For Each y As String In _Yobi.Trim.Split(vbNewLine)
                 If y.Split(":")(0).Trim = key.Trim Then
                     isGet = True
-                    ' The value is the text between the first and second colon, so "K:a:b" gives
-                    ' "a". A matching line with no colon makes the (1) index throw.
-                    result = y.Split(":")(1).Trim
+                    ' The value is all the text after the first colon, so "K:a:b" gives "a:b". A
+                    ' matching line with no colon makes the (1) index throw.
+                    result = y.Split(New Char() {":"c}, 2)(1).Trim
                     Exit For
 
                 ElseIf key.Trim = "ALL" Then

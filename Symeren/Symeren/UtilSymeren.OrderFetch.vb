@@ -157,6 +157,7 @@ Partial Public Class UtilSymeren
                     oOrder.CustomerID = oCustomer.CustomerID
                 Catch ex As Exception
                     '顧客登録エラーは注文には影響無いため処理する
+                    ErrorLog("顧客登録エラー " & ex.ToString(), False)
                 End Try
             Next
 
@@ -323,7 +324,7 @@ Partial Public Class UtilSymeren
                     addOrderReports.AddRange(UtilAzure.CreateOrderReport(UtilAzure.ExcuteSpApiGetReportIdList(intLimitCount, Days + i, 1)))
                     ' Reports are added only when the request succeeded. A failed i leaves a gap
                     ' but the loop goes on.
-                    OrderReports.AddRange(addOrderReports)
+                    OrderReports.InsertRange(0, addOrderReports)
                 Catch ex As Exception
                     ErrorLog("レポートIDリスト追加取得で例外発生。処理継続するがID欠損の可能性あり。 Day:" & Days & ", i:" & i & ", " & ex.Message, True)
                 End Try

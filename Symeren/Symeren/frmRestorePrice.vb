@@ -73,8 +73,8 @@ Public Class frmRestorePrice
                                               IIf(lblAmaUpdata.Text = "○", "「Amazonへアップロードします。」", "") & _
                                               IIf(lblMK2Updata.Text = "○", "　「せど楽MK-IIへ書き込みます。」", "") & vbCrLf & vbCrLf
 
-            ' "#,#" shows 12345 as "12,345", but a count of 0 shows as an empty string.
-            message = message & "全部で " & recCnt.ToString("#,#") & "件の商品データを読み込みます。" & vbCrLf & _
+            ' "#,0" shows 12345 as "12,345" and a count of 0 as "0".
+            message = message & "全部で " & recCnt.ToString("#,0") & "件の商品データを読み込みます。" & vbCrLf & _
             "1000件で約１分が作業の目安となりますが、パソコンの環境に左右されます。"
 
             message &= vbCrLf & vbCrLf & "作業を始めると中止する事が出来ません。作業を開始しますか？"
@@ -96,6 +96,7 @@ Public Class frmRestorePrice
         ' DoEvents lets the window take a close request mid-run, and FormClosing refuses it while
         ' this flag is set.
         ActiveFlg = True
+        Try
 
         btnClose.Visible = False
 
@@ -116,7 +117,7 @@ Public Class frmRestorePrice
 
             btnAma.Text = "完了"
 
-            Dim sr2 As New IO.StreamReader(SymerenFolder & "\BackUp\" & frmMain.FolderName & "\BackupPrice_mk2.txt", System.Text.Encoding.GetEncoding("shift-jis"))
+            Using sr2 As New IO.StreamReader(SymerenFolder & "\BackUp\" & frmMain.FolderName & "\BackupPrice_mk2.txt", System.Text.Encoding.GetEncoding("shift-jis"))
 
             Dim line As String
             Dim cnt As Integer = 0
@@ -183,6 +184,7 @@ Public Class frmRestorePrice
                 lblTime.Text = "完了"
 
             End If
+            End Using
 
             btnMk2.Text = "完了"
 
@@ -196,6 +198,9 @@ Public Class frmRestorePrice
             ActiveFlg = False
 
         End If
+        Finally
+            ActiveFlg = False
+        End Try
 
     End Sub
 

@@ -27,6 +27,15 @@ Public Class ProductLookupTests
     End Sub
 
     <Fact>
+    Public Sub GoodsRegisteredByJanGetTheOffersOfTheirAsin()
+        ' As 通常出品 (frmSyuppin) looks up a registered item: the catalog item by its JAN, then the offers for its ASIN.
+        Dim info As New GoodsInfo(New GoodsRegist With {.ProductId = "9784101010014", .ProuctIdType = 4, .Condition = 3})
+
+        Assert.Equal("4101010013", info.GoodsOutline.ASIN)
+        Assert.Contains(info.GoodsOtherSeller.OtherSellers, Function(s) s.sellID = "A2OTHER" AndAlso s.Price = 300)
+    End Sub
+
+    <Fact>
     Public Sub OffersSeparateTheSellersOwnListingFromOtherSellers()
         UtilSymeren.ExhibitUpload(New List(Of Goods) From {
             New Goods With {.SKU = "SKU-OWN-1", .ProductId = "9784101010014", .ProductIdType = 4, .CurrentPrice = 700, .Quantity = 1,
@@ -39,5 +48,19 @@ Public Class ProductLookupTests
         Assert.Equal(700, CInt(result.MyOfferList.Single().ListingPrice))
         Assert.Equal(350, result.ShippingPrice)
         Assert.Contains(result.OtherSellerList, Function(s) s.sellID = "A2OTHER" AndAlso s.Price = 300)
+    End Sub
+
+    <Fact>
+    Public Sub OwnUsedMintOfferReadsAsLikeNew()
+        UtilSymeren.SellerID = "A5MINTSELLER"
+        UtilSymeren.ExhibitUpload(New List(Of Goods) From {
+            New Goods With {.SKU = "SKU-MINT-1", .ProductId = "9784101010014", .ProductIdType = 4, .CurrentPrice = 900, .Quantity = 1,
+                            .Condition = 1, .OverSeaShip = 11, .Comment = "", .Yobi = ""}}, "EntryGoods.txt", False)
+
+        Dim offers As New GetLowestOfferListingsForASINResponse(UtilAzure.GetItemOffersBatch("4101010013", "", "Used"))
+
+        Dim mine As OtherSeller = offers.ResultDic("4101010013").MyOfferList.Single().OSeller
+        Assert.Equal(1, mine.ConditionAmazon)
+        Assert.Equal(3, mine.ConditionSymeren)
     End Sub
 End Class
