@@ -1900,8 +1900,8 @@ Partial Public Class GoodsInfo
     End Sub
 
     ''' <summary>
-    ''' Looks up catalogue data and then offers for the registered product ID. Failures are logged,
-    ''' which can leave GoodsOtherSeller as Nothing.
+    ''' Looks up catalogue data for the registered product ID, then offers for the ASIN that lookup
+    ''' found. Failures are logged, which can leave GoodsOtherSeller as Nothing.
     ''' </summary>
     Public Sub New(_GoodsRegist As GoodsRegist)
         objGoodsRegist = _GoodsRegist
