@@ -165,8 +165,9 @@ Public Class OrderByReport
                 PrmShippingPrice = IIf(Cols(HeaderList.IndexOf("ship-promotion-discount")) = "", 0, Cols(HeaderList.IndexOf("ship-promotion-discount")))
 
 
-                ' ScheduleStartDate is set only when the line has more than 48 columns and the
-                ' header names the column. Otherwise it keeps the DateTime default.
+                ' ScheduleStartDate is set only when the line has more than 48 columns, the
+                ' header names the column and its cell holds a date. Otherwise it keeps the
+                ' DateTime default.
                 If Cols.Length > 48 Then
                     If HeaderList.IndexOf("scheduled-delivery-start-date") >= 0 Then
                         If IsDate(Cols(HeaderList.IndexOf("scheduled-delivery-start-date"))) Then
