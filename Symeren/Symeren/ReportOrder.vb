@@ -395,7 +395,8 @@ Namespace Symeren
                 ' If the insert fails with an error whose text matches this pattern, the order is
                 ' taken to exist already and is updated instead. The update writes neither
                 ' OrderGoodsList nor CustomerID, nor the print and mail flags. Save returns False
-                ' in this case too, so True means only that the row was newly inserted.
+                ' in this case, so True means only that the row was newly inserted. Any other
+                ' error is thrown on to the caller.
                 If ex.ToString Like "*重複登録*" Then
                     Dim command2 As String = "UPDATE OrderByReport SET Status='" + SqlText(Me.Status) + "', OrderReceptDate='" + CStr(Me.OrderReceptDate) + "', EMail='" + SqlText(Me.Email) + "', CustomerName='" + customerNameSql +
                         "', ReceiverName='" + receiverNameSql + "', Address1='" + address1Sql + "', Address2='" + address2Sql + "', Address3='" + address3Sql + "', City='" + SqlText(Me.City) + "', Pref='" + SqlText(Me.Pref) + "', Post='" +
