@@ -507,8 +507,8 @@ Public Class UtilAzure
                 ErrorLog(" 00:" & ex.ToString, True)
             End Try
             ' Every pass that does not return counts once, whatever the branch, so LoopLimit 3
-            ' allows at most three requests. Example: quota, quota, timeout spends about 65 + 65 +
-            ' 1 s before the exception.
+            ' allows at most three requests. Only a denied-access reply is thrown on at once.
+            ' Example: quota, quota, timeout spends about 65 + 65 + 1 s before the exception.
             ErrorCount += 1
             If ErrorCount >= LoopLimit Then
                 ' URL取得が失敗した場合、例外を発生させる
