@@ -338,23 +338,23 @@ Public Class GetCompetitivePricingForASINResult
             ' category stores "".
             If Not IsNothing(result.Product.SalesRankings) Then
             For i = 1 To result.Product.SalesRankings.Count
-                Dim ProductCategoryId1 As String = ""
-                Dim SalesRank1 As String = 0
+                Dim ProductCategoryId As String = ""
+                Dim Rank As String = 0
                 If result.Product.SalesRankings(i - 1).ProductCategoryId IsNot Nothing Then
-                    ProductCategoryId1 = result.Product.SalesRankings(i - 1).ProductCategoryId
+                    ProductCategoryId = result.Product.SalesRankings(i - 1).ProductCategoryId
                 End If
                 If result.Product.SalesRankings(i - 1).Rank.HasValue Then
-                    SalesRank1 = result.Product.SalesRankings(i - 1).Rank.Value
+                    Rank = result.Product.SalesRankings(i - 1).Rank.Value
                 End If
-                If i = 1 AndAlso IsNumeric(SalesRank1) Then
-                    Me.ProductCategoryId1 = ProductCategoryId1
-                    Me.SalesRank1 = SalesRank1
+                If i = 1 AndAlso IsNumeric(Rank) Then
+                    Me.ProductCategoryId1 = ProductCategoryId
+                    Me.SalesRank1 = Rank
                 ElseIf i = 2 Then
-                    Me.ProductCategoryId2 = ProductCategoryId1
-                    Me.SalesRank2 = SalesRank1
+                    Me.ProductCategoryId2 = ProductCategoryId
+                    Me.SalesRank2 = Rank
                 ElseIf i = 3 Then
-                    Me.ProductCategoryId3 = ProductCategoryId1
-                    Me.SalesRank3 = SalesRank1
+                    Me.ProductCategoryId3 = ProductCategoryId
+                    Me.SalesRank3 = Rank
                     Exit For
                 End If
             Next
@@ -403,25 +403,25 @@ Public Class GetCompetitivePricingForASINResult
 
         ' The same three-slot rule as the JSON form applies, but ranks are read as text.
         For i = 1 To result.GetElementsByTagName("SalesRank").Count
-            Dim ProductCategoryId1 As String = ""
-            Dim SalesRank1 As String = 0
+            Dim ProductCategoryId As String = ""
+            Dim Rank As String = 0
             If CType(result.GetElementsByTagName("SalesRank")(i - 1), XmlElement).GetElementsByTagName("ProductCategoryId").Count > 0 Then
-                ProductCategoryId1 = CType(result.GetElementsByTagName("SalesRank")(i - 1), XmlElement).GetElementsByTagName("ProductCategoryId")(0).InnerText
+                ProductCategoryId = CType(result.GetElementsByTagName("SalesRank")(i - 1), XmlElement).GetElementsByTagName("ProductCategoryId")(0).InnerText
             End If
             If CType(result.GetElementsByTagName("SalesRank")(i - 1), XmlElement).GetElementsByTagName("Rank").Count > 0 Then
-                SalesRank1 = CType(result.GetElementsByTagName("SalesRank")(i - 1), XmlElement).GetElementsByTagName("Rank")(0).InnerText
+                Rank = CType(result.GetElementsByTagName("SalesRank")(i - 1), XmlElement).GetElementsByTagName("Rank")(0).InnerText
             End If
             ' Slot 1 is filled only when its rank text is numeric. Slots 2 and 3 are assigned
             ' without that check.
-            If i = 1 AndAlso IsNumeric(SalesRank1) Then
-                Me.ProductCategoryId1 = ProductCategoryId1
-                Me.SalesRank1 = SalesRank1
+            If i = 1 AndAlso IsNumeric(Rank) Then
+                Me.ProductCategoryId1 = ProductCategoryId
+                Me.SalesRank1 = Rank
             ElseIf i = 2 Then
-                Me.ProductCategoryId2 = ProductCategoryId1
-                Me.SalesRank2 = SalesRank1
+                Me.ProductCategoryId2 = ProductCategoryId
+                Me.SalesRank2 = Rank
             ElseIf i = 3 Then
-                Me.ProductCategoryId3 = ProductCategoryId1
-                Me.SalesRank3 = SalesRank1
+                Me.ProductCategoryId3 = ProductCategoryId
+                Me.SalesRank3 = Rank
                 Exit For
             End If
         Next
