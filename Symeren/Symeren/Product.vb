@@ -206,30 +206,30 @@ Public Class Product
             ReDim salesrank(item.SalesRanks(0).ClassificationRanks.Count + item.SalesRanks(0).DisplayGroupRanks.Count - 1)
             ReDim category(item.SalesRanks(0).ClassificationRanks.Count + item.SalesRanks(0).DisplayGroupRanks.Count - 1)
             For i = 0 To item.SalesRanks(0).ClassificationRanks.Count - 1
-                Dim scId As String = ""
-                Dim shamount As String = 0
+                Dim categoryId As String = ""
+                Dim rank As String = 0
 
                 If item.SalesRanks(0).ClassificationRanks.Count > 0 Then
-                    scId = item.SalesRanks(0).ClassificationRanks(i).ClassificationId
-                    category(i) = scId
+                    categoryId = item.SalesRanks(0).ClassificationRanks(i).ClassificationId
+                    category(i) = categoryId
 
-                    shamount = item.SalesRanks(0).ClassificationRanks(i).Rank.Value
-                    salesrank(i) = shamount
+                    rank = item.SalesRanks(0).ClassificationRanks(i).Rank.Value
+                    salesrank(i) = rank
                 End If
             Next
             ' This loop starts where the classification loop stopped, so the display-group entries
             ' take the remaining slots. The same index is written in both arrays, which keeps each
             ' rank paired with its category.
             For i = item.SalesRanks(0).ClassificationRanks.Count To salesrank.Count - 1
-                Dim scId As String = ""
-                Dim shamount As String = 0
+                Dim categoryId As String = ""
+                Dim rank As String = 0
 
                 If item.SalesRanks(0).DisplayGroupRanks.Count > 0 Then
-                    scId = item.SalesRanks(0).DisplayGroupRanks(i - item.SalesRanks(0).ClassificationRanks.Count).WebsiteDisplayGroup
-                    category(i) = scId
+                    categoryId = item.SalesRanks(0).DisplayGroupRanks(i - item.SalesRanks(0).ClassificationRanks.Count).WebsiteDisplayGroup
+                    category(i) = categoryId
 
-                    shamount = item.SalesRanks(0).DisplayGroupRanks(i - item.SalesRanks(0).ClassificationRanks.Count).Rank.Value
-                    salesrank(i) = shamount
+                    rank = item.SalesRanks(0).DisplayGroupRanks(i - item.SalesRanks(0).ClassificationRanks.Count).Rank.Value
+                    salesrank(i) = rank
                 End If
             Next
         End If
@@ -416,20 +416,20 @@ Public Class Product
         ReDim category(OfferListing.GetElementsByTagName("SalesRank").Count - 1)
 
         For i As Integer = 0 To OfferListing.GetElementsByTagName("SalesRank").Count - 1
-            Dim scId As String = ""
-            Dim shamount As String = 0
+            Dim categoryId As String = ""
+            Dim rank As String = 0
 
             ' An entry without a ProductCategoryId keeps Nothing as its category.
             If OfferListing.GetElementsByTagName("SalesRank")(i).GetElementsByTagName("ProductCategoryId").Count > 0 Then
-                scId = OfferListing.GetElementsByTagName("SalesRank")(i).GetElementsByTagName("ProductCategoryId")(0).InnerText
-                category(i) = scId
+                categoryId = OfferListing.GetElementsByTagName("SalesRank")(i).GetElementsByTagName("ProductCategoryId")(0).InnerText
+                category(i) = categoryId
             End If
 
             ' An entry without a Rank keeps 0 and sorts to the front. It reaches the top three
             ' only when there are three or fewer entries in total.
             If OfferListing.GetElementsByTagName("SalesRank")(i).GetElementsByTagName("Rank").Count > 0 Then
-                shamount = OfferListing.GetElementsByTagName("SalesRank")(i).GetElementsByTagName("Rank")(0).InnerText
-                salesrank(i) = shamount
+                rank = OfferListing.GetElementsByTagName("SalesRank")(i).GetElementsByTagName("Rank")(0).InnerText
+                salesrank(i) = rank
             End If
         Next
 
