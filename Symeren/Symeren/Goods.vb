@@ -139,14 +139,14 @@ Public Class Goods
     ''' </summary>
     Public Function addDB() As Integer
         Dim SQL As String
-        Dim s1 As String
+        Dim skuSql As String
         ' Doubling each single quote keeps the text inside its SQL string literal. Every text
         ' column in the insert is handled the same way.
-        s1 = Replace(SKU, "'", "''", 1, -1, CompareMethod.Text)
-        Dim srC As String
-        srC = Replace(Me.strCommment, "'", "''", 1, -1, CompareMethod.Text)
-        Dim strT As String
-        strT = Replace(Me.strTitle, "'", "''", 1, -1, CompareMethod.Text)
+        skuSql = Replace(SKU, "'", "''", 1, -1, CompareMethod.Text)
+        Dim commentSql As String
+        commentSql = Replace(Me.strCommment, "'", "''", 1, -1, CompareMethod.Text)
+        Dim titleSql As String
+        titleSql = Replace(Me.strTitle, "'", "''", 1, -1, CompareMethod.Text)
 
         SQL = "Insert Into goods ([Title],[SKU],[ExhibitDate],[PurchasePrice],[CurrentPrice],[ExhibitPrice],"
         SQL = SQL & "[ExhibitRanking],[CurrentRanking],[Item-condition],[Item-note],[Product-id],[Will-Ship-Internationally],"
@@ -154,10 +154,10 @@ Public Class Goods
         SQL = SQL & "[CustomerId],[PurchaseDay],[OrderMailSendDay],[ExhibitId],[SalesPrice])"
         ' In this pattern "/" stands for the current culture's date separator, not a literal
         ' slash.
-        SQL = SQL & " Values ('" & strT & "','" & s1 & "','" & Format(Me.ExhibitDate, "yyyy/MM/dd") & "',"
+        SQL = SQL & " Values ('" & titleSql & "','" & skuSql & "','" & Format(Me.ExhibitDate, "yyyy/MM/dd") & "',"
         SQL = SQL & PurchasePrice & "," & CurrentPrice & "," & ExhibitPrice & ","
         SQL = SQL & Me.ExhibitRanking & "," & Me.CurrentRanking & "," & Me.Condition & ",'"
-        SQL = SQL & srC & "','" & Replace(Me.ProductId, "'", "''") & "'," & Me.OverSeaShip & ","
+        SQL = SQL & commentSql & "','" & Replace(Me.ProductId, "'", "''") & "'," & Me.OverSeaShip & ","
         ' NotPriceChange goes in as the text True or False. PriceUpDate goes through VB's
         ' Date-to-String conversion: the date only when the time is midnight, date and time
         ' otherwise, and the time only when the date part is 0001/1/1, as in a default
@@ -176,21 +176,21 @@ Public Class Goods
     ''' </summary>
     Public Function DS2addDB() As Integer
         Dim SQL As String
-        Dim s1 As String
-        s1 = Replace(SKU, "'", "''", 1, -1, CompareMethod.Text)
-        Dim srC As String
-        srC = Replace(Me.strCommment, "'", "''", 1, -1, CompareMethod.Text)
-        Dim strT As String
-        strT = Replace(Me.strTitle, "'", "''", 1, -1, CompareMethod.Text)
+        Dim skuSql As String
+        skuSql = Replace(SKU, "'", "''", 1, -1, CompareMethod.Text)
+        Dim commentSql As String
+        commentSql = Replace(Me.strCommment, "'", "''", 1, -1, CompareMethod.Text)
+        Dim titleSql As String
+        titleSql = Replace(Me.strTitle, "'", "''", 1, -1, CompareMethod.Text)
 
         SQL = "Insert Into goods ([Title],[SKU],[ExhibitDate],[PurchasePrice],[CurrentPrice],[ExhibitPrice],"
         SQL = SQL & "[ExhibitRanking],[CurrentRanking],[Item-condition],[Item-note],[Product-id],[Will-Ship-Internationally],"
         SQL = SQL & "[Product-id-type],[NotPriceChange],[PriceUpDate],[Quantity],[LowPrice],[HighPrice],[Media],[Yobi],"
         SQL = SQL & "[CustomerId],[PurchaseDay],[OrderMailSendDay],[ExhibitId],[SalesPrice])"
-        SQL = SQL & " Values ('" & strT & "','" & s1 & "','" & Format(Me.ExhibitDate, "yyyy/MM/dd") & "',"
+        SQL = SQL & " Values ('" & titleSql & "','" & skuSql & "','" & Format(Me.ExhibitDate, "yyyy/MM/dd") & "',"
         SQL = SQL & PurchasePrice & "," & CurrentPrice & "," & ExhibitPrice & ","
         SQL = SQL & Me.ExhibitRanking & "," & Me.CurrentRanking & "," & Me.Condition & ",'"
-        SQL = SQL & srC & "','" & Replace(Me.ProductId, "'", "''") & "'," & Me.OverSeaShip & ","
+        SQL = SQL & commentSql & "','" & Replace(Me.ProductId, "'", "''") & "'," & Me.OverSeaShip & ","
         SQL = SQL & Me.ProductIdType & "," & NotPriceChange & ",'" & PriceUpDate & "',"
         SQL = SQL & Quantity & "," & LowPrice & "," & HighPrice & ",'" & Replace(Media, "'", "''") & "','" & Replace(Yobi, "'", "''") & "',"
         SQL = SQL & Me.CustomerID & ",'" & PurchaseDay.ToShortDateString & "','" & OrderMailSendDay.ToShortDateString & "','"
@@ -205,12 +205,12 @@ Public Class Goods
     ''' </summary>
     Public Function addDBbySell(ByVal OG As OrderReportGoods) As Integer
         Dim SQL As String
-        Dim s1 As String
-        s1 = Replace(SKU, "'", "''", 1, -1, CompareMethod.Text)
-        Dim srC As String
-        srC = Replace(Me.strCommment, "'", "''", 1, -1, CompareMethod.Text)
-        Dim strT As String
-        strT = Replace(Me.strTitle, "'", "''", 1, -1, CompareMethod.Text)
+        Dim skuSql As String
+        skuSql = Replace(SKU, "'", "''", 1, -1, CompareMethod.Text)
+        Dim commentSql As String
+        commentSql = Replace(Me.strCommment, "'", "''", 1, -1, CompareMethod.Text)
+        Dim titleSql As String
+        titleSql = Replace(Me.strTitle, "'", "''", 1, -1, CompareMethod.Text)
 
 
         '数量を更新
@@ -231,10 +231,10 @@ Public Class Goods
         SQL = SQL & "[ExhibitRanking],[CurrentRanking],[Item-condition],[Item-note],[Product-id],[Will-Ship-Internationally],"
         SQL = SQL & "[Product-id-type],[NotPriceChange],[PriceUpDate],[Quantity],[LowPrice],[HighPrice],[Media],[Yobi],"
         SQL = SQL & "[CustomerId],[PurchaseDay],[OrderMailSendDay],[ExhibitId],[SalesPrice])"
-        SQL = SQL & " Values ('" & strT & "','" & s1 & "','" & Format(Me.ExhibitDate, "yyyy/MM/dd") & "',"
+        SQL = SQL & " Values ('" & titleSql & "','" & skuSql & "','" & Format(Me.ExhibitDate, "yyyy/MM/dd") & "',"
         SQL = SQL & PurchasePrice & "," & CurrentPrice & "," & ExhibitPrice & ","
         SQL = SQL & Me.ExhibitRanking & "," & Me.CurrentRanking & "," & Me.Condition & ",'"
-        SQL = SQL & srC & "','" & Replace(Me.ProductId, "'", "''") & "'," & Me.OverSeaShip & ","
+        SQL = SQL & commentSql & "','" & Replace(Me.ProductId, "'", "''") & "'," & Me.OverSeaShip & ","
         SQL = SQL & Me.ProductIdType & "," & NotPriceChange & ",'" & PriceUpDate & "',"
         ' The sold copy always gets Quantity 0, whatever OG.Count is. The lookup below finds it by
         ' that 0, so changing this value changes the returned id.
@@ -245,7 +245,7 @@ Public Class Goods
 
         ' Any row of this SKU with Quantity 0 matches, including earlier sold copies. Matches are
         ' ordered by GoodsId, highest first, so the row just inserted comes first.
-        SQL = "SELECT goods.GoodsId, goods.SKU FROM goods WHERE (goods.SKU='" & s1 & "' and goods.Quantity = " & 0 & ") ORDER BY goods.GoodsId DESC"
+        SQL = "SELECT goods.GoodsId, goods.SKU FROM goods WHERE (goods.SKU='" & skuSql & "' and goods.Quantity = " & 0 & ") ORDER BY goods.GoodsId DESC"
         Dim ds As DataSet = ReadDB(SQL, "goods")
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
