@@ -45,8 +45,8 @@ Public Class frmFBAZenJutu
                 Exit Sub
             End If
 
-            ' This returns at once. The controls stay disabled until RunWorkerCompleted or the
-            ' cancel button re-enables them.
+            ' This returns at once. The controls stay disabled until RunWorkerCompleted
+            ' re-enables them, also after a cancel.
             BackgroundWorker1.RunWorkerAsync()
 
         Catch ex As Exception
