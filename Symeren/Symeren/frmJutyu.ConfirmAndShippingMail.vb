@@ -622,19 +622,14 @@ Partial Public Class frmJutyu
         Order.ShippmentCompany = ShippmentComapany
 
         ' ReportOrder's setters double single quotes themselves, so the raw values are passed.
-        Dim OrderID As String = Order.OrderID
-
-        ReportOrder.setShippmentNoAndShippmentComany(OrderID, strShippmentNo, ShippmentComapany)
+        ReportOrder.setShippmentNoAndShippmentComany(Order.OrderID, strShippmentNo, ShippmentComapany)
 
 
         Dim strShippingMail As String = createMailBody(Order, strShippmentNo)
 
         Order.ShippingMail = strShippingMail
 
-        Dim ShippingMailTitle As String = txtShippingMailTitle.Text
-
-
-        ReportOrder.setShippingMail(OrderID, strShippingMail, ShippingMailTitle)
+        ReportOrder.setShippingMail(Order.OrderID, strShippingMail, txtShippingMailTitle.Text)
 
         txtShipmentBody.Text = strShippingMail
     End Sub
@@ -643,11 +638,8 @@ Partial Public Class frmJutyu
     Private Sub btnBodyUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBodyUpdate.Click
         Dim Order As ReportOrder = lstShippingMail.SelectedItem
         If Not Order Is Nothing Then
-            Dim ShippingMailTitle As String = txtShippingMailTitle.Text
-
-
             ' This stores the hand-edited body in place of the template-built one.
-            ReportOrder.setShippingMail(Order.OrderID, txtShipmentBody.Text, ShippingMailTitle)
+            ReportOrder.setShippingMail(Order.OrderID, txtShipmentBody.Text, txtShippingMailTitle.Text)
             Order.ShippingMail = txtShipmentBody.Text
         End If
     End Sub
