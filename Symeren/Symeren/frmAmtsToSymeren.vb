@@ -167,7 +167,6 @@ Public Class frmAmtsToSymeren
                 ' A GoodsID of zero or less means no goods row has this SKU, and such rows are
                 ' skipped. For matched rows only the purchase price changes.
                 If goodsItem.GoodsID > 0 Then
-                    Dim iSiire As Integer = sixItem.Value.Siirene
                     goodsItem.PurchasePrice = sixItem.Value.Siirene
                     dbGoods.UpdateGoods(goodsItem)
                 End If
@@ -255,7 +254,6 @@ Public Class frmAmtsToSymeren
                 ' Existing goods get only the new purchase price. SKUs with no goods row are
                 ' inserted as new goods.
                 If goodsItem.GoodsID > 0 Then
-                    Dim iSiire As Integer = ap.Value.Siire
                     goodsItem.PurchasePrice = ap.Value.Siire
                     dbGoods.UpdateGoods(goodsItem)
                 Else
