@@ -134,10 +134,10 @@ Public Class frmFBADataImport
                 Exit Sub
             End If
 
-            Dim STR_FILE_ENCODING As Encoding = Nothing
+            Dim fileEncoding As Encoding = Nothing
             Try
                 '2018/10/31 文字コード判別をアップデート
-                STR_FILE_ENCODING = CharCode.DetectFileEncoding(FilePath)
+                fileEncoding = CharCode.DetectFileEncoding(FilePath)
             Catch ex As Exception
                 MsgBox("ファイルの文字コードを判別できませんでした。")
                 cansel = True
@@ -157,7 +157,7 @@ Public Class frmFBADataImport
             setCtrl("出品詳細レポート　取り込みを開始します。" + vbCrLf + vbCrLf + txtResult.Text, txtResult)
 
             REM 出品詳細レポートから出品中の商品を取得
-            sr = New StreamReader(FilePath, STR_FILE_ENCODING)
+            sr = New StreamReader(FilePath, fileEncoding)
             Dim strTemp As String
 
             ' The header row must go through set_htSSR before any data row is read. A report with
@@ -409,10 +409,10 @@ Public Class frmFBADataImport
     ''' result leaves the setting untouched.
     ''' </summary>
     Private Sub CreateShipGroup(shipGroupList As List(Of String))
-        Dim wk = Parameters.ShipGroup
+        Dim storedShipGroups = Parameters.ShipGroup
         Dim hasValueList As List(Of String) = New List(Of String)
-        If Not String.IsNullOrEmpty(wk) Then
-            hasValueList = wk.Split(vbTab).Where(Function(x) Not String.IsNullOrEmpty(x)).ToList()
+        If Not String.IsNullOrEmpty(storedShipGroups) Then
+            hasValueList = storedShipGroups.Split(vbTab).Where(Function(x) Not String.IsNullOrEmpty(x)).ToList()
         End If
         For Each carrier In shipGroupList
             If Not hasValueList.Any(Function(x) x.Equals(carrier)) Then
