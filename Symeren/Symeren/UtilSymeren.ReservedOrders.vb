@@ -460,7 +460,7 @@ Partial Public Class UtilSymeren
             Return False
         Else
             For Each d As DataRow In dsData.Tables("goods").Rows
-                If d("Item-note").ToString.Trim = comment.Trim AndAlso IIf(d("Media").ToString.Trim = "FBA", True, False) = isFba Then
+                If d("Item-note").ToString.Trim = comment.Trim AndAlso (d("Media").ToString.Trim = "FBA") = isFba Then
                     Return True
                 End If
             Next
