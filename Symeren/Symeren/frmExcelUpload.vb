@@ -954,14 +954,14 @@ Public Class frmExcelUpload
                 lstErrorList.Items.Add((number + 1).ToString & "行目(" & EFN.SKU & ")の商品は、削除指定ですが対象商品が存在しません。ご確認ください。")
                 blOK = False
             ElseIf GoodsInfoList.Count > 1 Then
-                ' zeko stays True only if no collected row has stock, and then the first row
-                ' matching product and FBA mode is taken. If any row has stock, every stocked row
-                ' must match, and the last matching one wins.
-                Dim zeko As Boolean = True
+                ' noneInStock stays True only if no collected row has stock, and then the first
+                ' row matching product and FBA mode is taken. If any row has stock, every stocked
+                ' row must match, and the last matching one wins.
+                Dim noneInStock As Boolean = True
                 For Each GoodsInfo As Goods In GoodsInfoList
                     If GoodsInfo.Quantity > 0 Then
                         '削除のものが一つだけの時は在庫０個でも許容する
-                        zeko = False
+                        noneInStock = False
                         If EFN.ProductId = GoodsInfo.ProductId And EFN.isFBA = GoodsInfo.isFBA Then
                             EFN.isDBFind = True
                             EFN.DB_Item = GoodsInfo
@@ -979,7 +979,7 @@ Public Class frmExcelUpload
                 Next
                 ' When no row has stock and none matches, the row fails.
                 If blOK = True Then
-                    If zeko = True Then
+                    If noneInStock = True Then
                         For Each GoodsInfo As Goods In GoodsInfoList
                             If EFN.ProductId = GoodsInfo.ProductId And EFN.isFBA = GoodsInfo.isFBA Then
                                 EFN.isDBFind = True
