@@ -54,7 +54,7 @@ Partial Public Class UtilSymeren
         Dim WC As Net.WebClient
         Dim tempPath As String
         Dim tempVer As String
-        Dim Linea() As String
+        Dim versionLines() As String
         Dim returnStr As String = ""
 
         Try
@@ -74,9 +74,9 @@ Partial Public Class UtilSymeren
         tempVer = My.Computer.FileSystem.ReadAllText(My.Application.Info.DirectoryPath & "\TempStartVersion", System.Text.Encoding.Default)
         My.Computer.FileSystem.DeleteFile(My.Application.Info.DirectoryPath & "\TempStartVersion", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         If tempVer = "" Then Return ""
-        Linea = tempVer.Split(Chr(13))
+        versionLines = tempVer.Split(Chr(13))
 
-        For Each L In Linea
+        For Each L In versionLines
             If L.Split(":"c).Length > 1 Then
                 If SystemName = FBA2016 Then
                     '「2016」のせど楽が起動してきた場合
