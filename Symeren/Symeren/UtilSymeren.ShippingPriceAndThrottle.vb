@@ -50,7 +50,6 @@ Partial Public Class UtilSymeren
     ''' <returns>バージョン(1.0.0.0形式)</returns>
     ''' <remarks>取得できないときは空を返却する</remarks>
     Public Shared Function getStartPGNewVersion() As String
-        Dim retry As Integer
         Dim WC As Net.WebClient
         Dim tempPath As String
         Dim tempVer As String
@@ -63,7 +62,6 @@ Partial Public Class UtilSymeren
             If File.Exists(tempPath) Then File.Delete(tempPath)
             WC.DownloadFile(UtilAzure.VendorUrl("https://www.vendor-site.example/symeren/version-up/Version.txt"), tempPath)
         Catch ex As Exception
-            retry += 1
             Thread.Sleep(MaxFree100)
             Application.DoEvents()
             Return ""
