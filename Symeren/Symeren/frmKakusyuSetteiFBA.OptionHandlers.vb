@@ -123,8 +123,8 @@ Namespace Symeren
 				' This stores the 1-based tab number that the tab click compares against.
 				intDeliverNo = tbpDelivCompGreet.SelectedIndex + 1
 			Else
-				' Unchecking stores the 1-based tab number of tbpOther1. IndexOf gives -1 when that tab
-				' is not in the control.
+				' Unchecking stores the 1-based tab number of tbpOther1, or 0 when that tab is not in
+				' the control (IndexOf gives -1).
 				intDeliverNo = tbpDelivCompGreet.TabPages.IndexOf(tbpOther1) + 1
 			End If
 		End Sub
