@@ -217,9 +217,9 @@ Namespace Symeren
 				Using frmSMTP As New symeren.frmSMTPAuth
 					frmSMTP.ShowDialog()
 				End Using
-			Catch IGNORE As Exception
-				MsgBox(IGNORE.ToString)
-				ErrorLog(IGNORE.ToString, False)
+			Catch ex As Exception
+				MsgBox(ex.ToString)
+				ErrorLog(ex.ToString, False)
 
 			End Try
 		End Sub
