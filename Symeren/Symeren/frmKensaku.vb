@@ -540,10 +540,7 @@ Public Class frmKensaku
             Goods.Add(SelectedGoods)
             If HenkanFBA = True Or Henkan = True Then
                 Try
-                    Dim HanbaiTyuu As Boolean
-                    ' True only when converting to FBA.
-                    HanbaiTyuu = IIf(HenkanFBA, True, False)
-                    Upload(Me, Goods, "UploadTemp.txt", False, HanbaiTyuu)
+                    Upload(Me, Goods, "UploadTemp.txt", False, HenkanFBA)
                     FileBackup("UploadTemp.txt", "", False, "UploadTemp_Log")
                     RaiseEvent Message("アマゾンに変換アップロードしました。")
                     If HenkanFBA = True Then
@@ -581,7 +578,7 @@ Public Class frmKensaku
             Else
                 Try
                     Dim nFBA As Boolean
-                    nFBA = IIf(SelectedGoods.Media.Contains("FBA"), True, False)
+                    nFBA = SelectedGoods.Media.Contains("FBA")
                     If QuantityChenge Then
                         ' Reset before the upload; it is read after the upload to choose between
                         ' the normal message and the rate-limit message.
