@@ -368,7 +368,6 @@ Partial Public Class frmMain
     End Sub
 
     Private Function ChangPriceOnClickMain(ByVal str As String) As Integer
-        Dim s As String = CurrentThread.Name
         btnChangPrice_Click(New Object, New EventArgs)
         Return 1
     End Function
@@ -386,7 +385,6 @@ Partial Public Class frmMain
     End Sub
 
     Private Function DataGetOnClickMain(ByVal str As String) As Integer
-        Dim s As String = CurrentThread.Name
         If SelvotroSyuppinFrm IsNot Nothing Then
             SelvotroSyuppinFrm.Close()
         End If
@@ -436,8 +434,6 @@ Partial Public Class frmMain
             End If
             wc.DownloadFile(UtilAzure.VendorUrl("https://www.updates.example/version-up/Version.txt"), TempFilePath)
         Catch ex As Exception
-            Dim i As Integer
-            i += 1
             Sleep(100)
             Application.DoEvents()
             ErrorHandler.ProcessError(ex, String.Empty, "" & MethodBase.GetCurrentMethod().Name & " エラー発生")
