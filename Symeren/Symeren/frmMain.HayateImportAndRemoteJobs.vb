@@ -169,8 +169,6 @@ Partial Public Class frmMain
     End Function
 
     Private Function isDoubleSKU(strTmpSKUNo As String) As Boolean
-        Dim x As Boolean = True
-
         Dim ds As DataSet
         Dim row As DataRow
         Dim goodsItem As Goods
@@ -187,13 +185,13 @@ Partial Public Class frmMain
                 goodsItem = New Goods(row)
                 If goodsItem IsNot Nothing Then
                     If goodsItem.isFBA Then
-                        isDoubleSKU = isDoubleSKU Or x
+                        isDoubleSKU = True
                     ElseIf Not goodsItem.isFBA Then
                         'アドミンからではなくアマゾンから商品の取り込みでは、マスタに，
                         'FBAで登録している商品は取り込みをしないようにする
                         'FBA以外でも、在庫がない場合は、取り込みしないようにする
                         If goodsItem.Quantity > 0 Then
-                            isDoubleSKU = isDoubleSKU Or x
+                            isDoubleSKU = True
                         End If
                     End If
                 End If
