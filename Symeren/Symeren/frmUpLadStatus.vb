@@ -227,15 +227,15 @@ Partial Public Class frmUpLadStatus
 
     Private Function SaveFileName() As String
         Dim s As New SaveFileDialog
-        Dim FileName_Renamed As DialogResult
+        Dim saveResult As DialogResult
 
         s.Filter = "txt files (*.txt)|*.txt|All files (*.*)|*.*"
         ' FilterIndex is 1-based, so 2 preselects "All files".
         s.FilterIndex = 2
         s.RestoreDirectory = True
 
-        FileName_Renamed = s.ShowDialog()
-        If FileName_Renamed = DialogResult.OK Then
+        saveResult = s.ShowDialog()
+        If saveResult = DialogResult.OK Then
             Return s.FileName
         Else
             Return ""
