@@ -637,26 +637,26 @@ Partial Public Class frmSyuppin
             ' LIKE with wildcards on both sides matches any SKU containing the typed text, and
             ' DESC orders as text, not as a number.
             result = UtilSymeren.ReadDB("SELECT TOP 1 goods.SKU FROM goods WHERE (((goods.SKU) Like '" & "%" & Replace(key, "'", "''") & "%" & "'))" & " ORDER BY goods.SKU DESC", "goods")
-            Dim strscc1 As Integer
-            Dim strscc2 As Integer
+            Dim goodsSkuNo As Integer
+            Dim tempSkuNo As Integer
 
             If Not result Is Nothing Then
-                strscc1 = GetSKUSuffixNo(CStr(result.Tables(0).Rows(0).Item(0)))
+                goodsSkuNo = GetSKUSuffixNo(CStr(result.Tables(0).Rows(0).Item(0)))
             Else
-                strscc1 = 0
+                goodsSkuNo = 0
             End If
 
             result = UtilSymeren.ReadDB("SELECT TOP 1 TempSKU.SKU FROM TempSKU WHERE (((TempSKU.SKU) Like '" & "%" & Replace(key, "'", "''") & "%" & "'))" & " ORDER BY TempSKU.SKU DESC", "TempSKU")
             If Not result Is Nothing Then
-                strscc2 = GetSKUSuffixNo(CStr(result.Tables(0).Rows(0).Item(0)))
+                tempSkuNo = GetSKUSuffixNo(CStr(result.Tables(0).Rows(0).Item(0)))
             Else
-                strscc2 = 0
+                tempSkuNo = 0
             End If
 
             Dim intSKU As Integer
             ' Continues after the higher of the two stores, e.g. "AB-0041" as highest gives
             ' "AB-0042". 10000 does not fit four digits and is refused.
-            intSKU = CInt(IIf((strscc1 < strscc2), strscc2, strscc1))
+            intSKU = CInt(IIf((goodsSkuNo < tempSkuNo), tempSkuNo, goodsSkuNo))
             intSKU = intSKU + 1
             If intSKU = 10000 Then
                 MsgBox("SKUの空きがありません別のＳＫＵを入力してください。", MsgBoxStyle.Critical, "確認メッセージ")
