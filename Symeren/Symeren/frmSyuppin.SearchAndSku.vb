@@ -738,7 +738,6 @@ Partial Public Class frmSyuppin
     Private Function ConvISBN(ByVal strIsbnNo As String) As String
         Dim intIsbnSum As Integer
         Dim intRemainder As Integer
-        Dim intNumber As Integer
         Dim newIsbn As String
         intIsbnSum = CInt(Mid(strIsbnNo, 1, 1)) * 10 + CInt(Mid(strIsbnNo, 2, 1)) * 9 + CInt(Mid(strIsbnNo, 3, 1)) * 8 + _
                     CInt(Mid(strIsbnNo, 4, 1)) * 7 + CInt(Mid(strIsbnNo, 5, 1)) * 6 + CInt(Mid(strIsbnNo, 6, 1)) * 5 + _
@@ -748,7 +747,7 @@ Partial Public Class frmSyuppin
         intRemainder = 11 - intIsbnSum Mod 11
         If intRemainder = 10 Then
             newIsbn = "X"
-        ElseIf intRemainder = "11" Then
+        ElseIf intRemainder = 11 Then
             newIsbn = "0"
         Else
             newIsbn = CStr(intRemainder)
