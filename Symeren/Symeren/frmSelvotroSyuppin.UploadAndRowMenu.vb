@@ -128,8 +128,7 @@ Partial Public Class frmSelvotroSyuppin
                             ' The comment is stored back into GD.Comment with CR, LF and tab
                             ' removed, so the list handed to ExhibitUpload carries it on one
                             ' line. For example, a'b + CRLF + c becomes a'bc.
-                            orgComment = goodsInfo.GD.Comment
-                            comment = Replace(orgComment, vbCrLf, "", 1, -1, CompareMethod.Text)
+                            comment = Replace(goodsInfo.GD.Comment, vbCrLf, "", 1, -1, CompareMethod.Text)
                             comment = Replace(comment, vbLf, "", 1, -1, CompareMethod.Text)
                             comment = Replace(comment, vbCr, "", 1, -1, CompareMethod.Text)
                             comment = Replace(comment, vbTab, "", 1, -1, CompareMethod.Text)
