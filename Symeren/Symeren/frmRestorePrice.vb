@@ -139,7 +139,7 @@ Public Class frmRestorePrice
                     Dim goodsId As Long
                     ' Rows without an integer ID are skipped and do not advance cnt, so the
                     ' progress count can end below recCnt.
-                    If Not Long.TryParse(d(0).ToString.Trim, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, goodsId) Then Continue Do
+                    If Not Long.TryParse(d(0).Trim, Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, goodsId) Then Continue Do
 
                     ' Single quotes are doubled so the price text stays inside its SQL literal.
                     ' GoodsId is inserted only as a parsed Long.
@@ -150,7 +150,7 @@ Public Class frmRestorePrice
                     If cnt Mod 100 = 0 Then
 
                         lblStatus.Text = cnt & " / " & recCnt & vbCrLf & _
-                             "  SKU[" & d(0).ToString.Trim & "]  :  " & d(1).Trim & "円"
+                             "  SKU[" & d(0).Trim & "]  :  " & d(1).Trim & "円"
 
                         ' cnt is 0 on the first refresh, and this check prevents dividing by it.
                         If cnt > 0 Then
