@@ -509,7 +509,6 @@ Partial Public Class frmSelvotroSyuppin
                     SKUpost = Format(CDec(SKUpost) + 1, strFormat)
                 End If
 
-                strTmpSKUNo = SKUpre & SKUpost
                 ' The prefix mapped to the selected category tab goes in front; a tab with no
                 ' entry in SKUPreList adds nothing.
                 strTmpSKUNo = SKUPreList(tabComment.SelectedTab.Text) & SKUpre & SKUpost
