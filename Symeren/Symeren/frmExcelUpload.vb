@@ -188,13 +188,7 @@ Public Class frmExcelUpload
                 End If
                 lblMessage.Text = ""
                 sr.Close()
-                btnCancel.Enabled = False
-                btnExec.Enabled = True
-                btnExecSymeren.Enabled = True
-                btnSelFile.Enabled = True
-                btnTemplateOut.Enabled = True
-                btnQuit.Enabled = True
-                chkNoQuantityChangeOK.Enabled = True
+                EnableButtonsForRetry()
                 Exit Sub
             End If
 
@@ -257,13 +251,7 @@ Public Class frmExcelUpload
                         "画面にエラーとなった商品をリストに記述してます。" & vbCrLf &
                         "リストを参考にしてファイルを修正して、再度読み込みを行ってください。", MsgBoxStyle.Critical, "ファイル取込")
                 btnErrmsgOutput.Enabled = True
-                btnCancel.Enabled = False
-                btnExec.Enabled = True
-                btnExecSymeren.Enabled = True
-                btnSelFile.Enabled = True
-                btnTemplateOut.Enabled = True
-                chkNoQuantityChangeOK.Enabled = True
-                btnQuit.Enabled = True
+                EnableButtonsForRetry()
                 Exit Sub
             End If
 
@@ -337,13 +325,7 @@ Public Class frmExcelUpload
 
             btnQuit.Enabled = True
         Catch ex As Exception
-            btnCancel.Enabled = False
-            btnExec.Enabled = True
-            btnExecSymeren.Enabled = True
-            btnSelFile.Enabled = True
-            btnTemplateOut.Enabled = True
-            btnQuit.Enabled = True
-            chkNoQuantityChangeOK.Enabled = True
+            EnableButtonsForRetry()
             ' The locked file is detected by the wording of the exception message, not its type,
             ' so this depends on the system's message language.
             If ex.ToString.Contains("別のプロセスで使用されているため") Then
@@ -1577,6 +1559,19 @@ Public Class frmExcelUpload
     End Sub
 
     ''' <summary>
+    ''' Gives the buttons back when a run stops early, so the file can be chosen and read again.
+    ''' </summary>
+    Private Sub EnableButtonsForRetry()
+        btnCancel.Enabled = False
+        btnExec.Enabled = True
+        btnExecSymeren.Enabled = True
+        btnSelFile.Enabled = True
+        btnTemplateOut.Enabled = True
+        btnQuit.Enabled = True
+        chkNoQuantityChangeOK.Enabled = True
+    End Sub
+
+    ''' <summary>
     ''' Same flow as btnExec_Click but for the symeren-only file: it sends no feed and makes local
     ''' updates only.
     ''' </summary>
@@ -1757,13 +1752,7 @@ Public Class frmExcelUpload
                         "画面にエラーとなった商品をリストに記述してます。" & vbCrLf &
                         "リストを参考にしてファイルを修正して、再度読み込みを行ってください。", MsgBoxStyle.Critical, "ファイル取込")
                 btnErrmsgOutput.Enabled = True
-                btnCancel.Enabled = False
-                btnExec.Enabled = True
-                btnExecSymeren.Enabled = True
-                btnSelFile.Enabled = True
-                btnTemplateOut.Enabled = True
-                chkNoQuantityChangeOK.Enabled = True
-                btnQuit.Enabled = True
+                EnableButtonsForRetry()
                 Exit Sub
             End If
 
@@ -1803,13 +1792,7 @@ Public Class frmExcelUpload
 
             btnQuit.Enabled = True
         Catch ex As Exception
-            btnCancel.Enabled = False
-            btnExec.Enabled = True
-            btnExecSymeren.Enabled = True
-            btnSelFile.Enabled = True
-            btnTemplateOut.Enabled = True
-            btnQuit.Enabled = True
-            chkNoQuantityChangeOK.Enabled = True
+            EnableButtonsForRetry()
             If ex.ToString.Contains("別のプロセスで使用されているため") Then
                 MsgBox("ファイルが別のソフトで使われているため読み込めません。" & vbCr & "エクセルなどで開いている場合は閉じてください。")
             Else
