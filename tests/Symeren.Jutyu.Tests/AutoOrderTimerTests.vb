@@ -29,6 +29,24 @@ Public Class AutoOrderTimerTests
         Return ds.Tables(0).Rows.Cast(Of DataRow)().FirstOrDefault(Function(r) CStr(r("OrderID")).Trim() = orderId)
     End Function
 
+    ''' <summary>One tick of the timer, raised on a thread-pool thread, waited for here.</summary>
+    Private Sub RunOneTick()
+        ' The timer as frmMain_Load makes it. OperationLog hands its request for the hidden LogBrowser
+        ' to the window's thread: this one, which has its handle and pumps its messages during the tick.
+        fx.MainForm.Timer = New Timers.Timer(60 * 1000)
+        Dim browser As PropertyInfo = GetType(frmMain).GetProperty("LogBrowser", BindingFlags.Instance Or BindingFlags.NonPublic)
+        browser.SetValue(fx.MainForm, Activator.CreateInstance(browser.PropertyType))
+        Assert.NotEqual(IntPtr.Zero, fx.MainForm.Handle)
+
+        Dim handler As MethodInfo = GetType(frmMain).GetMethod("Timer_Elapsed", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Dim tick = Threading.Tasks.Task.Run(Sub() handler.Invoke(fx.MainForm, {fx.MainForm.Timer, Nothing}))
+        Dim deadline As Date = Now.AddMinutes(3)
+        Do Until tick.Wait(20) OrElse Now > deadline
+            Application.DoEvents()
+        Loop
+        Assert.True(tick.IsCompleted)
+    End Sub
+
     <Fact>
     Public Sub OneTickFetchesPrintsAndMailsTheNewOrders()
         JutyuFixture.UseSmtp()
@@ -47,20 +65,7 @@ Public Class AutoOrderTimerTests
         fx.MarketOrder("503-5000001-0000001", "SKU-T1", "新井 花子")
         fx.MarketOrder("503-5000002-0000002", "SKU-T2", "青木 次郎")
         fx.MarketOrder("503-5000003-0000003", "SKU-T3", "石田 三郎", "AFN")
-        ' The timer as frmMain_Load makes it. OperationLog hands its request for the hidden LogBrowser
-        ' to the window's thread: this one, which has its handle and pumps its messages during the tick.
-        fx.MainForm.Timer = New Timers.Timer(60 * 1000)
-        Dim browser As PropertyInfo = GetType(frmMain).GetProperty("LogBrowser", BindingFlags.Instance Or BindingFlags.NonPublic)
-        browser.SetValue(fx.MainForm, Activator.CreateInstance(browser.PropertyType))
-        Assert.NotEqual(IntPtr.Zero, fx.MainForm.Handle)
-
-        Dim handler As MethodInfo = GetType(frmMain).GetMethod("Timer_Elapsed", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Dim tick = Threading.Tasks.Task.Run(Sub() handler.Invoke(fx.MainForm, {fx.MainForm.Timer, Nothing}))
-        Dim deadline As Date = Now.AddMinutes(3)
-        Do Until tick.Wait(20) OrElse Now > deadline
-            Application.DoEvents()
-        Loop
-        Assert.True(tick.IsCompleted)
+        RunOneTick()
 
         For Each id As String In {"503-5000001-0000001", "503-5000002-0000002"}
             Assert.True(CBool(Stored(id)("isDeliverySheetPrint")), id)
@@ -91,18 +96,7 @@ Public Class AutoOrderTimerTests
         fx.MarketOrder("503-5000004-0000004", "SKU-T4", "松本 四郎")
         fx.TakenEarlier()
         fx.MarketOrder("503-5000005-0000005", "SKU-T5", "松本 五郎")
-        fx.MainForm.Timer = New Timers.Timer(60 * 1000)
-        Dim browser As PropertyInfo = GetType(frmMain).GetProperty("LogBrowser", BindingFlags.Instance Or BindingFlags.NonPublic)
-        browser.SetValue(fx.MainForm, Activator.CreateInstance(browser.PropertyType))
-        Assert.NotEqual(IntPtr.Zero, fx.MainForm.Handle)
-
-        Dim handler As MethodInfo = GetType(frmMain).GetMethod("Timer_Elapsed", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Dim tick = Threading.Tasks.Task.Run(Sub() handler.Invoke(fx.MainForm, {fx.MainForm.Timer, Nothing}))
-        Dim deadline As Date = Now.AddMinutes(3)
-        Do Until tick.Wait(20) OrElse Now > deadline
-            Application.DoEvents()
-        Loop
-        Assert.True(tick.IsCompleted)
+        RunOneTick()
 
         Assert.NotNull(Stored("503-5000005-0000005"))
         fx.MainForm.Timer.Dispose()

@@ -15,6 +15,31 @@ Public Class ExcelUploadTests
         fx = fixture
     End Sub
 
+    ''' <summary>
+    ''' テンプレート出力 to the desktop, the rows (fields split by |) appended as the window reads them
+    ''' (tab-separated text, Shift_JIS), then Amazon・せど楽に反映; returns the messages shown.
+    ''' </summary>
+    Private Function UploadRows(ParamArray rows As String()) As List(Of String)
+        ' The template as the build puts it beside the program.
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ExcelUpload_Template.xls"), Path.Combine(fx.WorkDir, "ExcelUpload_Template.xls"), True)
+        Dim desktop As String = Path.Combine(fx.WorkDir, "Desktop")
+        Directory.CreateDirectory(desktop)
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", desktop)
+
+        ' As frmMain's menu opens it.
+        Dim form As New frmExcelUpload()
+        form.Show()
+        Application.DoEvents()
+        Dim find = Function(name As String) form.Controls.Find(name, True).Single()
+        JutyuFixture.Click(find("btnTemplateOut"))
+        Dim template As String = Path.Combine(desktop, "ExcelUpload_Template.xls")
+        File.AppendAllText(template, String.Join(vbCrLf, rows).Replace("|", vbTab) & vbCrLf, Encoding.GetEncoding("shift-jis"))
+        find("txtAmazonFile").Text = template
+        Dim shown As List(Of String) = JutyuFixture.Click(find("btnExec"))
+        form.Dispose()
+        Return shown
+    End Function
+
     <Fact>
     Public Sub TheShippedTemplateFilledInAddsUpdatesAndDeletesOnAmazonAndInGoods()
         File.WriteAllText(Path.Combine(fx.DataDir, "market", "catalog.json"),
@@ -29,28 +54,12 @@ Public Class ExcelUploadTests
             listed.Last().addDB()
         Next
         UtilSymeren.ExhibitUpload(listed, "EntryGoods.txt", False)
-        ' The template as the build puts it beside the program.
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ExcelUpload_Template.xls"), Path.Combine(fx.WorkDir, "ExcelUpload_Template.xls"), True)
-        Dim desktop As String = Path.Combine(fx.WorkDir, "Desktop")
-        Directory.CreateDirectory(desktop)
-        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", desktop)
-
-        ' As frmMain's menu opens it.
-        Dim form As New frmExcelUpload()
-        form.Show()
-        Application.DoEvents()
-        Dim find = Function(name As String) form.Controls.Find(name, True).Single()
-        JutyuFixture.Click(find("btnTemplateOut"))
-        Dim template As String = Path.Combine(desktop, "ExcelUpload_Template.xls")
-        ' Filled in and saved as the window reads it (tab-separated text, Shift_JIS): two new, one update, one delete.
-        File.AppendAllText(template, String.Join(vbCrLf, {
+        ' Two new, one update, one delete.
+        Dim shown As List(Of String) = UploadRows(
             "1||EU-NEW1|500|1200|3|帯付き|4101010013||11|する|1|1000|5000||||自己発送",
             "1||EU-NEW2||1500|11|||4901234567894|11|しない|2||||||自己発送",
             "0||EU-UPD||980|||4101010013||||||||||自己発送",
-            "-1||EU-DEL|||||4101010013||||||||||自己発送"}).Replace("|", vbTab) & vbCrLf, Encoding.GetEncoding("shift-jis"))
-        find("txtAmazonFile").Text = template
-        Dim shown As List(Of String) = JutyuFixture.Click(find("btnExec"))
-        form.Dispose()
+            "-1||EU-DEL|||||4101010013||||||||||自己発送")
 
         Assert.Contains("処理件数合計は 4 件です。", shown.First())
         Assert.Contains("ファイル取込処理は完了しました。", shown.Last())
@@ -77,21 +86,7 @@ Public Class ExcelUploadTests
             sold.Quantity = 0
             sold.addDB()
         Next
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ExcelUpload_Template.xls"), Path.Combine(fx.WorkDir, "ExcelUpload_Template.xls"), True)
-        Dim desktop As String = Path.Combine(fx.WorkDir, "Desktop")
-        Directory.CreateDirectory(desktop)
-        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", desktop)
-
-        Dim form As New frmExcelUpload()
-        form.Show()
-        Application.DoEvents()
-        Dim find = Function(name As String) form.Controls.Find(name, True).Single()
-        JutyuFixture.Click(find("btnTemplateOut"))
-        Dim template As String = Path.Combine(desktop, "ExcelUpload_Template.xls")
-        File.AppendAllText(template, "-1||EU-DEL2|||||B00TESTJAN||||||||||自己発送".Replace("|", vbTab) & vbCrLf, Encoding.GetEncoding("shift-jis"))
-        find("txtAmazonFile").Text = template
-        Dim shown As List(Of String) = JutyuFixture.Click(find("btnExec"))
-        form.Dispose()
+        Dim shown As List(Of String) = UploadRows("-1||EU-DEL2|||||B00TESTJAN||||||||||自己発送")
 
         Assert.Contains("整合性が取れませんでした", shown.Last())
         Assert.Contains(JArray.Parse(File.ReadAllText(fx.MarketFile("listings.json"))), Function(l) CStr(l("Sku")) = "EU-DEL2")
