@@ -24,6 +24,8 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
    private readonly IClock _relogio;
    private readonly ISessaoOperador _sessao;
    private bool _aCarregar;
+   /// <summary>Changes with each search and each lock, so an older search never replaces newer rows.</summary>
+   private int _pesquisa;
 
    public AuditoriaViewModel(
       ILogWriter log,
@@ -144,11 +146,13 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
          return;
       }
 
+      var pesquisa = ++_pesquisa;
       try {
          var id = Selecionada?.Id;
          var pagina = await _log.PesquisarAsync(Filtro);
-         // The screen may have been locked while the search ran; its rows are then not shown.
-         if (!Desbloqueado) {
+         // The screen may have been locked, or a newer search started, while this one ran; its rows
+         // are then not shown.
+         if (pesquisa != _pesquisa) {
             return;
          }
          Linhas = pagina;
@@ -160,6 +164,9 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
          AvisoLimite = Linhas.Count >= Limite ? string.Format(CultureInfo.CurrentCulture, Strings.AuditoriaContagemLimite, Limite) : "";
          Estado = Linhas.Count == 0 ? ControllerState.Empty : ControllerState.Finish;
       } catch (Exception ex) {
+         if (pesquisa != _pesquisa) {
+            return;
+         }
          MensagemErro = ex.Message;
          Estado = ControllerState.Error;
       }
@@ -279,6 +286,7 @@ public sealed partial class AuditoriaViewModel : PaginaViewModel {
    }
 
    private void Bloquear() {
+      _pesquisa++;
       Acesso = AcessoAuditoria.Negado;
       Linhas = [];
       Selecionada = null;
