@@ -23,6 +23,8 @@ public sealed partial class RelatoriosViewModel : PaginaViewModel
     /// <summary>As vendas do tipo seleccionado, tal como vêm do caixa local — a fonte do manifesto e do fecho.</summary>
     private IReadOnlyList<JsonObject> _rows = [];
     private IReadOnlyList<LinhaVenda> _todas = [];
+    /// <summary>Muda em cada carregamento, para um carregamento anterior não repor as vendas de outro tipo.</summary>
+    private int _carga;
 
     /// <summary>O tipo de transporte do relatório: corre sozinho a carregar as vendas desse tipo.</summary>
     [ObservableProperty] private OpcaoTipo _opcaoTipo = Rotulos.Tipos[0];
@@ -78,6 +80,7 @@ public sealed partial class RelatoriosViewModel : PaginaViewModel
 
     public override async Task CarregarAsync()
     {
+        var carga = ++_carga;
         Estado = ControllerState.Loading;
         try
         {
@@ -85,7 +88,10 @@ public sealed partial class RelatoriosViewModel : PaginaViewModel
             var cfg = await geral.ComboiosAsync();
             // ToDictionary throws on a repeated train Id, which sends the load to the Error state.
             var comboios = cfg.ToDictionary(c => c.Id, c => c.Numero.ToString(System.Globalization.CultureInfo.InvariantCulture));
-            _rows = await bilhetes.ListarAsync(Tipo);
+            var rows = await bilhetes.ListarAsync(Tipo);
+            // The type may have changed while this load ran; the newer load then sets the sales.
+            if (carga != _carga) return;
+            _rows = rows;
             // A sale whose comboio_id is missing or unknown shows the raw comboio_id text in place
             // of a train number.
             _todas = _rows.Select(r => new LinhaVenda(
@@ -104,6 +110,7 @@ public sealed partial class RelatoriosViewModel : PaginaViewModel
         }
         catch (Exception ex)
         {
+            if (carga != _carga) return;
             _rows = [];
             _todas = [];
             Filtrar();
