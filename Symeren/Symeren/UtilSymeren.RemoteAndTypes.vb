@@ -273,7 +273,7 @@ Partial Public Class UtilSymeren
             request.Timeout = 1000
 
             'サーバーからの応答を受け取る
-            Dim response As HttpWebResponse = request.GetResponse()
+            Using response As HttpWebResponse = request.GetResponse()
             Dim resStream As Stream = response.GetResponseStream()
             Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
             Dim contents As String()
@@ -303,6 +303,7 @@ Partial Public Class UtilSymeren
             sr.Close()
             resStream.Close()
             response.Close()
+            End Using
 
             Return True
 
