@@ -153,7 +153,7 @@ Partial Public Class UtilSymeren
 
             Parameters.PasswordID.ToString()
 
-            Dim Stream As Stream = wc.OpenRead(UtilAzure.VendorUrl("https://www.remote-service.example/putremote.php?cmd=gettoken&passwordid=") & Parameters.PasswordID & "&sessionid=" & RemoteSessionID)
+            Using Stream As Stream = wc.OpenRead(UtilAzure.VendorUrl("https://www.remote-service.example/putremote.php?cmd=gettoken&passwordid=") & Parameters.PasswordID & "&sessionid=" & RemoteSessionID)
 
             ' The token response is read as Shift_JIS, while the other responses here are read as
             ' UTF-8.
@@ -191,6 +191,7 @@ Partial Public Class UtilSymeren
             Loop
 
             sr2.Close()
+            End Using
 
         Catch ex As Exception
 
@@ -205,7 +206,7 @@ Partial Public Class UtilSymeren
             request.Timeout = 1000
 
             'サーバーからの応答を受け取る
-            Dim response As HttpWebResponse = request.GetResponse()
+            Using response As HttpWebResponse = request.GetResponse()
             Dim resStream As Stream = response.GetResponseStream()
             Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
 
@@ -214,6 +215,7 @@ Partial Public Class UtilSymeren
             sr.Close()
             resStream.Close()
             response.Close()
+            End Using
 
             ' Success only means the request completed; the response text is not checked.
             retStatus = True
@@ -243,7 +245,7 @@ Partial Public Class UtilSymeren
             request.Timeout = 1000
 
             'サーバーからの応答を受け取る
-            Dim response As HttpWebResponse = request.GetResponse()
+            Using response As HttpWebResponse = request.GetResponse()
             Dim resStream As Stream = response.GetResponseStream()
             Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
 
@@ -252,6 +254,7 @@ Partial Public Class UtilSymeren
             sr.Close()
             resStream.Close()
             response.Close()
+            End Using
 
             Return True
 
