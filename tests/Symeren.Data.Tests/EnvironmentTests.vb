@@ -60,4 +60,19 @@ Public Class EnvironmentTests
         Assert.False(env.MailCheckFlg03)
     End Sub
 
+    <Fact>
+    Public Sub SaveWhoseRowIsRefusedKeepsTheStoredRow()
+        ' Jet refuses a text longer than its TEXT(255) column; SQLite takes any length, so a trigger
+        ' stands in for the column's size.
+        db.Seed("CREATE TRIGGER TextSize BEFORE INSERT ON Environment WHEN length(NEW.CPIgnoreSeller1) > 255 BEGIN SELECT RAISE(ABORT, 'field too small'); END")
+        dbEnvironment.Update()
+        Dim env As dbEnvironment = dbEnvironment.Environment
+        env.MailCheckInterval = 45
+        env.CPIgnoreSeller1 = New String("x"c, 256)
+        Assert.Throws(Of ApplicationException)(Sub() env.Save())
+
+        dbEnvironment.Update()
+        Assert.Equal(30, env.MailCheckInterval)
+    End Sub
+
 End Class

@@ -261,10 +261,6 @@ Namespace Symeren.DataBase
         ''' </summary>
         Public Sub Save()
             Dim strSQL As String
-            ' Every row is deleted before the insert, so the table keeps exactly the one row that
-            ' Load reads.
-            strSQL = "Delete * From Environment"
-            WriteDB(strSQL)
             ' The column list and the value list must match one for one and in the same order.
             ' Adding a setting means a column here, a value in the same position below, a line in
             ' Load, a field and a property.
@@ -306,6 +302,12 @@ Namespace Symeren.DataBase
             strSQL &= SqlText(strOMobileMeilAddress1) & "','" & SqlText(strOMobileMeilAddress2) & "'," & CStr(bolOOrderProcAutoFlg) & "," & CStr(intOOrderProcState) & ",'" & SqlText(strOAMPUserID) & "','"
             strSQL &= SqlText(strOAMPPassWd) & "'," & CStr(bolAllLowPrice) & "," & CStr(bolLimitRate) & "," & CStr(intLimitRate) & ",'"
             strSQL &= SqlText(strDeliveryClickPost) & "','" & SqlText(strDeliveryYuPacket) & "','" & SqlText(strDeliveryOther2) & "','" & SqlText(strDeliveryOther3) & "')"
+            ' The new row is written once before any row is deleted, so an insert that fails (a
+            ' text too long for its column, say) leaves the stored row as it was. Then every row is
+            ' deleted and the new row written again, so the table keeps exactly the one row that
+            ' Load reads.
+            WriteDB(strSQL)
+            WriteDB("Delete * From Environment")
             WriteDB(strSQL)
             ' Reloading runs the values just written back through the setters, so check times are
             ' cut to the minute and CPOnlyOnePrice is rounded. The four Off fields are also reset
