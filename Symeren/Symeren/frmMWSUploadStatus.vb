@@ -15,6 +15,7 @@ Public Class frmMWSUploadStatus
 
         ' 親フォームの設定
         QuatetiaFrm = _QuatetiaFrm
+        MainFrm = _QuatetiaFrm.MainFrm
 
     End Sub
 

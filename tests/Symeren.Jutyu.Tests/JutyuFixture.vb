@@ -83,10 +83,10 @@ Public Class JutyuFixture
     End Function
 
     ''' <summary>
-    ''' Clicks the control as Windows does (OnClick). While its handler runs, each message box is answered
+    ''' Clicks the control as Windows does (OnClick), or the menu item (PerformClick). While its handler runs, each message box is answered
     ''' with its first button and its text returned; another window that opens is handed to onWindow once.
     ''' </summary>
-    Public Shared Function Click(c As Control, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
+    Public Shared Function Click(c As ComponentModel.Component, Optional onWindow As Action(Of Form) = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim busy As Boolean
@@ -108,7 +108,11 @@ Public Class JutyuFixture
                     busy = False
                 End Sub
             watch.Start()
-            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+            If TypeOf c Is ToolStripItem Then
+                CType(c, ToolStripItem).PerformClick()
+            Else
+                GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+            End If
             Application.DoEvents()
         End Using
         Return shown

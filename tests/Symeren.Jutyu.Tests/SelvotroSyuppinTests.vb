@@ -190,6 +190,32 @@ Public Class SelvotroSyuppinTests
         Assert.Equal("It's clean", DataBase.dbGoods.getGoodsListBySKU(sku).Single().Comment)
     End Sub
 
+    ''' <summary>
+    ''' アップロード確認 of its ツール menu opens the upload status window, which fetches the statuses under the
+    ''' running-job table of frmMain, as the window that frmMain opens does.
+    ''' </summary>
+    <Fact>
+    Public Sub UploadStatusOpenedFromItsMenuFetchesTheStatuses()
+        ' As frmMain's constructor sets it.
+        GetType(frmMain).GetField("THREAD_CMD_UPLOADSTATUS", BindingFlags.Instance Or BindingFlags.Public).SetValue(fx.MainForm, "UpLoadStatus")
+        Parameters.isSPAPI = True
+        Try
+            Open()
+            Dim tool As ToolStripMenuItem = CType(JutyuFixture.Ctl(Of MenuStrip)(form, "QuatetiaMenuStrip").Items("ツールToolStripMenuItem"), ToolStripMenuItem)
+            Assert.Empty(JutyuFixture.Click(tool.DropDownItems("アップロード確認ToolStripMenuItem")))
+            Dim deadline As Date = Now.AddSeconds(60)
+            Dim fetched As Integer = -1
+            Do Until (fx.MainForm.processingDic.TryGetValue("UpLoadStatus", fetched) AndAlso fetched = 0) OrElse Now > deadline
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.Equal(0, fetched)
+            Assert.True(Application.OpenForms.OfType(Of frmMWSUploadStatus)().Single().Visible)
+        Finally
+            Parameters.isSPAPI = False
+        End Try
+    End Sub
+
     ''' <summary>A mail of the 疾風 checker: per item a 購入 line with its condition, a rank line with its category and the code.</summary>
     Private Sub SendCheckerMail(ParamArray items As String())
         Dim message As New MimeMessage()
