@@ -137,7 +137,11 @@ Public Class frmMWSUploadStatus
         ' フォームを閉じる時は親をnullに
         ' 親フォームの更新
         QuitBGworker()     'バックグラウンドワーカー終了
-        MainFrm.MWSUploadStatusFrm = Nothing
+        If QuatetiaFrm IsNot Nothing Then
+            QuatetiaFrm.MWSUploadStatusFrm = Nothing
+        Else
+            MainFrm.MWSUploadStatusFrm = Nothing
+        End If
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted

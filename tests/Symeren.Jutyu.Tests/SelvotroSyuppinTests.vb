@@ -192,7 +192,7 @@ Public Class SelvotroSyuppinTests
 
     ''' <summary>
     ''' アップロード確認 of its ツール menu opens the upload status window, which fetches the statuses under the
-    ''' running-job table of frmMain, as the window that frmMain opens does.
+    ''' running-job table of frmMain, as the window that frmMain opens does; closed, the menu opens it again.
     ''' </summary>
     <Fact>
     Public Sub UploadStatusOpenedFromItsMenuFetchesTheStatuses()
@@ -202,15 +202,22 @@ Public Class SelvotroSyuppinTests
         Try
             Open()
             Dim tool As ToolStripMenuItem = CType(JutyuFixture.Ctl(Of MenuStrip)(form, "QuatetiaMenuStrip").Items("ツールToolStripMenuItem"), ToolStripMenuItem)
-            Assert.Empty(JutyuFixture.Click(tool.DropDownItems("アップロード確認ToolStripMenuItem")))
-            Dim deadline As Date = Now.AddSeconds(60)
-            Dim fetched As Integer = -1
-            Do Until (fx.MainForm.processingDic.TryGetValue("UpLoadStatus", fetched) AndAlso fetched = 0) OrElse Now > deadline
-                Application.DoEvents()
-                Threading.Thread.Sleep(50)
-            Loop
-            Assert.Equal(0, fetched)
-            Assert.True(Application.OpenForms.OfType(Of frmMWSUploadStatus)().Single().Visible)
+            For i As Integer = 1 To 2
+                Assert.Empty(JutyuFixture.Click(tool.DropDownItems("アップロード確認ToolStripMenuItem")))
+                Dim deadline As Date = Now.AddSeconds(60)
+                Dim fetched As Integer = -1
+                Do Until (fx.MainForm.processingDic.TryGetValue("UpLoadStatus", fetched) AndAlso fetched = 0) OrElse Now > deadline
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                Loop
+                Assert.Equal(0, fetched)
+                Dim status As frmMWSUploadStatus = Application.OpenForms.OfType(Of frmMWSUploadStatus)().Single()
+                Assert.True(status.Visible)
+                JutyuFixture.Click(JutyuFixture.Ctl(Of Control)(status, "btnClose"))
+                Assert.Empty(Application.OpenForms.OfType(Of frmMWSUploadStatus)())
+                ' The next fetch is told from this one's end.
+                fx.MainForm.processingDic.TryUpdate("UpLoadStatus", -1, 0)
+            Next
         Finally
             Parameters.isSPAPI = False
         End Try
