@@ -105,11 +105,16 @@ Public Class frmMdbBreak
                 If vbYes = MsgBox("以下の場所のデータベースが選択されました。" & vbNewLine & vbNewLine _
                                 & selectedDatabase & vbNewLine & vbNewLine _
                                 & "リストアしますか？", vbYesNo, "確認メッセージ") Then
-                    System.IO.File.Copy(selectedDatabase, My.Application.Info.DirectoryPath.ToString & "\SymerenDatabase.mdb", True)
-                    MsgBox("手動リストアしました。せど楽が起動するかご確認ください。")
-                    UtilSymeren.ErrorLog("手動リストア：手動リストアしました。", False)
-                    blEndOK = True
-                    Me.Close()
+                    Try
+                        System.IO.File.Copy(selectedDatabase, My.Application.Info.DirectoryPath.ToString & "\SymerenDatabase.mdb", True)
+                        MsgBox("手動リストアしました。せど楽が起動するかご確認ください。")
+                        UtilSymeren.ErrorLog("手動リストア：手動リストアしました。", False)
+                        blEndOK = True
+                        Me.Close()
+                    Catch ex As Exception
+                        MsgBox(ex.ToString)
+                        UtilSymeren.ErrorLog(ex.ToString, False)
+                    End Try
                 End If
 
             End If
