@@ -69,7 +69,7 @@ Partial Public Class frmJutyu
     Private Sub TextCopy_Click(sender As Object, e As EventArgs) Handles TextCopy.Click
         If txtShipmentBody.Focused Then
             Clipboard.SetDataObject(txtShipmentBody.SelectedText)
-        ElseIf txtOrderConfirmMailBody.Focus Then
+        ElseIf txtOrderConfirmMailBody.Focused Then
             Clipboard.SetDataObject(txtOrderConfirmMailBody.SelectedText)
         ElseIf txtMailBody.Focused Then
             Clipboard.SetDataObject(txtMailBody.SelectedText)
