@@ -83,7 +83,7 @@ Partial Public Class frmJutyu
         Dim data As Object = Clipboard.GetDataObject.GetData(DataFormats.Text)
         If txtShipmentBody.Focused Then
             txtShipmentBody.SelectedText = data
-        ElseIf txtOrderConfirmMailBody.Focus Then
+        ElseIf txtOrderConfirmMailBody.Focused Then
             txtOrderConfirmMailBody.SelectedText = data
         ElseIf txtMailBody.Focused Then
             txtMailBody.SelectedText = data
