@@ -19,18 +19,19 @@ Partial Public Class frmPriceChgMWS
         'SKUリスト取得
         Dim SKUList As New List(Of Integer)
         Dim sql As String
+        Dim sqlLimit As String = strLimit
 
         If chkDivision.Checked Then
-            ' The division filter is put in front of strLimit so that only rows still marked
-            ' division:0 are read.
-            strLimit = " and goods.Yobi like '%division:0%'" & strLimit
+            ' The division filter is put in front of strLimit for this run only, so that only rows
+            ' still marked division:0 are read and strLimit keeps the user's filter.
+            sqlLimit = " and goods.Yobi like '%division:0%'" & strLimit
         End If
 
         ' With this box checked, items flagged NotPriceChange are left out.
         If chkkasaijo.Checked Then
-            sql = "SELECT GoodsId, yobi" & " FROM goods WHERE goods.Quantity>0 and goods.NotPriceChange=0" & strLimit
+            sql = "SELECT GoodsId, yobi" & " FROM goods WHERE goods.Quantity>0 and goods.NotPriceChange=0" & sqlLimit
         Else
-            sql = "SELECT GoodsId, yobi" & " FROM goods WHERE goods.Quantity>0" & strLimit
+            sql = "SELECT GoodsId, yobi" & " FROM goods WHERE goods.Quantity>0" & sqlLimit
 
         End If
 
