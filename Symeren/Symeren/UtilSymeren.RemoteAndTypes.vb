@@ -88,35 +88,35 @@ Partial Public Class UtilSymeren
 
             'サーバーからの応答を受け取る
             Using response As HttpWebResponse = request.GetResponse()
-            Dim resStream As Stream = response.GetResponseStream()
-            Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
-            Dim contents As String()
-            contents = sr.ReadToEnd().Split(vbLf)
+                Dim resStream As Stream = response.GetResponseStream()
+                Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
+                Dim contents As String()
+                contents = sr.ReadToEnd().Split(vbLf)
 
-            For Each line As String In contents
+                For Each line As String In contents
 
 
-                ' Any NG line ends the call with False; only SESSION NG also sets RemoteProgram.
-                If line.Contains("CONNECT NG") Then
-                    Return False
-                End If
-                If line.Contains("LICENSE NG") Then
-                    Return False
-                End If
-                If line.Contains("SESSION NG") Then
-                    RemoteProgram = "SESSION NG"
-                    Return False
-                End If
-                If line.Contains("REMOTE") Then
-                    ' The first 7 characters, "REMOTE" and one separator, are dropped. A shorter
-                    ' line throws, and the call returns False.
-                    RemoteProgram = line.Substring(7).Trim()
-                End If
+                    ' Any NG line ends the call with False; only SESSION NG also sets RemoteProgram.
+                    If line.Contains("CONNECT NG") Then
+                        Return False
+                    End If
+                    If line.Contains("LICENSE NG") Then
+                        Return False
+                    End If
+                    If line.Contains("SESSION NG") Then
+                        RemoteProgram = "SESSION NG"
+                        Return False
+                    End If
+                    If line.Contains("REMOTE") Then
+                        ' The first 7 characters, "REMOTE" and one separator, are dropped. A shorter
+                        ' line throws, and the call returns False.
+                        RemoteProgram = line.Substring(7).Trim()
+                    End If
 
-            Next
-            sr.Close()
-            resStream.Close()
-            response.Close()
+                Next
+                sr.Close()
+                resStream.Close()
+                response.Close()
             End Using
 
             ' An unset RemoteProgram is Nothing, which equals "" in VB string comparison, so no
@@ -155,42 +155,42 @@ Partial Public Class UtilSymeren
 
             Using Stream As Stream = wc.OpenRead(UtilAzure.VendorUrl("https://www.remote-service.example/putremote.php?cmd=gettoken&passwordid=") & Parameters.PasswordID & "&sessionid=" & RemoteSessionID)
 
-            ' The token response is read as Shift_JIS, while the other responses here are read as
-            ' UTF-8.
-            Dim e As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
-            Dim sr As StreamReader = New StreamReader(Stream, e)
-            Dim html As String = sr.ReadToEnd()
+                ' The token response is read as Shift_JIS, while the other responses here are read as
+                ' UTF-8.
+                Dim e As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
+                Dim sr As StreamReader = New StreamReader(Stream, e)
+                Dim html As String = sr.ReadToEnd()
 
-            sr.Close()
-            Stream.Close()
+                sr.Close()
+                Stream.Close()
 
-            Dim sr2 As New System.IO.StringReader(html)
+                Dim sr2 As New System.IO.StringReader(html)
 
-            Dim line As String
+                Dim line As String
 
-            Dim arr() As String
+                Dim arr() As String
 
-            Do
-                line = sr2.ReadLine()
-                If line Is Nothing Then
-                    Exit Do
-                End If
+                Do
+                    line = sr2.ReadLine()
+                    If line Is Nothing Then
+                        Exit Do
+                    End If
 
-                arr = line.Split(vbTab)
+                    arr = line.Split(vbTab)
 
-                ' The token line is tab-separated as TOKENID and a value; only numeric values of
-                ' 1000 or more are kept, and the last such line wins.
-                If arr(0) = "TOKENID" Then
-                    If IsNumeric(arr(1)) Then
-                        If CDbl(arr(1)) >= 1000 Then
-                            getStatus = arr(1)
+                    ' The token line is tab-separated as TOKENID and a value; only numeric values of
+                    ' 1000 or more are kept, and the last such line wins.
+                    If arr(0) = "TOKENID" Then
+                        If IsNumeric(arr(1)) Then
+                            If CDbl(arr(1)) >= 1000 Then
+                                getStatus = arr(1)
+                            End If
                         End If
                     End If
-                End If
 
-            Loop
+                Loop
 
-            sr2.Close()
+                sr2.Close()
             End Using
 
         Catch ex As Exception
@@ -207,14 +207,14 @@ Partial Public Class UtilSymeren
 
             'サーバーからの応答を受け取る
             Using response As HttpWebResponse = request.GetResponse()
-            Dim resStream As Stream = response.GetResponseStream()
-            Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
+                Dim resStream As Stream = response.GetResponseStream()
+                Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
 
-            Dim resText = sr.ReadToEnd() '読み込みが終わらないと取得できない
+                Dim resText = sr.ReadToEnd() '読み込みが終わらないと取得できない
 
-            sr.Close()
-            resStream.Close()
-            response.Close()
+                sr.Close()
+                resStream.Close()
+                response.Close()
             End Using
 
             ' Success only means the request completed; the response text is not checked.
@@ -246,14 +246,14 @@ Partial Public Class UtilSymeren
 
             'サーバーからの応答を受け取る
             Using response As HttpWebResponse = request.GetResponse()
-            Dim resStream As Stream = response.GetResponseStream()
-            Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
+                Dim resStream As Stream = response.GetResponseStream()
+                Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
 
-            Dim resText = sr.ReadToEnd() '読み込みが終わらないと取得できない
+                Dim resText = sr.ReadToEnd() '読み込みが終わらないと取得できない
 
-            sr.Close()
-            resStream.Close()
-            response.Close()
+                sr.Close()
+                resStream.Close()
+                response.Close()
             End Using
 
             Return True
@@ -277,35 +277,35 @@ Partial Public Class UtilSymeren
 
             'サーバーからの応答を受け取る
             Using response As HttpWebResponse = request.GetResponse()
-            Dim resStream As Stream = response.GetResponseStream()
-            Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
-            Dim contents As String()
-            contents = sr.ReadToEnd().Split(vbLf)
+                Dim resStream As Stream = response.GetResponseStream()
+                Dim sr As StreamReader = New StreamReader(resStream, System.Text.Encoding.UTF8)
+                Dim contents As String()
+                contents = sr.ReadToEnd().Split(vbLf)
 
-            ' Any NG line gives False. PUT OK and PUT NO leave the result True.
-            For Each line As String In contents
-                If line.Contains("CONNECT NG") Then
-                    Return False
-                End If
-                If line.Contains("LICENSE NG") Then
-                    Return False
-                End If
-                If line.Contains("SESSION NG") Then
-                    Return False
-                End If
-                If line.Contains("PUT NG") Then
-                    Return False
-                End If
-                If line.Contains("PUT OK") Then
-                    'nop
-                ElseIf line.Contains("PUT NO") Then
-                    'nop
-                End If
+                ' Any NG line gives False. PUT OK and PUT NO leave the result True.
+                For Each line As String In contents
+                    If line.Contains("CONNECT NG") Then
+                        Return False
+                    End If
+                    If line.Contains("LICENSE NG") Then
+                        Return False
+                    End If
+                    If line.Contains("SESSION NG") Then
+                        Return False
+                    End If
+                    If line.Contains("PUT NG") Then
+                        Return False
+                    End If
+                    If line.Contains("PUT OK") Then
+                        'nop
+                    ElseIf line.Contains("PUT NO") Then
+                        'nop
+                    End If
 
-            Next
-            sr.Close()
-            resStream.Close()
-            response.Close()
+                Next
+                sr.Close()
+                resStream.Close()
+                response.Close()
             End Using
 
             Return True
