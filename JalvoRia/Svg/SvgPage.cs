@@ -154,8 +154,7 @@ namespace JalvoRia.Svg
         }
 
         /// <summary>
-        /// Takes a snapshot of the text written so far and marks the page as flushed. After this,
-        /// GetPage returns that snapshot as it stands.
+        /// Takes a snapshot of the text written so far and marks the page as flushed.
         /// </summary>
         internal void Flush() 
         {
@@ -198,13 +197,8 @@ namespace JalvoRia.Svg
                 return "";
             }
 
-            // Once any flush has happened, the cached text is returned without the svg wrapper,
-            // even when isSvg is true.
-            if (this.isFlush)
-            {
-                return this.data;
-            }
-            
+            // Each call reads the buffer again, so drawing done after an earlier read is included
+            // and isSvg always decides the wrapper.
             this.writer.Flush();
             this.data =this.encoding.GetString(this.memoryStream.ToArray());
             this.isFlush = true;

@@ -3,6 +3,7 @@ using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.IO;
+using System.Linq;
 using System.Xml.Linq;
 using JalvoRia.Svg;
 using JalvoRia.VBReport;
@@ -120,6 +121,7 @@ namespace JalvoRia.Tests
         public void SvgWriterMakesAWellFormedPageWithItsDefaultPage()
         {
             MemoryStream output = new MemoryStream();
+            string alone;
             System.Globalization.CultureInfo culture = System.Globalization.CultureInfo.CurrentCulture;
             // A culture that writes a decimal comma.
             System.Globalization.CultureInfo.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
@@ -137,6 +139,9 @@ namespace JalvoRia.Tests
                         vg.DrawString("お届け先 <様>", font, Brushes.Black, 10F, 10F);
                     }
                     new SvgWriter(doc, output).Close(1);
+                    // The page read again on its own as svg, after the writer read it and after more drawing.
+                    vg.FillRectangle(Brushes.Red, 20, 40, 10, 10);
+                    alone = page.GetPage(true);
                 }
             }
             finally
@@ -153,6 +158,7 @@ namespace JalvoRia.Tests
             Assert.Contains("お届け先", symbol.ToString());
             Assert.DoesNotContain('\uFEFF', symbol.ToString());
             Assert.Equal("7.5", (string)symbol.Element(ns + "rect").Attribute("x"));
+            Assert.Equal(2, XDocument.Parse(alone).Root.Descendants(ns + "rect").Count());
         }
 
         /// <summary>An .xlsx with a variable name, a styled number, a merge and a sheet name in Japanese.</summary>
