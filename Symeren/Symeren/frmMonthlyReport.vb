@@ -450,10 +450,11 @@ Public Class frmMonthlyReport
         txtAMP.TextChanged,
     txtKeitai.TextChanged, txtKotu.TextChanged, txtTool.TextChanged, txtJinken.TextChanged, txtSonota.TextChanged
 
-        ' Setting Text here raises TextChanged again, so the shortened text is rechecked. Values
-        ' such as "1.5" pass, and CInt later rounds them.
+        ' Setting Text here raises TextChanged again, so the shortened text is rechecked. In that
+        ' recheck the caret is at 0, and the last character is taken out. Values such as "1.5"
+        ' pass, and CInt later rounds them.
         If Not IsNumeric(CType(sender, TextBox).Text) And CType(sender, TextBox).Text <> "" Then
-            CType(sender, TextBox).Text = CType(sender, TextBox).Text.Remove(CType(sender, TextBox).SelectionStart - 1, 1)
+            CType(sender, TextBox).Text = CType(sender, TextBox).Text.Remove(If(CType(sender, TextBox).SelectionStart > 0, CType(sender, TextBox).SelectionStart, CType(sender, TextBox).Text.Length) - 1, 1)
             CType(sender, TextBox).SelectionStart = CType(sender, TextBox).Text.Length
         End If
 

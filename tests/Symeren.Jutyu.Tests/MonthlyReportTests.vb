@@ -44,6 +44,12 @@ Public Class MonthlyReportTests
 
         Dim form As frmMonthlyReport = Open()
         JutyuFixture.Ctl(Of ComboBox)(form, "cmbMonth").SelectedItem = month.ToString("yyyy年MM月")
+        ' Letters pasted after a number are taken out again, and the number stays.
+        Dim kompo As TextBox = JutyuFixture.Ctl(Of TextBox)(form, "txtKompo")
+        kompo.Text = "5"
+        kompo.SelectionStart = 1
+        kompo.SelectedText = "ab"
+        Assert.Equal("5", kompo.Text)
         For Each box In {"txtKompo:50", "txtSouryou:150", "txtAMP:1000", "txtKeitai:", "txtKotu:", "txtTool:", "txtJinken:", "txtSonota:"}
             JutyuFixture.Ctl(Of TextBox)(form, box.Split(":"c)(0)).Text = box.Split(":"c)(1)
         Next
