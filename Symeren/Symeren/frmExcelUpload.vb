@@ -665,11 +665,15 @@ Public Class frmExcelUpload
             If EFN.isInsert = True Then
                 lstErrorList.Items.Add((number + 1).ToString & "行目(" & strSKU999 & ")の商品の価格最適化は必須です。")
                 blOK = False
+            ElseIf EFN.isUpdate = True Or EFN.isHenkan = True Then
+                If EFN.isDBFind = True Then
+                    EFN.NotPriceChange = EFN.DB_Item.NotPriceChange
+                End If
             End If
         Else
             EFN.NotPriceChange = False
             ' Only the exact text しない turns price optimisation off, and any other non-empty text
-            ' turns it on. A blank cell sets nothing here.
+            ' turns it on. A blank cell keeps the stored setting on update or convert.
             If item(10).Trim = "しない" Then EFN.NotPriceChange = True
         End If
 
@@ -1913,6 +1917,10 @@ Public Class frmExcelUpload
             If EFN.isInsert = True Then
                 lstErrorList.Items.Add((number + 1).ToString & "行目(" & strSKU999 & ")の商品の価格最適化は必須です。")
                 blOK = False
+            ElseIf EFN.isUpdate = True Or EFN.isHenkan = True Then
+                If EFN.isDBFind = True Then
+                    EFN.NotPriceChange = EFN.DB_Item.NotPriceChange
+                End If
             End If
         Else
             EFN.NotPriceChange = False
@@ -2011,7 +2019,7 @@ Public Class frmExcelUpload
 
             '出品中の商品の更新
             sqlUpdate = "Update goods Set "
-            ' NotPriceChange is always written, even when its column was blank.
+            ' NotPriceChange is always written. A blank column holds the stored value here.
             sqlUpdate = sqlUpdate & " [NotPriceChange] = " & .NotPriceChange
             If .PurchasePrice >= 0 Then
                 sqlUpdate = sqlUpdate & ",[PurchasePrice] = " & .PurchasePrice.ToString

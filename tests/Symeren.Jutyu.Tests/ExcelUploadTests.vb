@@ -50,7 +50,7 @@ Public Class ExcelUploadTests
         Dim listed As New List(Of Goods)
         For Each sku As String In {"EU-UPD", "EU-DEL"}
             listed.Add(New Goods With {.SKU = sku, .Title = "こころ", .ProductId = "4101010013", .ProductIdType = 1, .CurrentPrice = 800,
-                                       .Quantity = 1, .Condition = 3, .OverSeaShip = 11, .ExhibitDate = Today, .Yobi = "", .Media = ""})
+                                       .Quantity = 1, .Condition = 3, .OverSeaShip = 11, .ExhibitDate = Today, .Yobi = "", .Media = "", .NotPriceChange = (sku = "EU-UPD")})
             listed.Last().addDB()
         Next
         UtilSymeren.ExhibitUpload(listed, "EntryGoods.txt", False)
@@ -66,7 +66,8 @@ Public Class ExcelUploadTests
         Dim stored = Function(sku As String) DataBase.dbGoods.getGoodsListBySKU(sku)
         Assert.Equal({"こころ (新潮文庫)", "1200", "500", "3"}, {stored("EU-NEW1").Single()}.SelectMany(Function(g) {g.Title, CStr(g.CurrentPrice), CStr(g.PurchasePrice), CStr(g.Condition)}).ToArray())
         Assert.Equal({"B00TESTJAN", "2", "True"}, {stored("EU-NEW2").Single()}.SelectMany(Function(g) {g.ProductId, CStr(g.Quantity), CStr(g.NotPriceChange)}).ToArray())
-        Assert.Equal(980, stored("EU-UPD").Single().CurrentPrice)
+        ' The update's blank 価格最適化 keeps the stored しない.
+        Assert.Equal({"980", "True"}, {stored("EU-UPD").Single()}.SelectMany(Function(g) {CStr(g.CurrentPrice), CStr(g.NotPriceChange)}).ToArray())
         Assert.Empty(stored("EU-DEL"))
         ' The seller's listings on Amazon (the backend stand-in) after the feed.
         Dim prices = JArray.Parse(File.ReadAllText(fx.MarketFile("listings.json"))).ToDictionary(Function(l) CStr(l("Sku")), Function(l) CInt(l("Price")))
@@ -90,5 +91,25 @@ Public Class ExcelUploadTests
 
         Assert.Contains("整合性が取れませんでした", shown.Last())
         Assert.Contains(JArray.Parse(File.ReadAllText(fx.MarketFile("listings.json"))), Function(l) CStr(l("Sku")) = "EU-DEL2")
+    End Sub
+
+    <Fact>
+    Public Sub SymerenOnlyUpdateChangesTheGivenFieldsAndKeepsTheBlankOnes()
+        Dim listed As New Goods With {.SKU = "EU-SYM", .Title = "こころ", .ProductId = "4101010013", .ProductIdType = 1, .CurrentPrice = 800, .PurchasePrice = 100,
+                                      .LowPrice = 500, .Quantity = 1, .Condition = 3, .OverSeaShip = 11, .ExhibitDate = Today, .Yobi = "", .Media = "", .NotPriceChange = True}
+        listed.addDB()
+        ' The せど楽に反映 file: its header line and one update row with only the purchase price given.
+        Dim text As String = Path.Combine(fx.WorkDir, "symeren-update.txt")
+        File.WriteAllText(text, ("追加／修正／削除／変換|SKU|仕入価格|価格最適化|下限価格|上限価格|送料|FBA／自己発送" & vbCrLf & "0|EU-SYM|300|||||自己発送" & vbCrLf).Replace("|", vbTab), Encoding.GetEncoding("shift-jis"))
+        Dim form As New frmExcelUpload()
+        form.Show()
+        Application.DoEvents()
+        form.Controls.Find("txtAmazonFile", True).Single().Text = text
+        Dim shown As List(Of String) = JutyuFixture.Click(form.Controls.Find("btnExecSymeren", True).Single())
+        form.Dispose()
+
+        Assert.Contains("ファイル取込処理は完了しました。", shown.Last())
+        Dim stored As Goods = DataBase.dbGoods.getGoodsListBySKU("EU-SYM").Single()
+        Assert.Equal({"300", "500", "True"}, {CStr(stored.PurchasePrice), CStr(stored.LowPrice), CStr(stored.NotPriceChange)})
     End Sub
 End Class
