@@ -300,7 +300,7 @@ Partial Public Class frmMain
                             ElseIf dc.DataType Is GetType(Date) Then
                                 conma = conma & "'" & dr(dc) & "',"
                             Else
-                                conma = conma & dr(dc) & ","
+                                conma = conma & If(IsDBNull(dr(dc)), "Null", dr(dc)) & ","
                             End If
                         Next
                         conma = conma & "0,0,0,0,0,-1"

@@ -44,4 +44,26 @@ Public Class ParametersTests
             Assert.Equal(1, rows.Tables(0).Rows.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub StartUpgradesAnOlderDatabaseAndMovesItsReservedOrders()
+        Using db As New TestDatabase()
+            ' A database in use from before the 2021/3/29 version: goods, OrderByReport without its six
+            ' flags, and a reserved order without a customer number.
+            UtilSymeren.WriteDB("INSERT INTO goods ([sku]) VALUES ('G-1')")
+            For Each column As String In {"isPrime", "isExpedited", "isCOD", "isSchedule", "needsTrackingNo", "isSuspended"}
+                UtilSymeren.WriteDB("ALTER TABLE OrderByReport DROP COLUMN " & column)
+            Next
+            UtilSymeren.WriteDB("INSERT INTO ReserveAnOrder (OrderID, Status, OrderReceptDate) VALUES ('R-1', 'Unshipped', '2021/03/01')")
+            Parameters.isSuspendedAdded = False
+
+            ' frmMain's start-up step, on a window made without its constructor (which runs the licence check).
+            Dim main As frmMain = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(frmMain)), frmMain)
+            GC.SuppressFinalize(main)
+            GetType(frmMain).GetMethod("VersionUp_20210329", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(main, Nothing)
+
+            Assert.Equal(1, UtilSymeren.ReadDB("SELECT * FROM OrderByReport WHERE OrderID = 'R-1'", "OrderByReport").Tables(0).Rows.Count)
+            Assert.True(Parameters.isSuspendedAdded)
+        End Using
+    End Sub
 End Class
