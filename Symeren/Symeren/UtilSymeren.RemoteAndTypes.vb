@@ -324,67 +324,68 @@ Partial Public Class UtilSymeren
 
             Dim strURL As String = UtilAzure.VendorUrl("https://www.amazon.co.jp/s?k=") & asin
 
-            Dim WebBrowser As New WebBrowser
-            Dim strNewASIN As String = ""
-            Dim strHtml As String
-            Dim r As System.Text.RegularExpressions.MatchCollection
-            Dim rs As System.Text.RegularExpressions.MatchCollection
-            Dim rs2 As System.Text.RegularExpressions.MatchCollection
+            Using WebBrowser As New WebBrowser
+                Dim strNewASIN As String = ""
+                Dim strHtml As String
+                Dim r As System.Text.RegularExpressions.MatchCollection
+                Dim rs As System.Text.RegularExpressions.MatchCollection
+                Dim rs2 As System.Text.RegularExpressions.MatchCollection
 
-            '例外を防ぐ
-            WebBrowser.ScriptErrorsSuppressed = True
-            WebBrowser.Visible = False
+                '例外を防ぐ
+                WebBrowser.ScriptErrorsSuppressed = True
+                WebBrowser.Visible = False
 
-            WebBrowser.Navigate(strURL)
+                WebBrowser.Navigate(strURL)
 
-            Dim i As Integer = 0
+                Dim i As Integer = 0
 
-            Do
+                Do
 
-                ' The wait reuses BACKUP_FILE_MAX_COUNT (500) as milliseconds, so changing that
-                ' constant also changes this poll interval and the total timeout. DoEvents lets
-                ' the control advance its navigation while this thread sleeps; without it
-                ' ReadyState would not reach Complete.
+                    ' The wait reuses BACKUP_FILE_MAX_COUNT (500) as milliseconds, so changing that
+                    ' constant also changes this poll interval and the total timeout. DoEvents lets
+                    ' the control advance its navigation while this thread sleeps; without it
+                    ' ReadyState would not reach Complete.
+                    Threading.Thread.Sleep(UtilSymeren.BACKUP_FILE_MAX_COUNT)
+                    Application.DoEvents()
+
+                    If WebBrowser.IsBusy = False AndAlso
+                    WebBrowser.ReadyState = WebBrowserReadyState.Complete AndAlso
+                    WebBrowser.Document IsNot Nothing Then
+                        Exit Do
+                    End If
+
+                    i += 1
+
+                    ' The check allows 41 polls of 500 ms, about 20.5 seconds, before giving up.
+                    If i > 40 Then '最大20秒待つ
+                        Throw New ApplicationException("Time Out GoURL")
+                    End If
+
+                Loop
+
                 Threading.Thread.Sleep(UtilSymeren.BACKUP_FILE_MAX_COUNT)
                 Application.DoEvents()
 
-                If WebBrowser.IsBusy = False AndAlso
-                WebBrowser.ReadyState = WebBrowserReadyState.Complete AndAlso
-                WebBrowser.Document IsNot Nothing Then
-                    Exit Do
+                strHtml = WebBrowser.Document.Body.InnerHtml
+
+                Dim pat As String = "data-index=""1"" data-asin=""[0-9A-Za-z][0-9][0-9Bb][0-9A-Za-z]{7}"""
+                Dim pat2 As String = "キーワードを絞るか、以下をお試しください"
+                Dim pat3 As String = asin & "</SPAN><SPAN class=""a-size-base a-color-base"">の検索に一致する商品はありませんでした"
+
+                r = System.Text.RegularExpressions.Regex.Matches(strHtml, pat)
+                rs = Regex.Matches(strHtml, pat2)
+                rs2 = Regex.Matches(strHtml, pat3)
+
+                ' A code is returned only when the first result matched and neither "no results" text
+                ' appears on the page.
+                If rs.Count = 0 AndAlso rs2.Count = 0 AndAlso r.Count > 0 Then
+
+                    strNewASIN = System.Text.RegularExpressions.Regex.Match(r(0).Value, "[0-9A-Za-z][0-9][0-9Bb][0-9A-Za-z]{7}").Value
+
                 End If
 
-                i += 1
-
-                ' The check allows 41 polls of 500 ms, about 20.5 seconds, before giving up.
-                If i > 40 Then '最大20秒待つ
-                    Throw New ApplicationException("Time Out GoURL")
-                End If
-
-            Loop
-
-            Threading.Thread.Sleep(UtilSymeren.BACKUP_FILE_MAX_COUNT)
-            Application.DoEvents()
-
-            strHtml = WebBrowser.Document.Body.InnerHtml
-
-            Dim pat As String = "data-index=""1"" data-asin=""[0-9A-Za-z][0-9][0-9Bb][0-9A-Za-z]{7}"""
-            Dim pat2 As String = "キーワードを絞るか、以下をお試しください"
-            Dim pat3 As String = asin & "</SPAN><SPAN class=""a-size-base a-color-base"">の検索に一致する商品はありませんでした"
-
-            r = System.Text.RegularExpressions.Regex.Matches(strHtml, pat)
-            rs = Regex.Matches(strHtml, pat2)
-            rs2 = Regex.Matches(strHtml, pat3)
-
-            ' A code is returned only when the first result matched and neither "no results" text
-            ' appears on the page.
-            If rs.Count = 0 AndAlso rs2.Count = 0 AndAlso r.Count > 0 Then
-
-                strNewASIN = System.Text.RegularExpressions.Regex.Match(r(0).Value, "[0-9A-Za-z][0-9][0-9Bb][0-9A-Za-z]{7}").Value
-
-            End If
-
-            Return strNewASIN
+                Return strNewASIN
+            End Using
 
 
         Catch ex As Exception
