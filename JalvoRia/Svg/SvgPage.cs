@@ -27,7 +27,6 @@ namespace JalvoRia.Svg
         private float version = 1.1f;
 
         private bool disposed = false;
-        private bool isFlush = false;
 
         public SvgPage()
         {
@@ -103,7 +102,6 @@ namespace JalvoRia.Svg
                 // Flushing first is required, because otherwise text still buffered in the
                 // StreamWriter is missing from the snapshot.
                 this.data = this.encoding.GetString(this.memoryStream.ToArray());
-                this.isFlush = true;
             }
         }
 
@@ -154,7 +152,7 @@ namespace JalvoRia.Svg
         }
 
         /// <summary>
-        /// Takes a snapshot of the text written so far and marks the page as flushed.
+        /// Takes a snapshot of the text written so far.
         /// </summary>
         internal void Flush() 
         {
@@ -165,7 +163,6 @@ namespace JalvoRia.Svg
 
             this.writer.Flush();
             this.data = this.encoding.GetString(this.memoryStream.ToArray());
-            this.isFlush = true;
         }
 
         /// <summary>
@@ -181,7 +178,6 @@ namespace JalvoRia.Svg
 
             this.writer.Flush();
             this.data = this.encoding.GetString(this.memoryStream.ToArray());
-            this.isFlush = true;
             return this.memoryStream.ToArray();
         }
 
@@ -201,7 +197,6 @@ namespace JalvoRia.Svg
             // and isSvg always decides the wrapper.
             this.writer.Flush();
             this.data =this.encoding.GetString(this.memoryStream.ToArray());
-            this.isFlush = true;
 
             if (isSvg)
             {
